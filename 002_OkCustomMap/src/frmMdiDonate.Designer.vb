@@ -1,0 +1,151 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmMdiDonate
+    Inherits WinForm.FormPlus
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents pnlTop As System.Windows.Forms.Panel
+    Friend WithEvents pnlLogo As System.Windows.Forms.Panel
+    Friend WithEvents lblTitle As System.Windows.Forms.Label
+    Friend WithEvents grpBottom As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdClose As System.Windows.Forms.Button
+    Friend WithEvents lblWeb As System.Windows.Forms.LinkLabel
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents lblMail As System.Windows.Forms.LinkLabel
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmMdiDonate))
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.Label3 = New System.Windows.Forms.Label
+        Me.grpBottom = New System.Windows.Forms.GroupBox
+        Me.cmdClose = New System.Windows.Forms.Button
+        Me.lblMail = New System.Windows.Forms.LinkLabel
+        Me.lblWeb = New System.Windows.Forms.LinkLabel
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.PictureBox1 = New System.Windows.Forms.PictureBox
+        Me.pnlTop = New System.Windows.Forms.Panel
+        Me.pnlLogo = New System.Windows.Forms.Panel
+        Me.lblTitle = New System.Windows.Forms.Label
+        Me.grpBottom.SuspendLayout()
+        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.pnlTop.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Label2
+        '
+        Me.Label2.ForeColor = System.Drawing.Color.Black
+        resources.ApplyResources(Me.Label2, "Label2")
+        Me.Label2.Name = "Label2"
+        '
+        'Label3
+        '
+        Me.Label3.ForeColor = System.Drawing.Color.Black
+        resources.ApplyResources(Me.Label3, "Label3")
+        Me.Label3.Name = "Label3"
+        '
+        'grpBottom
+        '
+        resources.ApplyResources(Me.grpBottom, "grpBottom")
+        Me.grpBottom.Controls.Add(Me.cmdClose)
+        Me.grpBottom.Name = "grpBottom"
+        Me.grpBottom.TabStop = False
+        '
+        'cmdClose
+        '
+        resources.ApplyResources(Me.cmdClose, "cmdClose")
+        Me.cmdClose.BackColor = System.Drawing.SystemColors.Control
+        Me.cmdClose.ForeColor = System.Drawing.Color.Black
+        Me.cmdClose.Name = "cmdClose"
+        Me.cmdClose.UseVisualStyleBackColor = True
+        '
+        'lblMail
+        '
+        Me.lblMail.BackColor = System.Drawing.Color.Transparent
+        resources.ApplyResources(Me.lblMail, "lblMail")
+        Me.lblMail.Name = "lblMail"
+        Me.lblMail.TabStop = True
+        '
+        'lblWeb
+        '
+        Me.lblWeb.BackColor = System.Drawing.Color.Transparent
+        resources.ApplyResources(Me.lblWeb, "lblWeb")
+        Me.lblWeb.Name = "lblWeb"
+        Me.lblWeb.TabStop = True
+        '
+        'Label1
+        '
+        resources.ApplyResources(Me.Label1, "Label1")
+        Me.Label1.Name = "Label1"
+        '
+        'PictureBox1
+        '
+        Me.PictureBox1.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.PictureBox1.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.PictureBox1.Image = My.Resources.Immagini.paypal
+        resources.ApplyResources(Me.PictureBox1, "PictureBox1")
+        Me.PictureBox1.Name = "PictureBox1"
+        Me.PictureBox1.TabStop = False
+        '
+        'pnlTop
+        '
+        resources.ApplyResources(Me.pnlTop, "pnlTop")
+        Me.pnlTop.BackColor = System.Drawing.SystemColors.Window
+        Me.pnlTop.BackgroundImage = My.Resources.Immagini.sfondo
+        Me.pnlTop.Controls.Add(Me.pnlLogo)
+        Me.pnlTop.Controls.Add(Me.lblTitle)
+        Me.pnlTop.Name = "pnlTop"
+        '
+        'pnlLogo
+        '
+        resources.ApplyResources(Me.pnlLogo, "pnlLogo")
+        Me.pnlLogo.BackgroundImage = My.Resources.Immagini.logo
+        Me.pnlLogo.Name = "pnlLogo"
+        '
+        'lblTitle
+        '
+        Me.lblTitle.BackColor = System.Drawing.Color.Transparent
+        resources.ApplyResources(Me.lblTitle, "lblTitle")
+        Me.lblTitle.ForeColor = System.Drawing.Color.Blue
+        Me.lblTitle.Name = "lblTitle"
+        '
+        'frmMdiDonate
+        '
+        resources.ApplyResources(Me, "$this")
+        Me.BackColor = System.Drawing.SystemColors.Control
+        Me.Controls.Add(Me.PictureBox1)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.lblWeb)
+        Me.Controls.Add(Me.lblMail)
+        Me.Controls.Add(Me.grpBottom)
+        Me.Controls.Add(Me.pnlTop)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.Label2)
+        Me.ForeColor = System.Drawing.Color.Black
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.Name = "frmMdiDonate"
+        Me.ShowInTaskbar = False
+        Me.grpBottom.ResumeLayout(False)
+        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pnlTop.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+End Class
