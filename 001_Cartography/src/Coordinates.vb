@@ -42,7 +42,7 @@ Public Module Coordinates
         Public Latitude As Double
         Public Height As Double
 
-        Public Sub New(ByVal lLongitude As Double, ByVal lLatitude As Double, ByVal lHeight As Double)
+        Public Sub New(ByVal lLongitude As Double, ByVal lLatitude As Double, Optional ByVal lHeight As Double = 0.0)
             Longitude = lLongitude
             Latitude = lLatitude
             Height = lHeight
@@ -245,7 +245,7 @@ Public Module Coordinates
         Public Y As Double
         Public Z As Double
 
-        Public Sub New(ByVal lZone As Integer, ByVal lZoneNS As Char, ByVal lX As Double, ByVal lY As Double, ByVal lZ As Double)
+        Public Sub New(ByVal lZone As Integer, ByVal lZoneNS As Char, ByVal lX As Double, ByVal lY As Double, Optional ByVal lZ As Double = 0.0)
             Zone = lZone
             ZoneNS = lZoneNS
             X = lX
@@ -285,7 +285,7 @@ Public Module Coordinates
         Public Y As Double
         Public Z As Double
 
-        Public Sub New(ByVal lX As Double, ByVal lY As Double, ByVal lZ As Double)
+        Public Sub New(ByVal lX As Double, ByVal lY As Double, Optional ByVal lZ As Double = 0.0)
             X = lX
             Y = lY
             Z = lZ

@@ -187,6 +187,8 @@ Public Module FunctionsVect
   Public Enum coordUnitType
     LatLon = 0
     Metric = 1
+    LatLong = LatLon
+    Meter = Metric
   End Enum
   Public Structure CoordSystemType
     Public coordUnit As coordUnitType

@@ -1,4 +1,4 @@
-Option Strict On
+﻿Option Strict On
 Option Explicit On
 
 Imports WinForm
@@ -113,16 +113,16 @@ Friend Module App
     Friend gDcwDatum As New Cartography.XsdDatums.datumType
 
     ' definisce il tipo di unità di misura per le coordinate
-    Friend Enum eDegType As Byte
+    Friend Enum gViewDegree As Byte
         ''' <summary>
         ''' The underlying type is Byte, so any value added must stay within 0 to 255.
         ''' </summary>
-        Deg = 0
-        DMM = 1
-        DMS = 2
-        Rad = 3
-        UTM = 4
-        Alt = 5
+        dec = 0
+        min = 1
+        sec = 2
+        rad = 3
+        utm = 4
+        mt = 5
     End Enum
 
 #End Region ' costanti e altre impostazioni dell'applicazione

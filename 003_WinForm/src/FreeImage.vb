@@ -1,4 +1,4 @@
-Imports FreeImageAPI
+﻿Imports FreeImageAPI
 
 Public Class ImgFreeimage
     Implements IDisposable
@@ -279,6 +279,8 @@ Public Module FunctionsFreeimage
         BiCubic
         CatmullRom
         Lanczos
+        Lanczos3 = Lanczos
+        Mitchell
     End Enum
 
     Public Structure ImageMetadata

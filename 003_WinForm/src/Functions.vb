@@ -1311,7 +1311,7 @@ Public Module Functions
 
                 Return AddQualifier(date2.ToString)
 
-            Case "dateadd" : Return AddQualifier(DateAdd(arg1, arg2, CDate(arg3)))
+            Case "dateadd" : Return AddQualifier(DateAdd(arg1, CDbl(arg2), CDate(arg3)))
 
             ' Counts whole intervals from the second argument to the third, returned as a number.
             Case "datediff" : Return AddSpaces(DateDiff(arg1, CDate(arg2), CDate(arg3)))

@@ -1,4 +1,4 @@
-Imports System.ComponentModel
+﻿Imports System.ComponentModel
 Imports FreeImageAPI
 
 Public Class PictureBoxPlus
@@ -1237,6 +1237,52 @@ Public Class PictureBoxPlus
         Return lbmp
 
     End Function
+
+    ''' <summary>
+    ''' Loads an image file into the panel, replacing the current one: ECW files through the renderer,
+    ''' other formats through FreeImage. The caller sets the zoom and calls DrawImage afterwards.
+    ''' </summary>
+    <Description("Carica l'immagine")> _
+    Public Sub LoadImage(ByVal fileName As String)
+
+        Me.ClearImage()
+
+        If IO.Path.GetExtension(fileName).ToLower = ".ecw" Then
+
+            AxNCSRendererImage.Open(fileName, False)
+            mEcwOpen = True
+            ReDim mBands(AxNCSRendererImage.NumberOfBands - 1)
+            For i As Integer = 0 To AxNCSRendererImage.NumberOfBands - 1
+                mBands(i) = i
+            Next i
+            Me.mImageSize = New Size(AxNCSRendererImage.ImageWidth, AxNCSRendererImage.ImageHeight)
+
+        Else
+
+            Me.mImage = FreeImage.Load(FreeImage.GetFIFFromFilename(fileName), fileName, FREE_IMAGE_LOAD_FLAGS.DEFAULT)
+            If FreeImage.GetWidth(Me.mImage) = 0 Or FreeImage.GetHeight(Me.mImage) = 0 Then
+                Throw New Exception(My.Resources.Messages.InvalidImage.Replace("{0}", fileName))
+            End If
+            Me.mBits = FreeImage.GetBits(Me.mImage)
+            Me.mInfo = FreeImage.GetInfo(Me.mImage)
+            Me.mImageSize = New Size(CInt(FreeImage.GetWidth(Me.mImage)), CInt(FreeImage.GetHeight(Me.mImage)))
+
+        End If
+
+        Me.mImageFileName = fileName
+        Me.mExtension = IO.Path.GetExtension(fileName)
+        Me.mScrollPosition = New Point(0, 0)
+
+    End Sub
+
+    Private Sub PictureBoxPlus_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
+
+        ' The mouse position in image pixels: scroll and zoom are taken off the control position.
+        Me.mCurrentMouse = New Point(CInt((e.X + Me.mScrollPosition.X) / mZoomFactor), CInt((e.Y + Me.mScrollPosition.Y) / mZoomFactor))
+
+        If Me.IsOpenLens Then Me.DrawLens()
+
+    End Sub
 
     <Description("Restituisce la profondità del colore dell'immagine")> _
     Public Function GetBpp() As UInteger

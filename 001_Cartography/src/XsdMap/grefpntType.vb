@@ -10,14 +10,14 @@ Imports System.Xml.Schema
 
 #End Region
 
-Namespace XsdMapMetadata
+Namespace XsdMap
 
 #Region " grefpntType "
 
-<XmlType(TypeName:="grefpntType", Namespace:="http://www.maps.example/xsd/map/1/1"), _
+<XmlType(TypeName:="grefpntType", Namespace:="http://www.belrifen.it/xsd/map/1/1"), _
  Serializable(), EditorBrowsable(EditorBrowsableState.Advanced)> _
 Public Class grefpntType
-    <XmlElement(ElementName:="x", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="int", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(ElementName:="x", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="int", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public px As Integer
     ''' <summary>
     ''' After a read, a point missing an element keeps 0 in the field with its flag False. Check the
@@ -25,15 +25,15 @@ Public Class grefpntType
     ''' </summary>
     <XmlIgnore(), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pxSpecified As Boolean
-    <XmlElement(ElementName:="y", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="int", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(ElementName:="y", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="int", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public py As Integer
     <XmlIgnore(), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pySpecified As Boolean
-    <XmlElement(ElementName:="lon", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="decimal", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(ElementName:="lon", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="decimal", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public plon As Decimal
     <XmlIgnore(), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public plonSpecified As Boolean
-    <XmlElement(ElementName:="lat", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="decimal", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(ElementName:="lat", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="decimal", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public plat As Decimal
     <XmlIgnore(), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public platSpecified As Boolean

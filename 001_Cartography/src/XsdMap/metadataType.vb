@@ -6,7 +6,7 @@ Imports System.Xml
 Imports System.Xml.Serialization
 Imports System.Xml.Schema
 
-Namespace XsdMapMetadata
+Namespace XsdMap
 
 #Region " metadataType "
 
@@ -15,20 +15,20 @@ Namespace XsdMapMetadata
 ''' of the field that holds it, so under photosType it sits in the photos namespace while its
 ''' children do not.
 ''' </summary>
-<XmlType(TypeName:="metadataType", Namespace:="http://www.maps.example/xsd/map/1/1"), _
+<XmlType(TypeName:="metadataType", Namespace:="http://www.belrifen.it/xsd/map/1/1"), _
     Serializable(), EditorBrowsable(EditorBrowsableState.Advanced)> _
 Public Class metadataType
-    <XmlElement(ElementName:="name", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(ElementName:="name", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pname As String
-    <XmlElement(ElementName:="desc", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(ElementName:="desc", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pdesc As String
-    <XmlElement(Type:=GetType(personType), ElementName:="author", IsNullable:=False, Form:=XmlSchemaForm.Qualified, Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(Type:=GetType(personType), ElementName:="author", IsNullable:=False, Form:=XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pauthor As personType
-    <XmlElement(Type:=GetType(copyrightType), ElementName:="copyright", IsNullable:=False, Form:=XmlSchemaForm.Qualified, Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(Type:=GetType(copyrightType), ElementName:="copyright", IsNullable:=False, Form:=XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pcopyright As copyrightType
-    <XmlElement(Type:=GetType(linkType), ElementName:="link", IsNullable:=False, Form:=XmlSchemaForm.Qualified, Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(Type:=GetType(linkType), ElementName:="link", IsNullable:=False, Form:=XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public plinkCollection As linkTypeCollection
-    <XmlElement(ElementName:="time", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="dateTime", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(ElementName:="time", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="dateTime", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public ptime As DateTime
     ''' <summary>
     ''' time is written only while this flag is True. After a read, the flag also tells an absent
@@ -36,11 +36,11 @@ Public Class metadataType
     ''' </summary>
     <XmlIgnore(), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public ptimeSpecified As Boolean
-    <XmlElement(ElementName:="keywords", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(ElementName:="keywords", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pkeywords As String
-    <XmlElement(Type:=GetType(boundsType), ElementName:="bounds", IsNullable:=False, Form:=XmlSchemaForm.Qualified, Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(Type:=GetType(boundsType), ElementName:="bounds", IsNullable:=False, Form:=XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pbounds As boundsType
-    <XmlElement(Type:=GetType(extensionsType), ElementName:="extensions", IsNullable:=False, Form:=XmlSchemaForm.Qualified, Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(Type:=GetType(extensionsType), ElementName:="extensions", IsNullable:=False, Form:=XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pextensions As extensionsType
 
     <XmlIgnore()> _

@@ -3,7 +3,7 @@ Imports System.ComponentModel
 Imports System.Xml
 Imports System.Xml.Serialization
 
-Namespace XsdMapMetadata
+Namespace XsdMap
 
     <Serializable(), EditorBrowsable(EditorBrowsableState.Advanced), XmlType(TypeName:="emailType", Namespace:="http://www.belrifen.it/xsd/map/1/1")> _
     Public Class emailType
@@ -281,9 +281,12 @@ Namespace XsdMapMetadata
         <EditorBrowsable(EditorBrowsableState.Advanced), XmlElement(ElementName:="filename", Form:=Xml.Schema.XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.belrifen.it/xsd/map/1/1", IsNullable:=False)> Public pfilename As String
         <EditorBrowsable(EditorBrowsableState.Advanced), XmlElement(GetType(sizeType), ElementName:="size", Form:=Xml.Schema.XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/map/1/1", IsNullable:=False)> Public psize As sizeType
         <EditorBrowsable(EditorBrowsableState.Advanced), XmlElement(ElementName:="datum", Form:=Xml.Schema.XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.belrifen.it/xsd/map/1/1", IsNullable:=False)> Public pdatum As String
+        <EditorBrowsable(EditorBrowsableState.Advanced), XmlElement(ElementName:="projectionPredef", Form:=Xml.Schema.XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.belrifen.it/xsd/map/1/1", IsNullable:=False)> Public pprojectionPredef As String
         <EditorBrowsable(EditorBrowsableState.Advanced), XmlElement(GetType(projType), ElementName:="proj", Form:=Xml.Schema.XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/map/1/1", IsNullable:=False)> Public pproj As projType
         <EditorBrowsable(EditorBrowsableState.Advanced), XmlElement(GetType(gridType), ElementName:="grid", Form:=Xml.Schema.XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/map/1/1", IsNullable:=False)> Public pgrid As gridType
+        <EditorBrowsable(EditorBrowsableState.Advanced), XmlElement(GetType(altGridType), ElementName:="altGrid", Form:=Xml.Schema.XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/map/1/1", IsNullable:=False)> Public paltGrid As altGridType
         <EditorBrowsable(EditorBrowsableState.Advanced), XmlElement(GetType(grefType), ElementName:="gref", Form:=Xml.Schema.XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/map/1/1", IsNullable:=False)> Public pgref As grefType
+        <EditorBrowsable(EditorBrowsableState.Advanced), XmlElement(GetType(vectType), ElementName:="vect", Form:=Xml.Schema.XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/map/1/1", IsNullable:=False)> Public pvect As vectType
         <EditorBrowsable(EditorBrowsableState.Advanced), XmlElement(GetType(extensionsType), ElementName:="extensions", Form:=Xml.Schema.XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/map/1/1", IsNullable:=False)> Public pextensions As extensionsType
 
         <XmlIgnore()> _
@@ -353,6 +356,16 @@ Namespace XsdMapMetadata
         End Property
 
         <XmlIgnore()> _
+        Public Property projectionPredef() As String
+            Get
+                Return pprojectionPredef
+            End Get
+            Set(ByVal Value As String)
+                pprojectionPredef = Value
+            End Set
+        End Property
+
+        <XmlIgnore()> _
         Public Property proj() As projType
             Get
                 If pproj Is Nothing Then
@@ -388,6 +401,32 @@ Namespace XsdMapMetadata
             End Get
             Set(ByVal Value As grefType)
                 pgref = Value
+            End Set
+        End Property
+
+        <XmlIgnore()> _
+        Public Property altGrid() As altGridType
+            Get
+                If paltGrid Is Nothing Then
+                    paltGrid = New altGridType()
+                End If
+                Return paltGrid
+            End Get
+            Set(ByVal Value As altGridType)
+                paltGrid = Value
+            End Set
+        End Property
+
+        <XmlIgnore()> _
+        Public Property vect() As vectType
+            Get
+                If pvect Is Nothing Then
+                    pvect = New vectType()
+                End If
+                Return pvect
+            End Get
+            Set(ByVal Value As vectType)
+                pvect = Value
             End Set
         End Property
 

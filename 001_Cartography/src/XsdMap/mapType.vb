@@ -8,27 +8,27 @@ Imports System.Xml.Serialization
 Imports System.Xml.Schema
 
 
-Namespace XsdMapMetadata
+Namespace XsdMap
 
 #Region " grefType "
 
-<XmlType(TypeName:="grefType", Namespace:="http://www.maps.example/xsd/map/1/1"), _
+<XmlType(TypeName:="grefType", Namespace:="http://www.belrifen.it/xsd/map/1/1"), _
 Serializable(), EditorBrowsable(EditorBrowsableState.Advanced)> _
 Public Class grefType
-    <XmlElement(Type:=GetType(grefpntType), ElementName:="grefpnt", IsNullable:=False, Form:=XmlSchemaForm.Qualified, Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(Type:=GetType(grefpntType), ElementName:="grefpnt", IsNullable:=False, Form:=XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pgrefpntCollection As grefpntTypeCollection
     ''' <summary>
     ''' Each Double becomes its own forCoeff element, in list order. The file stores no index, so
     ''' list position alone identifies each coefficient, and reordering the list changes what is
     ''' read back.
     ''' </summary>
-    <XmlElement(Type:=GetType(Double), ElementName:="forCoeff", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="double", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(Type:=GetType(Double), ElementName:="forCoeff", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="double", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pforCoeffCollection As forCoeffCollection
     ''' <summary>
     ''' Same rule as forCoeff: position in the list is the only link between an invCoeff value and
     ''' its place.
     ''' </summary>
-    <XmlElement(Type:=GetType(Double), ElementName:="invCoeff", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="double", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(Type:=GetType(Double), ElementName:="invCoeff", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="double", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pinvCoeffCollection As invCoeffCollection
 
     <XmlIgnore()> _
@@ -79,26 +79,26 @@ End Class
 ''' Each integer element is optional and written only when its Specified flag is True. The matching
 ''' property setter sets that flag.
 ''' </summary>
-<XmlType(TypeName:="gridType", Namespace:="http://www.maps.example/xsd/map/1/1"), _
+<XmlType(TypeName:="gridType", Namespace:="http://www.belrifen.it/xsd/map/1/1"), _
 Serializable(), EditorBrowsable(EditorBrowsableState.Advanced)> _
 Public Class gridType
-    <XmlElement(ElementName:="lonIncrement", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="int", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(ElementName:="lonIncrement", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="int", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public plonIncrement As Integer
     <XmlIgnore(), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public plonIncrementSpecified As Boolean
-    <XmlElement(ElementName:="latIncrement", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="int", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(ElementName:="latIncrement", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="int", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public platIncrement As Integer
     <XmlIgnore(), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public platIncrementSpecified As Boolean
-    <XmlElement(ElementName:="northIncrement", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="int", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(ElementName:="northIncrement", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="int", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pnorthIncrement As Integer
     <XmlIgnore(), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pnorthIncrementSpecified As Boolean
-    <XmlElement(ElementName:="eastIncrement", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="int", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(ElementName:="eastIncrement", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="int", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public peastIncrement As Integer
     <XmlIgnore(), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public peastIncrementSpecified As Boolean
-    <XmlElement(ElementName:="zone", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="int", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(ElementName:="zone", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="int", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pzone As Integer
     ''' <summary>
     ''' Assigning the field directly bypasses the flag: pzone = 33 alone writes no zone element,
@@ -110,7 +110,7 @@ Public Class gridType
     ''' zoneNS has no flag. It is omitted when Nothing, and written as an empty element when set to
     ''' an empty string.
     ''' </summary>
-    <XmlElement(ElementName:="zoneNS", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.maps.example/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
+    <XmlElement(ElementName:="zoneNS", IsNullable:=False, Form:=XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.belrifen.it/xsd/map/1/1"), EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pzoneNS As String
 
     <XmlIgnore()> _
@@ -178,7 +178,7 @@ End Class
 
 #Region " extensionsType "
 
-<XmlType(TypeName:="extensionsType", Namespace:="http://www.maps.example/xsd/map/1/1"), _
+<XmlType(TypeName:="extensionsType", Namespace:="http://www.belrifen.it/xsd/map/1/1"), _
 Serializable(), EditorBrowsable(EditorBrowsableState.Advanced)> _
 Public Class extensionsType
     ''' <summary>
