@@ -1,4 +1,4 @@
-Imports Cartography
+﻿Imports Cartography
 Imports Cartography.App
 Imports Cartography.Projection
 Imports sysio = System.IO
@@ -15,7 +15,7 @@ Partial Friend Class frmMdiMapTiling
     ''' Handles the form's load. Any exception here ends the whole process after FatalError, so a
     ''' missing or corrupt definitions file stops start-up.
     ''' </summary>
-    Private Sub frm_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Try
             ' Keeps the main window hidden while the splash reports progress; it is shown again
@@ -159,7 +159,7 @@ Partial Friend Class frmMdiMapTiling
 
 #Region "Closing"
 
-    Private Sub frm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub frm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim lRisp As System.Windows.Forms.DialogResult
         Dim lError As ErrorMessage
         Try

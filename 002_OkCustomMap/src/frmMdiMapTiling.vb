@@ -1,4 +1,4 @@
-Imports Cartography.Formats.Raster.Gdal
+﻿Imports Cartography.Formats.Raster.Gdal
 Imports Cartography.Tile
 Imports System.ComponentModel
 Imports System.Windows.Forms
@@ -130,5 +130,32 @@ Partial Friend Class frmMdiMapTiling
     Private mStatubarTabRemoving As Boolean
     Private mStatusbarTabCount As Integer
     Private mFrmMdiNewVersion As frmMdiNewVersion
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        mGridPen = New Pen(Color.Red, 1)
+        mFontText = New Font("Arial", 10)
+        mForeTextBrush = New SolidBrush(Color.Black)
+        mBackTextBrush = New SolidBrush(Color.FromArgb(200, Color.White))
+        mBackDisableBrush = New HatchBrush(HatchStyle.BackwardDiagonal, Color.Gray, Color.Transparent)
+        mFrmMdiNewVersion = New frmMdiNewVersion
+        mDrawEnabled = True
+        mStatus = StatusType.Inactive
+        mZoomFact = 1.0
+    End Sub
+
+    ''' <summary>
+    ''' Empties the picture box and forgets the loaded map, so DrawGrid shows the "load a map" text.
+    ''' </summary>
+    Private Sub ClearImage(ByVal lPicImage As PictureBoxPlus)
+        lPicImage.ClearImage()
+        mMap = Nothing
+        mFileNameMap = ""
+        mFileNameImg = ""
+    End Sub
 
 End Class

@@ -6,7 +6,7 @@ Namespace XsdDatums
 
 ''' <remarks/>
 <System.SerializableAttribute(), _
- System.Xml.Serialization.XmlTypeAttribute(TypeName:="metadataType", Namespace:="http://www.mapschemas.example/xsd/datums/1/1"), _
+ System.Xml.Serialization.XmlTypeAttribute(TypeName:="metadataType", Namespace:="http://www.belrifen.it/xsd/datums/1/1"), _
  EditorBrowsable(EditorBrowsableState.Advanced)> _
 Public Class metadataType
 
@@ -16,22 +16,22 @@ Public Class metadataType
     ''' XmlSerializer reads and writes each value through its p-prefixed public field, and the
     ''' properties below are XmlIgnore so no value is written twice.
     ''' </summary>
-    <Xml.Serialization.XmlElementAttribute(ElementName:="name", IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.mapschemas.example/xsd/datums/1/1"), _
+    <Xml.Serialization.XmlElementAttribute(ElementName:="name", IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.belrifen.it/xsd/datums/1/1"), _
      EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pname As String
-    <Xml.Serialization.XmlElementAttribute(ElementName:="desc", IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.mapschemas.example/xsd/datums/1/1"), _
+    <Xml.Serialization.XmlElementAttribute(ElementName:="desc", IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.belrifen.it/xsd/datums/1/1"), _
     EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pdesc As String
-    <Xml.Serialization.XmlElementAttribute(ElementName:="author", Type:=GetType(personType), IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, Namespace:="http://www.mapschemas.example/xsd/datums/1/1"), _
+    <Xml.Serialization.XmlElementAttribute(ElementName:="author", Type:=GetType(personType), IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/datums/1/1"), _
     EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pauthor As personType
-    <Xml.Serialization.XmlElementAttribute(ElementName:="copyright", Type:=GetType(copyrightType), IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, Namespace:="http://www.mapschemas.example/xsd/datums/1/1"), _
+    <Xml.Serialization.XmlElementAttribute(ElementName:="copyright", Type:=GetType(copyrightType), IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/datums/1/1"), _
     EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pcopyright As copyrightType
-    <Xml.Serialization.XmlElementAttribute(ElementName:="link", Type:=GetType(linkType), IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, Namespace:="http://www.mapschemas.example/xsd/datums/1/1"), _
+    <Xml.Serialization.XmlElementAttribute(ElementName:="link", Type:=GetType(linkType), IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/datums/1/1"), _
     EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public plinkCollection As linkTypeCollection
-    <Xml.Serialization.XmlElementAttribute(ElementName:="time", IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, DataType:="dateTime", Namespace:="http://www.mapschemas.example/xsd/datums/1/1"), _
+    <Xml.Serialization.XmlElementAttribute(ElementName:="time", IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, DataType:="dateTime", Namespace:="http://www.belrifen.it/xsd/datums/1/1"), _
     EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public ptime As DateTime
     ''' <summary>
@@ -42,10 +42,10 @@ Public Class metadataType
     <Xml.Serialization.XmlIgnoreAttribute(), _
     EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public ptimeSpecified As Boolean
-    <Xml.Serialization.XmlElementAttribute(ElementName:="keywords", IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.mapschemas.example/xsd/datums/1/1"), _
+    <Xml.Serialization.XmlElementAttribute(ElementName:="keywords", IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, DataType:="string", Namespace:="http://www.belrifen.it/xsd/datums/1/1"), _
     EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pkeywords As String
-    <Xml.Serialization.XmlElementAttribute(ElementName:="extensions", Type:=GetType(extensionsType), IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, Namespace:="http://www.mapschemas.example/xsd/datums/1/1"), _
+    <Xml.Serialization.XmlElementAttribute(ElementName:="extensions", Type:=GetType(extensionsType), IsNullable:=False, Form:=Xml.Schema.XmlSchemaForm.Qualified, Namespace:="http://www.belrifen.it/xsd/datums/1/1"), _
     EditorBrowsable(EditorBrowsableState.Advanced)> _
     Public pextensions As extensionsType
 
@@ -171,7 +171,7 @@ End Class
 
 ''' <remarks/>
 <System.SerializableAttribute(), _
- System.Xml.Serialization.XmlRootAttribute(ElementName:="datums", Namespace:="http://www.mapschemas.example/xsd/datums/1/1", IsNullable:=False)> _
+ System.Xml.Serialization.XmlRootAttribute(ElementName:="datums", Namespace:="http://www.belrifen.it/xsd/datums/1/1", IsNullable:=False)> _
 Public Class datums
     Inherits datumsType
 

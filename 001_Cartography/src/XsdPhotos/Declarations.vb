@@ -10,7 +10,7 @@ Public Module Declarations
     ''' Every type in this file is qualified with this namespace URI. When reading, elements in any
     ''' other namespace do not bind to these members and are skipped as unknown.
     ''' </summary>
-    Public Const SchemaVersion As String = "http://www.maps.example/xsd/photos/1/1"
+    Public Const SchemaVersion As String = "http://www.belrifen.it/xsd/photos/1/1"
 
 End Module
 
