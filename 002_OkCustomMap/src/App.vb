@@ -320,7 +320,7 @@ Friend Module App
             IO.File.Copy(fileFrom, fileTo, overwrite)
             Return True
         Catch ex As Exception
-            MessageBox.Show(My.Resources.Messages.FileErrCopy.Replace("{0}", fileFrom).Replace("{0}", fileTo) + ": " + ex.Message, caption, _
+            MessageBox.Show(My.Resources.Messages.FileErrCopy.Replace("{0}", fileFrom).Replace("{1}", fileTo) + ": " + ex.Message, caption, _
                MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return False
         End Try

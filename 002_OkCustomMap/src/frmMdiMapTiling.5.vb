@@ -1,4 +1,4 @@
-Imports Cartography
+﻿Imports Cartography
 Imports Cartography.Functions
 Imports WinForm
 Imports System.Math
@@ -303,15 +303,15 @@ Partial Class frmMdiMapTiling
 
             ' Draw last right line
             gra.DrawLine(mGridPen, _
-                                   picImage.ImageSize.Width * mZoomFact, _
-                                   0, _
-                                   picImage.ImageSize.Width * mZoomFact, _
-                                   picImage.ImageSize.Height * mZoomFact)
+                                   0 - picImage.ScrollPosition.X + CInt(picImage.ImageSize.Width * mZoomFact), _
+                                   0 - picImage.ScrollPosition.Y, _
+                                   0 - picImage.ScrollPosition.X + CInt(picImage.ImageSize.Width * mZoomFact), _
+                                   0 - picImage.ScrollPosition.Y + CInt(picImage.ImageSize.Height * mZoomFact))
             gra.DrawLine(mGridPen, _
-                                   0, _
-                                   picImage.ImageSize.Height * mZoomFact, _
-                                   picImage.ImageSize.Width * mZoomFact, _
-                                   picImage.ImageSize.Height * mZoomFact)
+                                   0 - picImage.ScrollPosition.X, _
+                                   0 - picImage.ScrollPosition.Y + CInt(picImage.ImageSize.Height * mZoomFact), _
+                                   0 - picImage.ScrollPosition.X + CInt(picImage.ImageSize.Width * mZoomFact), _
+                                   0 - picImage.ScrollPosition.Y + CInt(picImage.ImageSize.Height * mZoomFact))
             Dim lTileNum As Integer = 0
 
             For j = 0 To CInt(lblTilesNumHeight.Text) - 1

@@ -203,6 +203,10 @@ Public Class PictureBoxPlus
         [Meters] = 1
         [Feet] = 2
         [Degrees] = 3
+        ECW_CELL_UNITS_INVALID = [Invalid]
+        ECW_CELL_UNITS_METERS = [Meters]
+        ECW_CELL_UNITS_FEET = [Feet]
+        ECW_CELL_UNITS_DEGREES = [Degrees]
     End Enum
 
 #End Region
@@ -1208,6 +1212,15 @@ Public Class PictureBoxPlus
 
         GC.Collect()
 
+    End Sub
+
+    ''' <summary>
+    ''' Saves a portion of the image at full scale; an ECW portion passes through a temporary JPEG
+    ''' beside the file.
+    ''' </summary>
+    <Description("Salva una porzione dell'immagine caricata")> _
+    Public Sub SaveImage(ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer, ByVal filename As String, ByVal lImageFilter As FunctionsFreeimage.ImageFilter, ByVal quality As Integer)
+        SaveImagePortion(x, y, width, height, filename, filename & ".ecw.jpg", 100, lImageFilter, quality)
     End Sub
 
     ''' <summary>

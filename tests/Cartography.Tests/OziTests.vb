@@ -1,0 +1,75 @@
+''' <summary>
+''' An OziExplorer calibration file written here and read by OziMaps.
+''' </summary>
+Public Class OziTests
+
+    Private Const MapFile As String =
+"OziExplorer Map Data File Version 2.2
+Sheet 12
+C:\Maps\sheet12.jpg
+1 ,Map Code,
+WGS 84,WGS 84,   0.0000,   0.0000,WGS 84
+Reserved 1
+Reserved 2
+Magnetic Variation,,,E
+Map Projection,Transverse Mercator,PolyCal,No,AutoCalOnly,No,BSBUseWPX,No
+Point01,xy,    0,    0,in, deg,  45, 30.0000,N,   9, 10.5000,E, grid,   ,           ,           ,N
+Point02,xy, 3999,    0,in, deg,  45, 30.0000,N,   9, 40.2500,E, grid,   ,           ,           ,N
+Point03,xy, 3999, 2999,in, deg,  45,  6.1200,N,  73, 30.0000,W, grid,   ,           ,           ,N
+Point04,xy,  120, 2999,in, deg,    ,        ,N,    ,        ,E, grid, 32,   514876.75,  5033885.08,N
+Point05,xy,     ,     ,in, deg,    ,        ,N,    ,        ,E, grid,   ,           ,           ,N
+Projection Setup,     0.000000000,     9.000000000,     0.999600000,       500000.00,            0.00,,,,,
+Map Feature = MF ; Map Comment = MC     These follow if they exist
+Track File = TF      These follow if they exist
+Moving Map Parameters = MM?    These follow if they exist
+MM0,Yes
+MMPNUM,4
+MMPXY,1,0,0
+MMPXY,2,3999,0
+MMPXY,3,3999,2999
+MMPXY,4,0,2999
+MMPLL,1,   9.175000,  45.500000
+MMPLL,2,   9.670833,  45.500000
+MMPLL,3,   9.670833,  45.102000
+MMPLL,4,   9.175000,  45.102000
+MM1B,2.500000
+MOP,Map Open Position,0,0
+IWH,Map Image Width/Height,4000,3000
+"
+
+    <Fact>
+    Public Sub ReadsCalibrationPointsDatumAndProjection()
+        Dim path As String = IO.Path.GetTempFileName()
+        Try
+            File.WriteAllText(path, MapFile.Replace(vbLf, vbCrLf))
+            Dim ozi As New OziMaps(path)
+
+            Assert.Equal(FunctionsMap.SetDatumDefault().name, ozi.OziDatum)
+            Assert.Equal("Sheet 12", ozi.OziMapTitle)
+            Assert.Equal("Transverse Mercator", ozi.OziProjectionName)
+            Assert.Equal({0D, 9D, 0.9996D, 500000D, 0D}, {ozi.OziProjCenterLat, ozi.OziProjCenterLon, ozi.OziProjScaleX, ozi.OziProjFalseEasting, ozi.OziProjFalseNorthing})
+            Assert.Equal(4, ozi.OziGrefPntCollection.Length)
+            AssertLatLon(ozi.OziGrefPntCollection(0), 0, 0, 45.5, 9.175)
+            AssertLatLon(ozi.OziGrefPntCollection(1), 3999, 0, 45.5, 9 + 40.25 / 60)
+            AssertLatLon(ozi.OziGrefPntCollection(2), 3999, 2999, 45.102, -73.5)
+            Dim u As OziMaps.OziGrefPnt = ozi.OziGrefPntCollection(3)
+            Assert.Equal("U"c, u.latlonUtm)
+            Assert.Equal({120, 2999}, {u.x, u.y})
+            Assert.Equal("32", u.zone)
+            Assert.Equal("N"c, u.zoneNS)
+            Assert.Equal({514876.75D, 5033885.08D}, {u.coordX, u.coordY})
+            Assert.Equal({45.102D, 9.175D, 45.5D, 9.670833D}, {ozi.OziBoundsMinLat, ozi.OziBoundsMinLon, ozi.OziBoundsMaxLat, ozi.OziBoundsMaxLon})
+            Assert.Equal({4000, 3000}, {ozi.OziSizeWidth, ozi.OziSizeHeight})
+        Finally
+            File.Delete(path)
+        End Try
+    End Sub
+
+    Private Sub AssertLatLon(p As OziMaps.OziGrefPnt, x As Integer, y As Integer, lat As Double, lon As Double)
+        Assert.Equal("L"c, p.latlonUtm)
+        Assert.Equal({x, y}, {p.x, p.y})
+        Assert.Equal(lat, CDbl(p.lat), 0.000000001)
+        Assert.Equal(lon, CDbl(p.lon), 0.000000001)
+    End Sub
+
+End Class

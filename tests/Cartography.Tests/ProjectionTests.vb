@@ -1,0 +1,65 @@
+''' <summary>
+''' Projections, UTM and datum shift on points with published or independently computed results.
+''' </summary>
+Public Class ProjectionTests
+
+    ''' <summary>EPSG Guidance Note 7-2, Transverse Mercator example (OSGB 1936 / British National Grid).</summary>
+    <Fact>
+    Public Sub TransverseMercatorForwardAndInverse()
+        Dim proj As XsdMap.projType = NewProj("Transverse Mercator", -2, 49, 0.9996012717D, 400000, -100000)
+        Dim start As New GeoCoordRad(Rad(0.5), Rad(50.5))
+
+        Dim grid As CartMeters = start.ProjectionForward(Airy1830(), proj)
+        Assert.Equal(577274.99, grid.X, 0.02)
+        Assert.Equal(69740.5, grid.Y, 0.02)
+
+        AssertSamePoint(start, grid.ProjectionInverse(Airy1830(), proj))
+    End Sub
+
+    ''' <summary>EPSG Guidance Note 7-2, Lambert Conic Conformal (2SP) example (NAD27 / Texas South Central), in US survey feet.</summary>
+    <Fact>
+    Public Sub LambertConformalConic2SPForwardAndInverse()
+        Dim proj As XsdMap.projType = NewProj("Lambert Conformal Conic 2SP", -99, 27 + 50D / 60, 1, CDec(2000000 * FtUS), 0, 28 + 23D / 60, 30 + 17D / 60)
+        Dim start As New GeoCoordRad(Rad(-96), Rad(28.5))
+
+        Dim grid As CartMeters = start.ProjectionForward(Clarke1866(), proj)
+        Assert.Equal(2963503.91 * FtUS, grid.X, 0.01)
+        Assert.Equal(254759.8 * FtUS, grid.Y, 0.01)
+
+        AssertSamePoint(start, grid.ProjectionInverse(Clarke1866(), proj))
+    End Sub
+
+    ''' <summary>Snyder, Map Projections - A Working Manual (USGS PP 1395), UTM example: Clarke 1866, 40°30'N 73°30'W.</summary>
+    <Fact>
+    Public Sub GeographicToUtmAndBack()
+        Dim start As New GeoCoordRad(Rad(-73.5), Rad(40.5))
+
+        Dim utm As GeoCoordUTM = start.ToGeoCoordUTM(Clarke1866())
+        Assert.Equal(18, utm.Zone)
+        Assert.Equal("N"c, utm.ZoneNS)
+        Assert.Equal(627106.5, utm.X, 0.1)
+        Assert.Equal(4484124.4, utm.Y, 0.1)
+
+        AssertSamePoint(start, utm.ToGeoCoordRad(Clarke1866()))
+    End Sub
+
+    ''' <summary>
+    ''' WGS84 to Clarke 1866 with Datums.xml's shift (-8, 160, 176). Expected figures computed
+    ''' independently: geocentric translation, then an iterated geocentric-to-geographic inverse.
+    ''' </summary>
+    <Fact>
+    Public Sub DatumShiftFromWgs84()
+        Dim shifted As GeoCoordRad = Functions.ConvDatum(New GeoCoordRad(Rad(-100), Rad(40)), FunctionsMap.SetDatumDefault(), Clarke1866())
+
+        Assert.Equal(39.999990516, Deg(shifted.Latitude), 0.0000001)
+        Assert.Equal(-99.999582393, Deg(shifted.Longitude), 0.0000001)
+        Assert.Equal(35.216, shifted.Height, 0.01)
+    End Sub
+
+    Private Sub AssertSamePoint(expected As GeoCoordRad, actual As GeoCoordRad)
+        Assert.NotNull(actual)
+        Assert.Equal(Deg(expected.Longitude), Deg(actual.Longitude), 0.0000001)
+        Assert.Equal(Deg(expected.Latitude), Deg(actual.Latitude), 0.0000001)
+    End Sub
+
+End Class

@@ -1,0 +1,33 @@
+Imports OkCustomMap
+
+Public Class StartTests
+
+    ''' <summary>
+    ''' The data folder that the start copies into the user data folder.
+    ''' </summary>
+    Friend Shared Function DefsFolder() As String
+        Dim lDir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until Directory.Exists(Path.Combine(lDir.FullName, "002_OkCustomMap", "data", "defs"))
+            lDir = lDir.Parent
+        Loop
+        Return Path.Combine(lDir.FullName, "002_OkCustomMap", "data", "defs")
+    End Function
+
+    <Fact>
+    Public Sub Start_loaders_read_the_shipped_defs()
+        Dim lDefs As String = DefsFolder()
+        Dim lPreferences = App.LoadPreferences(Path.Combine(lDefs, "Preferences.xml"))
+        Assert.False(String.IsNullOrEmpty(lPreferences.general.language))
+        Assert.NotEmpty(App.LoadConversionUnits(Path.Combine(lDefs, "ConversionUnits.xml")).conversionUnitCollection)
+        Assert.NotEmpty(App.LoadProjectionPresets(Path.Combine(lDefs, "ProjectionPresets.xml")).projectionPresetCollection)
+        Assert.Equal(9, App.LoadProjections(Path.Combine(lDefs, "Projections.xml")).projectionCollection.Count)
+
+        Dim lDatums = App.LoadDatums(Path.Combine(lDefs, "Datums.xml"))
+        Dim lWgs84 = Cartography.Functions.GetDatum(lDatums, "World Geodetic 1984 (WGS84)")
+        Dim lClarke = Cartography.Functions.GetDatum(lDatums, "Clarke 1866")
+        Assert.Equal(6378137.0, CDbl(lWgs84.rMajor), 3)
+        Assert.Equal(6378206.4, CDbl(lClarke.rMajor), 3)
+        Assert.Null(Cartography.Functions.GetDatum(lDatums, "No such datum"))
+    End Sub
+
+End Class
