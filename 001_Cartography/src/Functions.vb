@@ -1254,7 +1254,7 @@ NextPoint:
 
         ' Each char becomes one byte through the system ANSI code page. When big is True the bytes
         ' are reversed before BitConverter reads them in machine order.
-        sBytes = System.Text.Encoding.Default.GetBytes(chars, index, 2)
+        sBytes = System.Text.Encoding.GetEncoding(28591).GetBytes(chars, index, 2)
         If big Then System.Array.Reverse(sBytes)
         Return System.BitConverter.ToInt16(sBytes, 0)
 
@@ -1264,7 +1264,7 @@ NextPoint:
 
         Dim iBytes(3) As Byte
 
-        iBytes = System.Text.Encoding.Default.GetBytes(chars, index, 4)
+        iBytes = System.Text.Encoding.GetEncoding(28591).GetBytes(chars, index, 4)
         If big Then System.Array.Reverse(iBytes)
         Return System.BitConverter.ToInt32(iBytes, 0)
 
@@ -1274,7 +1274,7 @@ NextPoint:
 
         Dim dBytes(7) As Byte
 
-        dBytes = System.Text.Encoding.Default.GetBytes(chars, index, 8)
+        dBytes = System.Text.Encoding.GetEncoding(28591).GetBytes(chars, index, 8)
         If big Then System.Array.Reverse(dBytes)
         Return System.BitConverter.ToDouble(dBytes, 0)
 
@@ -1286,7 +1286,7 @@ NextPoint:
         If big Then System.Array.Reverse(sBytes)
         ' Writes the bytes as chars starting at index, so chars must have room for them. It
         ' changes and returns the same array.
-        System.Text.Encoding.Default.GetChars(sBytes).CopyTo(chars, index)
+        System.Text.Encoding.GetEncoding(28591).GetChars(sBytes).CopyTo(chars, index)
         Return chars
 
     End Function
@@ -1295,7 +1295,7 @@ NextPoint:
 
         Dim iBytes() As Byte = System.BitConverter.GetBytes(num)
         If big Then System.Array.Reverse(iBytes)
-        System.Text.Encoding.Default.GetChars(iBytes).CopyTo(chars, index)
+        System.Text.Encoding.GetEncoding(28591).GetChars(iBytes).CopyTo(chars, index)
         Return chars
 
     End Function
@@ -1304,7 +1304,7 @@ NextPoint:
 
         Dim dBytes() As Byte = System.BitConverter.GetBytes(num)
         If big Then System.Array.Reverse(dBytes)
-        System.Text.Encoding.Default.GetChars(dBytes).CopyTo(chars, index)
+        System.Text.Encoding.GetEncoding(28591).GetChars(dBytes).CopyTo(chars, index)
         Return chars
 
     End Function

@@ -35,7 +35,7 @@ Public Class FunctionsEle
             If Exists(mFileDem) Then
                 Try
                     ' Lecture indispensable avec Encoding.Default
-                    Dim SRdem As New System.IO.StreamReader(mFileDem, System.Text.Encoding.Default)
+                    Dim SRdem As New System.IO.StreamReader(mFileDem, System.Text.Encoding.GetEncoding(28591))
                     mDataDem = SRdem.ReadToEnd.ToCharArray
                     SRdem.Close()
                 Catch ex As Exception

@@ -187,6 +187,19 @@ Friend Module App
 
     End Sub
 
+    ' apre un indirizzo web o di posta con il programma predefinito
+    Friend Sub OpenUrl(ByVal url As String)
+
+        ' Mono's Process.Start(url) on Linux finds the desktop's xdg-open but does not run it, so
+        ' there the address goes to xdg-open itself, quoted because an unquoted # would cut it.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", """" & url & """")
+        Else
+            Process.Start(url)
+        End If
+
+    End Sub
+
 #End Region
 
 #Region "Serializzazione; load e save di vari formati xml"

@@ -1,4 +1,4 @@
-Option Explicit On
+﻿Option Explicit On
 Option Strict On
 
 Imports OkCustomMap.App
@@ -376,7 +376,7 @@ Module FunctionsMapLoad
             ' The first listgeo run with -tfw writes a world file beside the GeoTIFF, which is
             ' then read back like any world file. The tool is expected in a folder next to the
             ' application's startup directory.
-            Dim mProgramName As String = """" & System.Windows.Forms.Application.StartupPath & "\..\geotiff-bin-1.1.4\listgeo.exe""",
+            Dim mProgramName As String = System.Windows.Forms.Application.StartupPath & "\..\geotiff-bin-1.1.4\listgeo.exe",
             mArguments As String = """" & lFilename & """ -tfw"
 
             Dim mProcess As System.Diagnostics.Process =

@@ -64,7 +64,7 @@ Friend Class frmMdiDonate
             ' client and a web address opens the browser.
             Me.lblMail.Links.Item(Me.lblMail.Links.IndexOf(e.Link)).Visited = True
             ' visualizza la pagina web
-            System.Diagnostics.Process.Start(e.Link.LinkData.ToString())
+            App.OpenUrl(e.Link.LinkData.ToString())
 
         Catch ex As Exception
             Dim er As New ErrorMessage(ex)
@@ -79,7 +79,7 @@ Friend Class frmMdiDonate
         Try
             Me.lblWeb.Links.Item(Me.lblWeb.Links.IndexOf(e.Link)).Visited = True
             ' visualizza la pagina web
-            System.Diagnostics.Process.Start(e.Link.LinkData.ToString())
+            App.OpenUrl(e.Link.LinkData.ToString())
 
         Catch ex As Exception
             Dim er As New ErrorMessage(ex)
@@ -96,7 +96,7 @@ Friend Class frmMdiDonate
             ' "it_download.asp". A language shorter than two characters throws and ends the
             ' application.
             Dim isoLang As String = gPreferences.general.language.Substring(0, 2)
-            System.Diagnostics.Process.Start(cUrlBelriFenDownloadPage.Replace("##", isoLang))
+            App.OpenUrl(cUrlBelriFenDownloadPage.Replace("##", isoLang))
 
         Catch ex As Exception
             Dim er As New ErrorMessage(ex)

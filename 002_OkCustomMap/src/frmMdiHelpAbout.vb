@@ -97,7 +97,7 @@ Friend Class frmMdiHelpAbout
             ' Marks the clicked link visited so it is drawn in the visited colour.
             Me.lblMail.Links.Item(Me.lblMail.Links.IndexOf(e.Link)).Visited = True
             ' LinkData holds the address set at load; the shell opens it with the default handler.
-            System.Diagnostics.Process.Start(e.Link.LinkData.ToString)
+            App.OpenUrl(e.Link.LinkData.ToString)
         Catch ex As Exception
             Dim errMsg As New WinForm.ErrorMessage(ex)
             Call App.FatalError(errMsg)
@@ -109,7 +109,7 @@ Friend Class frmMdiHelpAbout
     Private Sub lblWeb_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblWeb.LinkClicked
         Try
             Me.lblWeb.Links.Item(Me.lblWeb.Links.IndexOf(e.Link)).Visited = True
-            System.Diagnostics.Process.Start(e.Link.LinkData.ToString)
+            App.OpenUrl(e.Link.LinkData.ToString)
         Catch ex As Exception
             Dim errMsg As New WinForm.ErrorMessage(ex)
             Call App.FatalError(errMsg)

@@ -81,6 +81,7 @@ Partial Class frmMdiHelpRegister
         '
         resources.ApplyResources(Me.cmdAccept, "cmdAccept")
         Me.cmdAccept.Name = "cmdAccept"
+        Me.cmdAccept.Enabled = False
         '
         'cmdCancel
         '

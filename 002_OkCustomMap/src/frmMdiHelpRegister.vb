@@ -80,7 +80,7 @@ Friend Class frmMdiHelpRegister
 
     Private Sub txtRegistrationCode_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtRegistrationCode.Leave
         Try
-            Dim enc As New Rijndael("PASSPHRASE_PLACEHOLDER", "IV_PLACEHOLDER16")
+            Dim enc As New Rijndael(App.cPassPhrase, App.cInitVector)
             Try
                 softwareIsRegistered = enc.Decrypt(txtRegistrationPassword.Text) = txtRegistrationCode.Text
             Catch ex As Exception
@@ -96,7 +96,7 @@ Friend Class frmMdiHelpRegister
 
     Private Sub txtRegistrationPassword_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtRegistrationPassword.Leave
         Try
-            Dim enc As New Rijndael("PASSPHRASE_PLACEHOLDER", "IV_PLACEHOLDER16")
+            Dim enc As New Rijndael(App.cPassPhrase, App.cInitVector)
             Try
                 softwareIsRegistered = enc.Decrypt(txtRegistrationPassword.Text) = txtRegistrationCode.Text
             Catch ex As Exception

@@ -200,6 +200,9 @@ Partial Friend Class frmMdiMapTiling
                 ' The new instance is launched without waiting (Wait False), so it starts while
                 ' this one is still closing.
                 Shell(System.Windows.Forms.Application.ExecutablePath, AppWinStyle.NormalFocus, False, -1)
+                ' Closing is reached from the preferences dialog's button, inside its modal loop,
+                ' where Mono's message loop would not end the application: this instance ends here.
+                End
             Else
                 Dim lNewHelp As New frmMdiDonate
                 Call lNewHelp.ShowDialog()

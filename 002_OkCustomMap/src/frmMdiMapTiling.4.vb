@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports System.Xml
 Imports Cartography.Coordinates
 Imports Cartography.XsdDatums
@@ -354,7 +354,7 @@ Partial Friend Class frmMdiMapTiling
             Dim startInfo As String = Application.StartupPath & "\..\7zip\7za.exe"
             ' The archive gets the files folder plus doc.kml from the temp folder. It is built as
             ' a .zip and then copied to the chosen name, since a KMZ is a zip archive.
-            Dim arguments As String = "a -tzip """ & lTempFolder & "MapTilingKmlKmz.zip"" """ & lFolder & """ -i!""" & lTempFolder & "doc.kml"""
+            Dim arguments As String = "a -tzip """ & lTempFolder & "MapTilingKmlKmz.zip"" """ & lFolder.TrimEnd("\"c) & """ -i!""" & lTempFolder & "doc.kml"""
             Dim proc As System.Diagnostics.Process = New System.Diagnostics.Process()
             proc.StartInfo.FileName = startInfo
             proc.StartInfo.Arguments = arguments
@@ -458,6 +458,9 @@ Partial Friend Class frmMdiMapTiling
                     If mRestart Then Exit Sub
                 End If
             End If
+            ' Il formato delle coordinate (viewDegree e decimali) vale subito nella barra di stato
+            Call StatusbarMapTooltip(mMap)
+            If Not IsNothing(mMap) Then Call StatusBarMapCenterProjection(mMap, mMapDatum, mMapAltDatum)
         Catch ex As Exception
             Dim lErr As New WinForm.ErrorMessage(ex)
             FatalError(lErr)
@@ -473,7 +476,7 @@ Partial Friend Class frmMdiMapTiling
             ' The first two letters of the language code select the help page. A language string
             ' shorter than two characters throws here.
             Dim lLng As String = gPreferences.general.language.Substring(0, 2)
-            Process.Start("http://www.mapviewer.example/##_help_utymaptiling.asp".Replace("##", lLng))
+            App.OpenUrl("http://www.mapviewer.example/##_help_utymaptiling.asp".Replace("##", lLng))
         Catch ex As Exception
             Dim lErr As New WinForm.ErrorMessage(ex)
             FatalError(lErr)

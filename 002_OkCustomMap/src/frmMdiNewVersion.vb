@@ -79,7 +79,7 @@ Public Class frmMdiNewVersion
         Try
             ' Opening the link also closes the form, which starts the fade-out.
             lblDownload.Links(lblDownload.Links.IndexOf(e.Link)).Visited = True
-            System.Diagnostics.Process.Start(e.Link.LinkData.ToString)
+            App.OpenUrl(e.Link.LinkData.ToString)
             Me.Close()
         Catch ex As Exception
             Dim emsg As New WinForm.ErrorMessage(ex)
@@ -91,7 +91,7 @@ Public Class frmMdiNewVersion
     Private Sub lblChanges_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblChanges.LinkClicked
         Try
             lblChanges.Links(lblChanges.Links.IndexOf(e.Link)).Visited = True
-            System.Diagnostics.Process.Start(e.Link.LinkData.ToString)
+            App.OpenUrl(e.Link.LinkData.ToString)
             Me.Close()
         Catch ex As Exception
             Dim emsg As New WinForm.ErrorMessage(ex)

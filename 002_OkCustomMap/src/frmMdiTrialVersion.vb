@@ -49,7 +49,7 @@ Friend Class frmMdiTrialVersion
             lblMail.Links(lblMail.Links.IndexOf(e.Link)).Visited = True
             ' Opens the URI with its default handler; if none is registered, the catch ends the
             ' application.
-            System.Diagnostics.Process.Start(e.Link.LinkData.ToString)
+            App.OpenUrl(e.Link.LinkData.ToString)
         Catch ex As Exception
             App.FatalError(New WinForm.ErrorMessage(ex))
             End
@@ -59,7 +59,7 @@ Friend Class frmMdiTrialVersion
     Private Sub lblWeb_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblWeb.LinkClicked
         Try
             lblWeb.Links(lblWeb.Links.IndexOf(e.Link)).Visited = True
-            System.Diagnostics.Process.Start(e.Link.LinkData.ToString)
+            App.OpenUrl(e.Link.LinkData.ToString)
         Catch ex As Exception
             App.FatalError(New WinForm.ErrorMessage(ex))
             End

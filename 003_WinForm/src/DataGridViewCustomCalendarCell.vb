@@ -8,7 +8,9 @@ Public Class DataGridViewCustomCalendarCell
     Dim ctlDataGridViewCustomCalendarEditingControl As DataGridViewCustomCalendarEditingControl
 
     Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
-        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        ' Mono's text box cell puts its own editing control in the grid in place of the one built from
+        ' EditType (and joins the grid only after this call), so there the base call is skipped.
+        If Type.GetType("Mono.Runtime") Is Nothing Then MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle) Else CType(DataGridView.EditingControl, IDataGridViewEditingControl).EditingControlDataGridView = DataGridView
         ' The cast holds because EditType names this control type, and the grid builds its editing
         ' control from that.
         ctlDataGridViewCustomCalendarEditingControl = DirectCast(DataGridView.EditingControl, DataGridViewCustomCalendarEditingControl)

@@ -49,6 +49,7 @@ Public Class DataGridViewPlus
   Dim mCellButton As Button
   Dim mCellCheckBox As CheckBox
   Dim mCellComboBox As ComboBox
+  Dim mInfoToolTip As New ToolTip
 
 #Region "PROPERTIES"
   '---------------------------------------------------------------------------------------------------
@@ -317,11 +318,18 @@ Public Class DataGridViewPlus
     prevDlg.Width = 840
     prevDlg.Height = 600
     prevDlg.PrintPreviewControl.Zoom = 1.0
+    ' Mono's preview print button (Tag 0) only writes "do print here"; there it closes the preview
+    ' with OK, so the print below runs.
+    For Each oBar As ToolBar In prevDlg.Controls.OfType(Of ToolBar)()
+      AddHandler oBar.ButtonClick, Sub(s As Object, ev As ToolBarButtonClickEventArgs) If TypeOf ev.Button.Tag Is Integer AndAlso CInt(ev.Button.Tag) = 0 Then prevDlg.DialogResult = DialogResult.OK
+    Next
 
     ' The real print runs only if the preview dialog returns OK.
     If prevDlg.ShowDialog() <> Windows.Forms.DialogResult.OK Then Return False
 
     'Stampa della griglia
+    ' Mono's preview leaves its own preview controller on the document; the print goes to the printer.
+    mPrintDoc.PrintController = New PrintControllerWithStatusDialog(New StandardPrintController)
     mPrintDoc.Print()
 
     Return True
@@ -487,6 +495,8 @@ Public Class DataGridViewPlus
       If e.KeyCode = Keys.Delete AndAlso AllowUserToDeleteRows AndAlso SelectedRows.Count > 0 Then
         If (MessageBox.Show(My.Resources.Messages.ConfirmDelete, Me.FindForm.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No) Then
           e.SuppressKeyPress = True
+          ' Mono's grid deletes the rows even for a suppressed key, so the base class is not called.
+          Exit Sub
         End If
       End If
     End If
@@ -600,7 +610,8 @@ Public Class DataGridViewPlus
     ' the sort comes from the BindingSource.
     Columns(e.ColumnIndex).SortMode = DataGridViewColumnSortMode.Programmatic
 
-    Dim fields() As String = source.Sort.Split(",")
+    ' A BindingSource never sorted has Sort = Nothing.
+    Dim fields() As String = If(source.Sort, "").Split(",")
     Dim newSort As String = ""
 
     If source.Sort = "" Then
@@ -676,6 +687,21 @@ Public Class DataGridViewPlus
     MyBase.OnCellToolTipTextNeeded(e)
   End Sub
 
+  Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
+    ' Mono's grid neither asks for cell tooltips nor enters the corner cell, so there the corner's
+    ' text is asked for here and shown by a ToolTip of the grid.
+    If Not IsNothing(Type.GetType("Mono.Runtime")) Then
+      Dim sTip As String = ""
+      If HitTest(e.X, e.Y).Type = DataGridViewHitTestType.TopLeftHeader Then
+        Dim oArgs As DataGridViewCellToolTipTextNeededEventArgs = Activator.CreateInstance(GetType(DataGridViewCellToolTipTextNeededEventArgs), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, New Object() {"", -1, -1}, Nothing)
+        OnCellToolTipTextNeeded(oArgs)
+        sTip = oArgs.ToolTipText
+      End If
+      If mInfoToolTip.GetToolTip(Me) <> sTip Then mInfoToolTip.SetToolTip(Me, sTip)
+    End If
+    MyBase.OnMouseMove(e)
+  End Sub
+
   Protected Overrides Function ProcessDataGridViewKey(ByVal e As System.Windows.Forms.KeyEventArgs) As Boolean
     ' Escape is swallowed when the grid holds exactly one data row followed by the new row.
     If (e.KeyCode = Keys.Escape AndAlso NewRowIndex = 1 AndAlso RowCount = 2) Then
@@ -698,12 +724,16 @@ Public Class DataGridViewPlus
     mStrFormat.Alignment = StringAlignment.Near
     mStrFormat.LineAlignment = StringAlignment.Center
     mStrFormat.Trimming = StringTrimming.EllipsisCharacter
+    ' libgdiplus prints no text that is clipped to its layout rectangle, so the cells' text is not clipped.
+    mStrFormat.FormatFlags = StringFormatFlags.NoClip
 
     mStrFormatComboBox = New StringFormat
     mStrFormatComboBox.LineAlignment = StringAlignment.Center
-    mStrFormatComboBox.FormatFlags = StringFormatFlags.NoWrap
+    mStrFormatComboBox.FormatFlags = StringFormatFlags.NoWrap Or StringFormatFlags.NoClip
     mStrFormatComboBox.Trimming = StringTrimming.EllipsisCharacter
 
+    ' The preview and the print each run the pages from the first row, so the paging restarts.
+    mTotalWidth = 0 : mPageNo = 1 : mRowPos = 0 : mNewPage = True
     ' PrintPage appends one entry per printed column on page 1, so the lists start empty.
     mColumnLefts.Clear()
     mColumnWidths.Clear()
@@ -763,7 +793,8 @@ Public Class DataGridViewPlus
           iTmpWidth = oColumn.Width
         End If
 
-        mHeaderHeight = e.Graphics.MeasureString(oColumn.HeaderText, oColumn.InheritedStyle.Font, iTmpWidth).Height + 11
+        ' Mono's column InheritedStyle carries no font or colour of its own; the grid's are used then.
+        mHeaderHeight = e.Graphics.MeasureString(oColumn.HeaderText, If(oColumn.InheritedStyle.Font, Me.Font), iTmpWidth).Height + 11
 
         ' Save width and height of headers
         mColumnLefts.Add(iLeftMargin)
@@ -828,7 +859,7 @@ Public Class DataGridViewPlus
 
             e.Graphics.FillRectangle(New SolidBrush(Drawing.Color.LightGray), New Drawing.Rectangle(mColumnLefts(iCol), iTopMargin, mColumnWidths(iCol), mHeaderHeight))
             e.Graphics.DrawRectangle(Pens.Black, New Drawing.Rectangle(mColumnLefts(iCol), iTopMargin, mColumnWidths(iCol), mHeaderHeight))
-            e.Graphics.DrawString(GridCol.HeaderText, GridCol.InheritedStyle.Font, New SolidBrush(GridCol.InheritedStyle.ForeColor), New RectangleF(mColumnLefts(iCol), iTopMargin, mColumnWidths(iCol), mHeaderHeight), mStrFormat)
+            e.Graphics.DrawString(GridCol.HeaderText, If(GridCol.InheritedStyle.Font, Me.Font), New SolidBrush(If(GridCol.InheritedStyle.ForeColor.IsEmpty, Me.ForeColor, GridCol.InheritedStyle.ForeColor)), New RectangleF(mColumnLefts(iCol), iTopMargin, mColumnWidths(iCol), mHeaderHeight), mStrFormat)
             iCol += 1
           Next
           iTopMargin += CInt(mHeaderHeight)

@@ -18,6 +18,12 @@ Namespace AxNCSECWLib
         Implements System.ComponentModel.ISupportInitialize
 
         Public Property OcxState As System.Windows.Forms.AxHost.State
+
+        ' Nothing is rendered, so the control is not shown over its parent.
+        Public Sub New()
+            Me.Visible = False
+        End Sub
+
         Public ReadOnly Property NumberOfBands As Integer = 0
         Public ReadOnly Property ImageWidth As Integer = 0
         Public ReadOnly Property ImageHeight As Integer = 0

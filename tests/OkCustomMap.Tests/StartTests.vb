@@ -6,11 +6,9 @@ Public Class StartTests
     ''' The data folder that the start copies into the user data folder.
     ''' </summary>
     Friend Shared Function DefsFolder() As String
-        Dim lDir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do Until Directory.Exists(Path.Combine(lDir.FullName, "002_OkCustomMap", "data", "defs"))
-            lDir = lDir.Parent
-        Loop
-        Return Path.Combine(lDir.FullName, "002_OkCustomMap", "data", "defs")
+        Dim lRoot As String = GetType(StartTests).Assembly.GetCustomAttributes(GetType(Reflection.AssemblyMetadataAttribute), False).
+            Cast(Of Reflection.AssemblyMetadataAttribute)().First(Function(a) a.Key = "RepoRoot").Value
+        Return Path.GetFullPath(Path.Combine(lRoot, "002_OkCustomMap", "data", "defs"))
     End Function
 
     <Fact>
