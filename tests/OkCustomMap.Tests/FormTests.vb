@@ -87,6 +87,40 @@ IWH,Map Image Width/Height,400,300
     End Sub
 
     <Fact>
+    Public Sub Zoom_past_its_limit_is_refused()
+        ' The refusal is a message box: a timer closes it once it shows.
+        Dim lShown As Boolean = False
+        Dim lTimer As New Timer With {.Interval = 100}
+        AddHandler lTimer.Tick, Sub()
+                                    For Each lOpen As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                        If lOpen.Modal Then lShown = True : lOpen.Close()
+                                    Next
+                                End Sub
+        lTimer.Start()
+        ' 400 px wide: past 250 times the image would be wider than cZoomMaxWidthHeight.
+        Do Until lShown
+            [Call]("mnuZoomInc_Click", Nothing, EventArgs.Empty)
+        Loop
+        lTimer.Stop()
+        Assert.InRange(Field(Of Double)("mZoomFact") * 400, 100000 / 1.2, 100000)
+    End Sub
+
+    <Fact>
+    Public Sub Optimize_keeps_tiles_within_the_handheld_limits()
+        Using lBmp As New Bitmap(2500, 2000, Imaging.PixelFormat.Format1bppIndexed)
+            lBmp.Save(Path.Combine(mFolder, "big.png"), Imaging.ImageFormat.Png)
+        End Using
+        File.WriteAllText(Path.Combine(mFolder, "big.map"), OziMap.Replace("map.png", "big.png").Replace("  400,", " 2500,").Replace("  300,", " 2000,").Replace("400,300", "2500,2000").Replace(vbLf, vbCrLf))
+        [Call]("LoadMap", Path.Combine(mFolder, "big.map"))
+        [Call]("mnuOptimize_Click", Nothing, EventArgs.Empty)
+        ' 3 x 2 tiles of at most 1024 px cover the map at full scale.
+        Assert.Equal(100, mForm.trkImgScale.Value)
+        Assert.Equal({"834", "1000"}, {mForm.txtWidth.Text, mForm.txtHeight.Text})
+        Assert.Equal({"3", "2"}, {mForm.lblTilesNumWidth.Text, mForm.lblTilesNumHeight.Text})
+        Assert.Equal(6, mForm.lisTiles.Items.Count)
+    End Sub
+
+    <Fact>
     Public Sub Tile_size_sets_tile_counts_and_list()
         mForm.txtWidth.Text = "150"
         mForm.txtHeight.Text = "120"
