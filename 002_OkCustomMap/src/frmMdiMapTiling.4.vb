@@ -454,6 +454,9 @@ Partial Friend Class frmMdiMapTiling
                 Dim lRes As DialogResult = MessageBox.Show(My.Resources.Messages.LanguageChanged, Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 If lRes = Windows.Forms.DialogResult.Yes Then
                     mRestart = True
+                    ' Apply leaves the modal preferences dialog open, and Mono does not close its
+                    ' owner under it: it is closed first, as OK does.
+                    Application.OpenForms.OfType(Of frmMdiPreferences)().ToList().ForEach(Sub(f) f.Close())
                     Me.Close()
                     If mRestart Then Exit Sub
                 End If
