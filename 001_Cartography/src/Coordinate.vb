@@ -1155,7 +1155,8 @@ Public Class Coordinate
         Dim iData As IDataObject = Clipboard.GetDataObject()
         ' Paste is enabled only when the clipboard holds the custom coordinate format with both a
         ' datum and coordinates. The Paste handler repeats the same checks.
-        If (iData.GetDataPresent(App.cClipCoordinatesFormat)) Then
+        ' Mono returns Nothing for an empty clipboard.
+        If Not IsNothing(iData) AndAlso (iData.GetDataPresent(App.cClipCoordinatesFormat)) Then
             Dim clipCoordinates As ClipCoordinatesType
             clipCoordinates = CType(iData.GetData(App.cClipCoordinatesFormat), ClipCoordinatesType)
             If Not IsNothing(clipCoordinates) AndAlso Not IsNothing(clipCoordinates.ClipDatum) AndAlso Not IsNothing(clipCoordinates.ClipCoordinates) Then

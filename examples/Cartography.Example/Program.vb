@@ -11,7 +11,11 @@ Module Program
     Private ReadOnly Wgs84 As XsdDatums.datumType = FunctionsMap.SetDatumDefault()
     Private mDir As String
 
-    Sub Main()
+    Sub Main(args As String())
+        If args.Length > 0 AndAlso args(0) = "controls" Then
+            ShowControls()
+            Return
+        End If
         mDir = Path.Combine(Path.GetTempPath(), "cartography-example")
         Directory.CreateDirectory(mDir)
         App.gDatums = New XsdDatums.datums
@@ -238,6 +242,40 @@ Module Program
 
     Private Sub mNmea_SpeedReceived(Speed As Double) Handles mNmea.SpeedReceived
         Console.WriteLine("speed " & Speed)
+    End Sub
+
+    ''' <summary>
+    ''' "controls": the five controls on a form. The Coordinate shows a point in each of its formats
+    ''' (Next format), the Compass a heading and the Satellites a sky view of four channels.
+    ''' </summary>
+    Private Sub ShowControls()
+        Dim form As New Form With {.Text = "Cartography controls", .ClientSize = New Size(640, 330)}
+        Dim coord As New Coordinate With {.Location = New Point(10, 10), .DatumRif = Wgs84, .DatumAlt = Wgs84, .ProjectionAlt = Utm32()}
+        coord.LongitudeDeg = 7.6869 : coord.LatitudeDeg = 45.0703
+        coord.PerformConversions(Coordinate.TabCoordinate.Deg)
+        Dim lat As New CoordinateLat With {.Location = New Point(10, 130)}
+        lat.LatitudeDeg = -33.8568
+        lat.PerformConversions(CoordinateLat.TabCoordinate.Deg)
+        lat.TabSelected = CoordinateLat.TabCoordinate.DMS
+        Dim lon As New CoordinateLon With {.Location = New Point(10, 215)}
+        lon.LongitudeDeg = -151.2153
+        lon.PerformConversions(CoordinateLon.TabCoordinate.Deg)
+        lon.TabSelected = CoordinateLon.TabCoordinate.DMM
+        Dim nextFormat As New Button With {.Text = "Next format", .Location = New Point(10, 295), .AutoSize = True}
+        AddHandler nextFormat.Click, Sub()
+                                         coord.TabSelected = (coord.TabSelected + 1) Mod 6
+                                         Console.WriteLine("Coordinate tab " & CType(coord.TabSelected, Coordinate.TabCoordinate).ToString & ": " &
+                                                           coord.LongitudeDeg & " " & coord.LatitudeDeg & " = UTM " & coord.ZoneUTM & coord.ZoneNSUTM & " " & coord.LongitudeUTM & " " & coord.LatitudeUTM)
+                                     End Sub
+        Dim compass As New Compass With {.Location = New Point(330, 10), .Size = New Size(140, 140), .Value1 = 45, .Value2 = 200, .NeedleTip1 = "Course 45", .NeedleTip2 = "Wind 200"}
+        Dim sats As New Satellites With {.Location = New Point(330, 170), .Size = New Size(150, 150)}
+        Dim sky As Satellites.SatellitesType
+        sky.NumChannels = 4
+        sky.PseudoRandomCode = {5, 12, 25, 31} : sky.Azimuth = {83, 210, 315, 0} : sky.Elevation = {40, 71, 18, 5}
+        sky.SignalToNoiseRatio = {46, 18, 8, 0} : sky.Used = {True, True, True, False}
+        sats.n = sky
+        form.Controls.AddRange({coord, lat, lon, nextFormat, compass, sats})
+        Application.Run(form)
     End Sub
 
     Private Sub mNmea_BearingReceived(Bearing As Double) Handles mNmea.BearingReceived

@@ -1,0 +1,106 @@
+Imports System.IO.Ports
+Imports System.Runtime.InteropServices
+
+''' <summary>
+''' The NMEA receiver on a serial port: the port is the slave side of a pseudo-terminal opened here,
+''' and the test writes a GPS receiver's sentences into its master side.
+''' </summary>
+Public Class NmeaSerialTests
+
+    Private Const O_RDWR As Integer = 2
+    Private Const O_NOCTTY As Integer = &H100
+
+    <DllImport("libc", SetLastError:=True)>
+    Private Shared Function posix_openpt(flags As Integer) As Integer
+    End Function
+    <DllImport("libc")>
+    Private Shared Function grantpt(fd As Integer) As Integer
+    End Function
+    <DllImport("libc")>
+    Private Shared Function unlockpt(fd As Integer) As Integer
+    End Function
+    <DllImport("libc")>
+    Private Shared Function ptsname(fd As Integer) As IntPtr
+    End Function
+    <DllImport("libc")>
+    Private Shared Function write(fd As Integer, buf As Byte(), count As IntPtr) As IntPtr
+    End Function
+    <DllImport("libc")>
+    Private Shared Function close(fd As Integer) As Integer
+    End Function
+    <DllImport("__Internal")>
+    Private Shared Sub mono_dllmap_insert(assembly As IntPtr, dll As String, func As String, tdll As String, tfunc As String)
+    End Sub
+
+    Private WithEvents mNmea As New NmeaComm
+    Private ReadOnly mPositions As New List(Of Double())
+    Private mAltitude As Double
+    Private mSatellites As Integer
+    Private mFailure As Exception
+
+    Private Sub OnPosition(latitude As Double, longitude As Double) Handles mNmea.PositionReceived
+        SyncLock mPositions
+            mPositions.Add({latitude, longitude})
+        End SyncLock
+    End Sub
+
+    Private Sub OnAltitude(altSea As Double, altEllipsoid As Double) Handles mNmea.AltitudeReceived
+        mAltitude = altSea
+    End Sub
+
+    Private Sub OnSatellites(numChannels As Integer, prn() As Integer, azimuth() As Integer, elevation() As Integer, snr() As Integer) Handles mNmea.SatelliteReceived
+        mSatellites = numChannels
+    End Sub
+
+    Private Sub OnFailed(ex As Exception) Handles mNmea.NmeaCommFailed
+        mFailure = ex
+    End Sub
+
+    Private Shared Function Sentence(body As String) As String
+        Return "$" & body & "*" & body.Aggregate(0, Function(acc, c) acc Xor AscW(c)).ToString("X2") & vbCrLf
+    End Function
+
+    <Fact>
+    Public Sub SerialPortPositionsArriveAndBadChecksumIsDropped()
+        ' Mono 6.8 sets DTR/RTS with modem-control ioctls, which a pseudo-terminal refuses, so
+        ' SerialPort.Open fails on it (later Mono versions let a pseudo-terminal pass). As there,
+        ' the signal request here only checks that the port is a terminal.
+        mono_dllmap_insert(IntPtr.Zero, "MonoPosixHelper", "set_signal", "libMonoPosixHelper.so", "isatty")
+        Dim master As Integer = posix_openpt(O_RDWR Or O_NOCTTY)
+        Assert.True(master >= 0 AndAlso grantpt(master) = 0 AndAlso unlockpt(master) = 0)
+        Dim port As String = Marshal.PtrToStringAnsi(ptsname(master))
+        Try
+            mNmea.StartReceive(port, 4800, 8, Parity.None, StopBits.One, 4096, 4096)
+            ' Torino at 239.5 m with 3 satellites, and an RMC whose latitude was garbled after its
+            ' checksum was computed (so 0.07 N would be reported if the checksum were not checked).
+            Dim data As Byte() = Text.Encoding.ASCII.GetBytes(
+                Sentence("GPGGA,101530.000,4504.2180,N,00741.2140,E,1,03,1.2,239.5,M,48.1,M,,") &
+                Sentence("GPGSV,1,1,03,05,40,083,46,12,71,210,42,25,18,315,38") &
+                Sentence("GPRMC,101530.000,A,4504.2180,N,00741.2140,E,0.0,0.0,010125,,,A").Replace("4504", "0004") &
+                Sentence("GPRMC,101531.000,A,4504.2180,N,00741.2140,E,10.0,45.0,010125,,,A"))
+            Dim until As Date = Date.Now.AddSeconds(5)
+            Do While mPositions.Count < 2 AndAlso Date.Now < until
+                write(master, data, New IntPtr(data.Length))
+                Threading.Thread.Sleep(300)
+            Loop
+            mNmea.StopReceive()
+            Threading.Thread.Sleep(300)
+
+            Assert.Null(mFailure)
+            Dim positions As Double()()
+            SyncLock mPositions
+                positions = mPositions.ToArray
+            End SyncLock
+            Assert.True(positions.Length >= 2, "positions: " & positions.Length)
+            For Each p As Double() In positions
+                Assert.Equal(45.0703, Deg(p(0)), 6)
+                Assert.Equal(7.6869, Deg(p(1)), 6)
+            Next
+            Assert.Equal(239.5, mAltitude)
+            Assert.Equal(3, mSatellites)
+        Finally
+            close(master)
+        End Try
+    End Sub
+
+End Class
