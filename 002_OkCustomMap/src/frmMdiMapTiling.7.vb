@@ -90,19 +90,12 @@ Partial Class frmMdiMapTiling
     End Sub
 
     ''' <summary>
-    ''' Tile counts from the tile size and the scaled map size, as txtWidth/txtHeight_TextChanged
-    ''' compute them, then the tile list.
+    ''' Tile counts and list from the tile size and the scaled map size, through the tile size
+    ''' boxes' own handlers.
     ''' </summary>
     Private Sub UpdateTilesCount()
-        mNoFireEvents = True
-        txtWidth.Text = Max(1, Min(CInt(txtWidth.Text), mMapSize.Width)).ToString
-        txtHeight.Text = Max(1, Min(CInt(txtHeight.Text), mMapSize.Height)).ToString
-        trkWidth.Value = Min(CInt(Ceiling(mMapSize.Width / CInt(txtWidth.Text))), trkWidth.Maximum)
-        trkHeight.Value = Min(CInt(Ceiling(mMapSize.Height / CInt(txtHeight.Text))), trkHeight.Maximum)
-        lblTilesNumWidth.Text = CInt(Ceiling(mMapSize.Width / CInt(txtWidth.Text))).ToString
-        lblTilesNumHeight.Text = CInt(Ceiling(mMapSize.Height / CInt(txtHeight.Text))).ToString
-        mNoFireEvents = False
-        SetListTiles()
+        txtWidth_TextChanged(txtWidth, EventArgs.Empty)
+        txtHeight_TextChanged(txtHeight, EventArgs.Empty)
     End Sub
 
 #End Region
@@ -234,7 +227,6 @@ Partial Class frmMdiMapTiling
             lblImgScale.Text = trkImgScale.Value.ToString & "%"
             mMapSize = New Size(CInt(picImage.ImageSize.Width * trkImgScale.Value / 100), CInt(picImage.ImageSize.Height * trkImgScale.Value / 100))
             UpdateTilesCount()
-            DrawToBuffer(picImage)
         Catch ex As Exception
             App.FatalError(New ErrorMessage(ex))
             End
@@ -266,7 +258,6 @@ Partial Class frmMdiMapTiling
                 lScale -= 1
             Loop
             UpdateTilesCount()
-            DrawToBuffer(picImage)
             ToolTip1.SetToolTip(pnlControls, My.Resources.Messages.SuppHandheldGps)
         Catch ex As Exception
             App.FatalError(New ErrorMessage(ex))

@@ -33,13 +33,7 @@ IWH,Map Image Width/Height,400,300
 
     Public Sub New()
         Directory.CreateDirectory(mFolder)
-        Dim lDefs As String = StartTests.DefsFolder()
-        App.gPreferences = App.LoadPreferences(Path.Combine(lDefs, "Preferences.xml"))
-        Cartography.App.gConversionUnits = App.LoadConversionUnits(Path.Combine(lDefs, "ConversionUnits.xml"))
-        Cartography.App.gProjectionPresets = App.LoadProjectionPresets(Path.Combine(lDefs, "ProjectionPresets.xml"))
-        Cartography.App.gDatums = App.LoadDatums(Path.Combine(lDefs, "Datums.xml"))
-        Cartography.App.gProjections = App.LoadProjections(Path.Combine(lDefs, "Projections.xml"))
-        App.gStdDatum = Cartography.Functions.GetDatum(Cartography.App.gDatums, "World Geodetic 1984 (WGS84)")
+        StartTests.LoadStartGlobals()
 
         Using lBmp As New Bitmap(400, 300)
             Using g As Graphics = Graphics.FromImage(lBmp)

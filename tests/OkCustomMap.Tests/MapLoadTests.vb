@@ -15,13 +15,7 @@ Public Class MapLoadTests
     ''' The globals the start loads from the shipped defs, and the folder with map.png.
     ''' </summary>
     Public Sub New()
-        Dim lDefs As String = StartTests.DefsFolder()
-        Cartography.App.gConversionUnits = App.LoadConversionUnits(Path.Combine(lDefs, "ConversionUnits.xml"))
-        Cartography.App.gProjectionPresets = App.LoadProjectionPresets(Path.Combine(lDefs, "ProjectionPresets.xml"))
-        Cartography.App.gDatums = App.LoadDatums(Path.Combine(lDefs, "Datums.xml"))
-        Cartography.App.gProjections = App.LoadProjections(Path.Combine(lDefs, "Projections.xml"))
-        App.gPreferences = App.LoadPreferences(Path.Combine(lDefs, "Preferences.xml"))
-        App.gStdDatum = Cartography.Functions.GetDatum(Cartography.App.gDatums, cWgs84)
+        StartTests.LoadStartGlobals()
 
         mDir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(mDir)

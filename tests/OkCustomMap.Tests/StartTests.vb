@@ -11,6 +11,19 @@ Public Class StartTests
         Return Path.GetFullPath(Path.Combine(lRoot, "002_OkCustomMap", "data", "defs"))
     End Function
 
+    ''' <summary>
+    ''' The globals the start loads from the shipped defs, as frm_Load sets them.
+    ''' </summary>
+    Friend Shared Sub LoadStartGlobals()
+        Dim lDefs As String = DefsFolder()
+        App.gPreferences = App.LoadPreferences(Path.Combine(lDefs, "Preferences.xml"))
+        Cartography.App.gConversionUnits = App.LoadConversionUnits(Path.Combine(lDefs, "ConversionUnits.xml"))
+        Cartography.App.gProjectionPresets = App.LoadProjectionPresets(Path.Combine(lDefs, "ProjectionPresets.xml"))
+        Cartography.App.gDatums = App.LoadDatums(Path.Combine(lDefs, "Datums.xml"))
+        Cartography.App.gProjections = App.LoadProjections(Path.Combine(lDefs, "Projections.xml"))
+        App.gStdDatum = Cartography.Functions.GetDatum(Cartography.App.gDatums, "World Geodetic 1984 (WGS84)")
+    End Sub
+
     <Fact>
     Public Sub Start_loaders_read_the_shipped_defs()
         Dim lDefs As String = DefsFolder()
