@@ -177,9 +177,11 @@ Partial Class frmMdiMapTiling
 #Region "Mouse, tiles, scale"
 
     ''' <summary>
-    ''' A left drag pans the map; the status bar follows the image point under the mouse.
+    ''' A left drag pans the map; the status bar follows the image point under the mouse. It also
+    ''' runs on a button press, as the move that Windows sends with it, so the double-click
+    ''' handler finds the button in mButton.
     ''' </summary>
-    Private Sub picImage_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles picImage.MouseMove
+    Private Sub picImage_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles picImage.MouseMove, picImage.MouseDown
         Try
             If mFileNameMap = "" Then Return
             mButton = e.Button
