@@ -262,7 +262,7 @@ Public Module FunctionsCompeGps
                     CompeProjCenterLon = CInt((CType(words(2).Trim, Integer) - Int(180 / cZoneDeg) - 1) * cZoneDeg + Int(cZoneDeg / 2))
                     CompeProjCenterLat = 0
                     CompeProjScaleX = 0.9996
-                    CompeProjFalseEasting = 0
+                    CompeProjFalseEasting = 500000
                     ' Only an exact "N" gives false northing 0. Any other text, lowercase "n"
                     ' included, gives 10000000.
                     CompeProjFalseNorthing = IIf(words(3).Trim = "N", 0, 10000000)

@@ -1406,7 +1406,7 @@ Public Module FunctionsVect
           buff = PutInteger(curPos, buff, 0, True)
           buff = PutInteger(recLenPnt, buff, 4, True)
           streamOutpShx.Write(buff)
-          curPos = curPos + recLenPnt
+          curPos = curPos + recLenPnt + 4
           'Scrive il record nel file shp
           ReDim buff(7)
           buff = PutInteger(iPnt + 1, buff, 0, True)
@@ -1513,7 +1513,7 @@ Public Module FunctionsVect
           buff = PutInteger(curPos, buff, 0, True)
           buff = PutInteger(recLenMpnt, buff, 4, True)
           streamOutpShx.Write(buff)
-          curPos = curPos + recLenMpnt
+          curPos = curPos + recLenMpnt + 4
           'Scrive il record nel file shp
           ReDim buff(7)
           buff = PutInteger(iMpnt + 1, buff, 0, True)
@@ -1639,7 +1639,7 @@ Public Module FunctionsVect
           buff = PutInteger(curPos, buff, 0, True)
           buff = PutInteger(recLen5, buff, 4, True)
           streamOutpShx.Write(buff)
-          curPos = curPos + recLen5
+          curPos = curPos + recLen5 + 4
           'Scrive il record nel file shp
           ReDim buff(7)
           buff = PutInteger(iPol + 1, buff, 0, True)
@@ -1780,7 +1780,7 @@ Public Module FunctionsVect
           buff = PutInteger(curPos, buff, 0, True)
           buff = PutInteger(recLen5, buff, 4, True)
           streamOutpShx.Write(buff)
-          curPos = curPos + recLen5
+          curPos = curPos + recLen5 + 4
           'Scrive il record nel file shp
           ReDim buff(7)
           buff = PutInteger(iPolg + 1, buff, 0, True)
@@ -2617,9 +2617,9 @@ Public Module FunctionsVect
         s_curDistScalingFactor = convUnit.scale
         s_curMetricUnit = coordSystem.metricUnit
       End If
-      ' File values are divided by the unit scale to give meters. With scale 0.001, 12.5 becomes
-      ' 12500.
-      cartMeters = New Coordinates.CartMeters(x / s_curDistScalingFactor, y / s_curDistScalingFactor, 0.0)
+      ' File values are multiplied by the unit scale (meters per unit) to give meters. With scale 1000,
+      ' 12.5 becomes 12500.
+      cartMeters = New Coordinates.CartMeters(x * s_curDistScalingFactor, y * s_curDistScalingFactor, 0.0)
       geoCoord = cartMeters.ProjectionInverse(datumInp, projectionInp)
     End If
     ' Datums are matched by name only, so a different name always goes through ConvDatum.
@@ -2653,7 +2653,7 @@ Public Module FunctionsVect
         s_curMetricUnit = coordSystem.metricUnit
       End If
       ' The scale comes from the cache above, looked up again only when the unit name changes.
-      cartMeters = New Coordinates.CartMeters(x / s_curDistScalingFactor, y / s_curDistScalingFactor, 0.0)
+      cartMeters = New Coordinates.CartMeters(x * s_curDistScalingFactor, y * s_curDistScalingFactor, 0.0)
       'Se stessa proiezione e stesso datum, torna le coordinate metriche nel datum di input
       If datumOut.name = datumInp.name And projectionOut.name = projectionInp.name And projectionOut.centerLat = projectionInp.centerLat And projectionOut.centerLon = projectionInp.centerLon And projectionOut.falseEasting = projectionInp.falseEasting And projectionOut.falseNorthing = projectionInp.falseNorthing And projectionOut.scaleX = projectionInp.scaleX And projectionOut.scaleY = projectionInp.scaleY And projectionOut.centerLineAzimuth = projectionInp.centerLineAzimuth And projectionOut.centerLineBearing = projectionInp.centerLineBearing And projectionOut.firstStdLat = projectionInp.firstStdLat And projectionOut.secondStdLat = projectionInp.secondStdLat Then
         ' With the same datum and projection, the input meters are returned unchanged. The inverse
@@ -2700,7 +2700,7 @@ Public Module FunctionsVect
         s_curDistScalingFactor = convUnit.scale
         s_curMetricUnit = coordSystem.metricUnit
       End If
-      ' Z is scaled like X and Y. With scale 0.001, 12500 meters become 12.5.
+      ' Z is scaled like X and Y. With scale 1000, 12500 meters become 12.5.
       coord = New CoordGen(cartMeters.X / s_curDistScalingFactor, cartMeters.Y / s_curDistScalingFactor, cartMeters.Z / s_curDistScalingFactor)
     End If
     Return coord

@@ -294,6 +294,8 @@ Public Class NmeaComm
                     ' checksum. It is possible the GPS sends the last sentence only partially.
                     If stringArray(stringArray.Length - 1) <> "" AndAlso Me.IsValid(stringArray(stringArray.Length - 1)) = False Then
                         Me.mOldString = stringArray(stringArray.Length - 1)
+                    Else
+                        Me.mOldString = ""
                     End If
 
                     System.Threading.Thread.Sleep(cNmeaReadTime)

@@ -246,7 +246,7 @@ Module PjObliqueMercator
 
             Latitude = Latitude + (Coef1 * Math.Sin(N2X)) + (Coef2 * Math.Sin(N4X)) + (Coef3 * Math.Sin(N6X)) + (Coef4 * Math.Sin(N8X))
 
-            Dim Longitude As Double = Loncn - Math.Atan((SCoef * Math.Cos(AngleO) - VCoef * Math.Sin(AngleO)) / Math.Cos(BCoef * YPrime / BParm)) / BCoef
+            Dim Longitude As Double = Loncn - Math.Atan((SCoef * Math.Cos(GammaO) - VCoef * Math.Sin(GammaO)) / Math.Cos(BCoef * YPrime / BParm)) / BCoef
 
             Dim Height As Double = CartPoint.Z
 

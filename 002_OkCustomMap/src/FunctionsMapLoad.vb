@@ -752,12 +752,12 @@ Module FunctionsMapLoad
                                                   mFwParam.CoordinateY * mUnitConversion.scale)
                 mGeoCoordRad = mCoordMeters.ProjectionInverse(gTmpDatum, gTmpProjection)
             Else
-                ' Geographic world files skip projection. The origin is converted from degrees to
-                ' radians and the pixel terms are added as read.
-                mGeoCoordRad = New GeoCoordRad(mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
-                                                   DegToRad(mFwParam.CoordinateX),
-                                               mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
-                                                   DegToRad(mFwParam.CoordinateY))
+                ' Geographic world files skip projection. The origin and the pixel terms are all in
+                ' degrees, and their sum is converted to radians.
+                mGeoCoordRad = New GeoCoordRad(DegToRad(mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
+                                                   mFwParam.CoordinateX),
+                                               DegToRad(mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
+                                                   mFwParam.CoordinateY))
             End If
 
             mMapGref.x = mCoordXImage
@@ -777,10 +777,10 @@ Module FunctionsMapLoad
                                                   mFwParam.CoordinateY * mUnitConversion.scale)
                 mGeoCoordRad = mCoordMeters.ProjectionInverse(gTmpDatum, gTmpProjection)
             Else
-                mGeoCoordRad = New GeoCoordRad(mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
-                                                   DegToRad(mFwParam.CoordinateX),
-                                               mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
-                                                   DegToRad(mFwParam.CoordinateY))
+                mGeoCoordRad = New GeoCoordRad(DegToRad(mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
+                                                   mFwParam.CoordinateX),
+                                               DegToRad(mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
+                                                   mFwParam.CoordinateY))
             End If
 
             mMapGref.x = mCoordXImage
@@ -806,10 +806,10 @@ Module FunctionsMapLoad
                                                       mFwParam.CoordinateY * mUnitConversion.scale)
                     mGeoCoordRadT = mCartMetersM.ProjectionInverse(gTmpDatum, gTmpProjection)
                 Else
-                    mGeoCoordRadT = New GeoCoordRad(mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
-                                                        DegToRad(mFwParam.CoordinateX),
-                                                    mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
-                                                        DegToRad(mFwParam.CoordinateY))
+                    mGeoCoordRadT = New GeoCoordRad(DegToRad(mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
+                                                        mFwParam.CoordinateX),
+                                                    DegToRad(mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
+                                                        mFwParam.CoordinateY))
                 End If
 
                 mMapGref.x = mCoordXImage
@@ -829,10 +829,10 @@ Module FunctionsMapLoad
                                                       mFwParam.CoordinateY * mUnitConversion.scale)
                     mGeoCoordRadT = mCartMetersM.ProjectionInverse(gTmpDatum, gTmpProjection)
                 Else
-                    mGeoCoordRadT = New GeoCoordRad(mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
-                                                        DegToRad(mFwParam.CoordinateX),
-                                                    mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
-                                                        DegToRad(mFwParam.CoordinateY))
+                    mGeoCoordRadT = New GeoCoordRad(DegToRad(mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
+                                                        mFwParam.CoordinateX),
+                                                    DegToRad(mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
+                                                        mFwParam.CoordinateY))
                 End If
 
                 mMapGref.x = mCoordXImage

@@ -366,6 +366,7 @@ Partial Class frmMdiMapTiling
     Private Sub SetListTiles()
         Try
             lisTiles.SuspendLayout()
+            lisTiles.BeginUpdate()
             mDrawEnabled = False
             Dim lTilesCount As Integer = Min(cMaxTiles, _
                                              CInt(lblTilesNumWidth.Text) * CInt(lblTilesNumHeight.Text))
@@ -389,6 +390,7 @@ Partial Class frmMdiMapTiling
             FatalError(ep)
             End
         Finally
+            lisTiles.EndUpdate()
             lisTiles.ResumeLayout()
             mDrawEnabled = True
         End Try
