@@ -1252,7 +1252,7 @@ NextPoint:
 
         Dim sBytes(1) As Byte
 
-        ' Each char becomes one byte through the system ANSI code page. When big is True the bytes
+        ' Each char becomes one byte through code page 28591 (Latin-1). When big is True the bytes
         ' are reversed before BitConverter reads them in machine order.
         sBytes = System.Text.Encoding.GetEncoding(28591).GetBytes(chars, index, 2)
         If big Then System.Array.Reverse(sBytes)

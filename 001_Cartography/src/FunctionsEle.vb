@@ -34,7 +34,7 @@ Public Class FunctionsEle
 
             If Exists(mFileDem) Then
                 Try
-                    ' Lecture indispensable avec Encoding.Default
+                    ' Lecture avec la page de code 28591 (un caractère par octet)
                     Dim SRdem As New System.IO.StreamReader(mFileDem, System.Text.Encoding.GetEncoding(28591))
                     mDataDem = SRdem.ReadToEnd.ToCharArray
                     SRdem.Close()

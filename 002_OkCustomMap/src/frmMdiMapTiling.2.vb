@@ -1,4 +1,4 @@
-﻿Imports Cartography
+Imports Cartography
 Imports Cartography.App
 Imports Cartography.Projection
 Imports sysio = System.IO

@@ -1,4 +1,4 @@
-﻿Imports System.IO
+Imports System.IO
 Imports System.Xml
 Imports Cartography.Coordinates
 Imports Cartography.XsdDatums

@@ -1,4 +1,4 @@
-﻿Imports Cartography
+Imports Cartography
 Imports Cartography.Functions
 Imports WinForm
 Imports System.Math

@@ -1,4 +1,4 @@
-﻿Imports Cartography.Formats.Raster.Gdal
+Imports Cartography.Formats.Raster.Gdal
 Imports Cartography.Tile
 Imports System.ComponentModel
 Imports System.Windows.Forms

@@ -1,4 +1,4 @@
-﻿Imports FreeImageAPI
+Imports FreeImageAPI
 
 Public Class ImgFreeimage
     Implements IDisposable

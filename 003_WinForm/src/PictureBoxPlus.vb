@@ -1,4 +1,4 @@
-﻿Imports System.ComponentModel
+Imports System.ComponentModel
 Imports FreeImageAPI
 
 Public Class PictureBoxPlus

@@ -133,14 +133,20 @@ IWH,Map Image Width/Height,400,300
         mForm.txtWidth.Text = "200"
         mForm.txtHeight.Text = "150"
         mForm.lisTiles.Items(1).Checked = False
-        ' The program runs 7za from <exe folder>\..\7zip: the stand-in is put there.
+        ' The program runs 7za from <exe folder>\..\7zip: the stand-in is put there, and taken
+        ' away when the test ends.
         Dim lZip As String = Path.Combine(Application.StartupPath, "..", "7zip")
+        Dim lZipMade As Boolean = Not Directory.Exists(lZip)
         Directory.CreateDirectory(lZip)
         File.Copy(Path.Combine(StartTests.DefsFolder(), "..", "..", "..", "stubs", "7zip", "7za.exe"), Path.Combine(lZip, "7za.exe"), True)
         Process.Start("chmod", "+x """ & Path.Combine(lZip, "7za.exe") & """").WaitForExit()
         Dim lKmz As String = Path.Combine(mFolder, "out.kmz")
         mForm.SaveFileDialog1.FileName = lKmz
-        [Call]("GenerateKmz", lKmz)
+        Try
+            [Call]("GenerateKmz", lKmz)
+        Finally
+            If lZipMade Then Directory.Delete(lZip, True) Else File.Delete(Path.Combine(lZip, "7za.exe"))
+        End Try
 
         Using lArchive As ZipArchive = ZipFile.OpenRead(lKmz)
             Assert.Equal(3, lArchive.Entries.Where(Function(en) en.Name.EndsWith(".jpg")).Count())

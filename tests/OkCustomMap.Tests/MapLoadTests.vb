@@ -112,6 +112,25 @@ Public Class MapLoadTests
     End Sub
 
     <Fact>
+    Public Sub World_file_in_degrees_places_each_corner_by_its_pixel_size()
+        Dim lFile As String = WriteText("map.pgw", "0.0005", "0", "0", "-0.0005", "10.00025", "45.99975")
+        ' The wizard's first page answers Lat/long and Finish once it shows.
+        Dim lTimer As New Timer With {.Interval = 100}
+        AddHandler lTimer.Tick, Sub()
+                                    For Each lPage As frmSelectCoordSystem In Application.OpenForms.OfType(Of frmSelectCoordSystem)().ToList()
+                                        lPage.optLatLon.Checked = True
+                                        lPage.cmdEnd.PerformClick()
+                                    Next
+                                End Sub
+        lTimer.Start()
+        Dim lMap = LoadMapFromWorldFile(lFile, "")
+        lTimer.Stop()
+
+        AssertMap(lMap, cWgs84, "Longitude/Latitude", 0, 1,
+                  0, 0, 10.00025, 45.99975, 400, 300, 10.20025, 45.84975)
+    End Sub
+
+    <Fact>
     Public Sub TrackMaker_embedded_image_is_written_and_placed_by_its_corner_and_extent()
         Dim lPng As Byte() = PngBytes()
         Dim lFile As String = Path.Combine(mDir, "map.gtm")
