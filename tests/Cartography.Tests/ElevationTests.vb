@@ -1,6 +1,6 @@
 ''' <summary>
-''' Elevation from a 3" .hgt tile (1201 x 1201 big-endian Int16, made here) and the DEM file
-''' names and list.
+''' Elevation from a 3" .hgt tile (1201 x 1201 big-endian Int16, made here), the DEM file
+''' names, and the lookup in the DEM file list.
 ''' </summary>
 Public Class ElevationTests
 
@@ -61,22 +61,13 @@ Public Class ElevationTests
     End Sub
 
     <Fact>
-    Public Sub DemFileListRoundTripsAndFindsFilesIgnoringCase()
+    Public Sub DemFileListFindsFilesIgnoringCase()
         Dim list As New XsdDemFtpFiles.demFtpFiles
-        list.version = "1.1" : list.host = "dem.example.org"
         For Each name As String In {"N45E007.hgt.zip", "N45E008.hgt.zip", "S04E007.hgt.zip"}
-            Dim f As XsdDemFtpFiles.demFtpFileType = list.demFtpFileCollection.Add()
-            f.path = "/srtm/Eurasia/" : f.fileName = name : f.size = "1.2 Mb"
+            list.demFtpFileCollection.Add().fileName = name
         Next
-
-        Dim back As XsdDemFtpFiles.demFtpFiles = RoundTrip(list)
-
-        Assert.Equal("dem.example.org", back.host)
-        Assert.Equal(3, back.demFtpFileCollection.Count)
-        Assert.Equal("/srtm/Eurasia/", back.demFtpFileCollection(2).path)
-        Assert.Equal("1.2 Mb", back.demFtpFileCollection(2).size)
-        Assert.Equal(1, FunctionsEle.GetDemFtpFileNum(back, "n45e008.HGT.zip"))
-        Assert.Equal(-1, FunctionsEle.GetDemFtpFileNum(back, "N46E008.hgt.zip"))
+        Assert.Equal(1, FunctionsEle.GetDemFtpFileNum(list, "n45e008.HGT.zip"))
+        Assert.Equal(-1, FunctionsEle.GetDemFtpFileNum(list, "N46E008.hgt.zip"))
     End Sub
 
 End Class

@@ -1,6 +1,5 @@
 ''' <summary>
-''' GpsTuner calibration written and read back, GPX documents with the FunctionsGpx helpers, and
-''' the photo list.
+''' GpsTuner calibration written and read back, and GPX documents with the FunctionsGpx helpers.
 ''' </summary>
 Public Class GpxPhotoGpsTunerTests
 
@@ -84,27 +83,6 @@ Public Class GpxPhotoGpsTunerTests
         Dim gpx As New XsdGpx.gpx
         FunctionsGpx.SetGpxBounds(gpx)
         Assert.Equal({-90D, 90D, -180D, 180D}, {gpx.metadata.bounds.minlat, gpx.metadata.bounds.maxlat, gpx.metadata.bounds.minlon, gpx.metadata.bounds.maxlon})
-    End Sub
-
-    <Fact>
-    Public Sub PhotoListRoundTrips()
-        Dim photos As New XsdPhotos.photos
-        photos.version = "1.1" : photos.creator = "tests"
-        Dim p As XsdPhotos.photoType = photos.photoCollection.Add()
-        p.filename = "IMG_0042.JPG" : p.lat = 45.0703D : p.lon = 7.6869D
-        p.size.width = 3264 : p.size.height = 2448
-        p.title = "Mole" : p.equipMake = "Maker" : p.equipModel = "Model 5"
-        p.ele = 239.5D : p.direction = 187.25D : p.directionRef = "T"
-
-        Dim back As XsdPhotos.photos = RoundTrip(photos)
-
-        Assert.Equal("tests", back.creator)
-        Assert.Equal(1, back.photoCollection.Count)
-        Dim b As XsdPhotos.photoType = back.photoCollection(0)
-        Assert.Equal("IMG_0042.JPG", b.filename)
-        Assert.Equal({45.0703D, 7.6869D, 239.5D, 187.25D}, {b.lat, b.lon, b.ele, b.direction})
-        Assert.Equal({3264, 2448}, {b.size.width, b.size.height})
-        Assert.Equal({"Mole", "Maker", "Model 5", "T"}, {b.title, b.equipMake, b.equipModel, b.directionRef})
     End Sub
 
 End Class

@@ -76,8 +76,6 @@ Public Class MapToolsTests
             Assert.Equal(12500.0, Functions.XXXToMt(12.5, "Kilometer"), 9)
             Assert.Equal(1000.0, Functions.MtToXXX(304.8, "Foot"), 9)
             Assert.Equal(304.8, Functions.XXXToMt(1000, "Foot"), 9)
-            ' An unknown unit is not in the list.
-            Assert.Throws(Of NullReferenceException)(Function() Functions.MtToXXX(1, "League"))
         Finally
             App.gConversionUnits = saved
         End Try

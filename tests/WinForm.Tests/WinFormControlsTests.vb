@@ -29,6 +29,11 @@ Public Class WinFormControlsTests
         End Sub
     End Class
 
+    ''' <summary>Deletes the layout file that SaveLayout wrote into the user data folder, by the same path.</summary>
+    Friend Shared Sub DeleteLayout(ByVal name As String)
+        File.Delete(Application.LocalUserAppDataPath & "\" & name & ".xml")
+    End Sub
+
     ''' <summary>Runs act on the first visible open form that matches, once the code under test shows it.</summary>
     Private Shared Sub WhenShown(ByVal match As Func(Of Form, Boolean), ByVal act As Action(Of Form))
         Dim tmr As New Timer With {.Interval = 100}
@@ -185,26 +190,30 @@ Public Class WinFormControlsTests
     <Fact>
     Public Sub Grid_layout_is_saved_and_restored()
         Dim key As String = Guid.NewGuid.ToString("N")
-        Using f As Form = ShowGrid(New DataGridViewPlus)
-            Dim grid As DataGridViewPlus = CType(f.Controls(0), DataGridViewPlus)
-            grid.Columns(0).Width = 140
-            CType(grid.DataSource, BindingSource).Sort = "Age desc, Name"
-            Assert.True(grid.SaveLayout(key))
-        End Using
-        Using f As Form = ShowGrid(New DataGridViewPlus)
-            Dim grid As DataGridViewPlus = CType(f.Controls(0), DataGridViewPlus)
-            Assert.False(grid.LoadLayout(key & "_none"))
-            Assert.True(grid.LoadLayout(key))
-            Assert.Equal(140, grid.Columns(0).Width)
-            Assert.Equal("Age desc, Name", CType(grid.DataSource, BindingSource).Sort)
-            Assert.Equal("Anna", grid(0, 0).Value)
-        End Using
-        ' A saved layout with more columns than the grid has is refused.
-        Dim t As DataTable = MakeTable()
-        t.Columns.Remove("Age")
-        Using f As Form = ShowGrid(New DataGridViewPlus, New BindingSource(t, ""))
-            Assert.False(CType(f.Controls(0), DataGridViewPlus).LoadLayout(key))
-        End Using
+        Try
+            Using f As Form = ShowGrid(New DataGridViewPlus)
+                Dim grid As DataGridViewPlus = CType(f.Controls(0), DataGridViewPlus)
+                grid.Columns(0).Width = 140
+                CType(grid.DataSource, BindingSource).Sort = "Age desc, Name"
+                Assert.True(grid.SaveLayout(key))
+            End Using
+            Using f As Form = ShowGrid(New DataGridViewPlus)
+                Dim grid As DataGridViewPlus = CType(f.Controls(0), DataGridViewPlus)
+                Assert.False(grid.LoadLayout(key & "_none"))
+                Assert.True(grid.LoadLayout(key))
+                Assert.Equal(140, grid.Columns(0).Width)
+                Assert.Equal("Age desc, Name", CType(grid.DataSource, BindingSource).Sort)
+                Assert.Equal("Anna", grid(0, 0).Value)
+            End Using
+            ' A saved layout with more columns than the grid has is refused.
+            Dim t As DataTable = MakeTable()
+            t.Columns.Remove("Age")
+            Using f As Form = ShowGrid(New DataGridViewPlus, New BindingSource(t, ""))
+                Assert.False(CType(f.Controls(0), DataGridViewPlus).LoadLayout(key))
+            End Using
+        Finally
+            DeleteLayout("frmGridTest_dgv_" & key)
+        End Try
     End Sub
 
     <Fact>
@@ -359,56 +368,64 @@ Public Class WinFormControlsTests
     <Fact>
     Public Sub ToolStripPlus_customize_dialog_moves_items_and_the_order_is_saved()
         Dim key As String = Guid.NewGuid.ToString("N")
-        Using f As New Form With {.Name = "frmStripTest"}
-            Dim ts As ToolStripPlus = MakeStrip()
-            f.Controls.Add(ts)
-            f.Show()
-            Assert.Same(ts.Items("btnC"), ts.GetToolStripItemByTag("c"))
-            Assert.Same(ts.Items("btnB"), ts.GetToolStripItemByName("btnB"))
-            Assert.Null(ts.GetToolStripItemByName("btnZ"))
-            Dim labels As String = ""
-            WhenShown(Function(x) x.Name = "frmToolStripCustomize", Sub(x)
-                                                                          Dim cur As ListView = Find(Of ListView)(x, "lstCurrentItems")
-                                                                          labels = String.Join(",", cur.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
-                                                                          cur.Items(3).Selected = True
-                                                                          Find(Of Button)(x, "cmdMoveUp").PerformClick()
-                                                                          cur.Items(0).Selected = True
-                                                                          Find(Of Button)(x, "cmdRemove").PerformClick()
-                                                                          Find(Of Button)(x, "cmdOk").PerformClick()
-                                                                      End Sub)
-            Assert.Equal(DialogResult.OK, ts.UserCustomize())
-            Assert.Equal("Alpha,Beta,,Gamma", labels)
-            Assert.Equal("btnB,btnC,|", Shown(ts))
-            ts.SaveLayout(key)
-        End Using
-        Using f As New Form With {.Name = "frmStripTest"}
-            Dim ts As ToolStripPlus = MakeStrip()
-            f.Controls.Add(ts)
-            f.Show()
-            Assert.False(ts.LoadLayout(key & "_none"))
-            Assert.Equal("btnA,btnB,|,btnC", Shown(ts))
-            Assert.True(ts.LoadLayout(key))
-            Assert.Equal("btnB,btnC,|", Shown(ts))
-            Assert.False(ts.Items("btnA").Visible)
-        End Using
+        Try
+            Using f As New Form With {.Name = "frmStripTest"}
+                Dim ts As ToolStripPlus = MakeStrip()
+                f.Controls.Add(ts)
+                f.Show()
+                Assert.Same(ts.Items("btnC"), ts.GetToolStripItemByTag("c"))
+                Assert.Same(ts.Items("btnB"), ts.GetToolStripItemByName("btnB"))
+                Assert.Null(ts.GetToolStripItemByName("btnZ"))
+                Dim labels As String = ""
+                WhenShown(Function(x) x.Name = "frmToolStripCustomize", Sub(x)
+                                                                              Dim cur As ListView = Find(Of ListView)(x, "lstCurrentItems")
+                                                                              labels = String.Join(",", cur.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                                                                              cur.Items(3).Selected = True
+                                                                              Find(Of Button)(x, "cmdMoveUp").PerformClick()
+                                                                              cur.Items(0).Selected = True
+                                                                              Find(Of Button)(x, "cmdRemove").PerformClick()
+                                                                              Find(Of Button)(x, "cmdOk").PerformClick()
+                                                                          End Sub)
+                Assert.Equal(DialogResult.OK, ts.UserCustomize())
+                Assert.Equal("Alpha,Beta,,Gamma", labels)
+                Assert.Equal("btnB,btnC,|", Shown(ts))
+                ts.SaveLayout(key)
+            End Using
+            Using f As New Form With {.Name = "frmStripTest"}
+                Dim ts As ToolStripPlus = MakeStrip()
+                f.Controls.Add(ts)
+                f.Show()
+                Assert.False(ts.LoadLayout(key & "_none"))
+                Assert.Equal("btnA,btnB,|,btnC", Shown(ts))
+                Assert.True(ts.LoadLayout(key))
+                Assert.Equal("btnB,btnC,|", Shown(ts))
+                Assert.False(ts.Items("btnA").Visible)
+            End Using
+        Finally
+            DeleteLayout("tsTest_" & key)
+        End Try
     End Sub
 
     <Fact>
     Public Sub SplitContainerPlus_layout_is_saved_and_restored()
         Dim key As String = Guid.NewGuid.ToString("N")
-        Using f As New Form With {.Name = "frmSplitTest", .Size = New Size(400, 300)}
-            Dim sc As New SplitContainerPlus With {.Name = "scTest", .Size = New Size(300, 200)}
-            f.Controls.Add(sc)
-            f.Show()
-            sc.SplitterDistance = 120
-            sc.SaveLayout(key)
-            sc.SplitterDistance = 60
-            sc.Size = New Size(250, 150)
-            Assert.False(sc.LoadLayout(key & "_none"))
-            Assert.True(sc.LoadLayout(key))
-            Assert.Equal(120, sc.SplitterDistance)
-            Assert.Equal(New Size(300, 200), sc.Size)
-        End Using
+        Try
+            Using f As New Form With {.Name = "frmSplitTest", .Size = New Size(400, 300)}
+                Dim sc As New SplitContainerPlus With {.Name = "scTest", .Size = New Size(300, 200)}
+                f.Controls.Add(sc)
+                f.Show()
+                sc.SplitterDistance = 120
+                sc.SaveLayout(key)
+                sc.SplitterDistance = 60
+                sc.Size = New Size(250, 150)
+                Assert.False(sc.LoadLayout(key & "_none"))
+                Assert.True(sc.LoadLayout(key))
+                Assert.Equal(120, sc.SplitterDistance)
+                Assert.Equal(New Size(300, 200), sc.Size)
+            End Using
+        Finally
+            DeleteLayout("frmSplitTest_scTest_" & key)
+        End Try
     End Sub
 
     <Fact>

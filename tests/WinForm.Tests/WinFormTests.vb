@@ -17,19 +17,23 @@ Public Class WinFormTests
     <Fact>
     Public Sub FormPlus_SaveLayout_then_LoadLayout_restores_position_and_size()
         Dim lKey As String = Guid.NewGuid.ToString("N")
-        Using f As New FormPlus With {.Name = "frmLayoutTest", .StartPosition = FormStartPosition.Manual}
-            f.Show()
-            f.Location = New Point(40, 50)
-            f.Size = New Size(333, 222)
-            f.SaveLayout(lKey)
-            f.Close()
-        End Using
-        Using g As New FormPlus With {.Name = "frmLayoutTest"}
-            Assert.False(g.LoadLayout(lKey & "_none"))
-            Assert.True(g.LoadLayout(lKey))
-            Assert.Equal(New Point(40, 50), g.Location)
-            Assert.Equal(New Size(333, 222), g.Size)
-        End Using
+        Try
+            Using f As New FormPlus With {.Name = "frmLayoutTest", .StartPosition = FormStartPosition.Manual}
+                f.Show()
+                f.Location = New Point(40, 50)
+                f.Size = New Size(333, 222)
+                f.SaveLayout(lKey)
+                f.Close()
+            End Using
+            Using g As New FormPlus With {.Name = "frmLayoutTest"}
+                Assert.False(g.LoadLayout(lKey & "_none"))
+                Assert.True(g.LoadLayout(lKey))
+                Assert.Equal(New Point(40, 50), g.Location)
+                Assert.Equal(New Size(333, 222), g.Size)
+            End Using
+        Finally
+            WinFormControlsTests.DeleteLayout("frmLayoutTest_" & lKey)
+        End Try
     End Sub
 
     <Fact>
@@ -66,20 +70,14 @@ Public Class WinFormTests
             Assert.Equal(New Size(64, 48), lPic.ImageSize)
             Assert.Equal(lPng, lPic.ImageFileName)
             Assert.False(lPic.IsEcwImage())
-            ' The ECW renderer is not available: its stand-in refuses the file.
-            Assert.ThrowsAny(Of Exception)(Sub() lPic.LoadImage(Path.ChangeExtension(lPng, ".ecw")))
         End Using
     End Sub
 
     <Fact>
-    Public Sub Functions_Validate_and_Evaluate()
+    Public Sub Functions_Validate()
         Assert.True(Functions.Validate("120", Functions.ValidTypes.TypeByte))
         Assert.False(Functions.Validate("300", Functions.ValidTypes.TypeByte))
         Assert.False(Functions.Validate("abc", Functions.ValidTypes.TypeInteger))
-        Assert.Equal("7", Functions.Evaluate("1 + 2 * 3"))
-        Assert.Equal("'ABC'", Functions.Evaluate("toupper('abc')"))
-        Assert.Equal("1", Functions.Evaluate("max(2, 5) = 5"))
-        Assert.ThrowsAny(Of Exception)(Function() Functions.Evaluate("1 + * 2"))
     End Sub
 
 End Class

@@ -107,23 +107,11 @@ Public Class metadataType
     <System.Xml.Serialization.XmlElement(ElementName:="desc", IsNullable:=False, Form:=System.Xml.Schema.XmlSchemaForm.Qualified, DataType:="string", [Namespace]:="http://www.topografix.com/GPX/1/1")> _
     Public pdesc As String
     <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
-    <System.Xml.Serialization.XmlElement(Type:=GetType(Cartography.XsdGpx.personType), ElementName:="author", IsNullable:=False, Form:=System.Xml.Schema.XmlSchemaForm.Qualified, [Namespace]:="http://www.topografix.com/GPX/1/1")> _
-    Public pauthor As Cartography.XsdGpx.personType
-    <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
-    <System.Xml.Serialization.XmlElement(Type:=GetType(Cartography.XsdGpx.copyrightType), ElementName:="copyright", IsNullable:=False, Form:=System.Xml.Schema.XmlSchemaForm.Qualified, [Namespace]:="http://www.topografix.com/GPX/1/1")> _
-    Public pcopyright As Cartography.XsdGpx.copyrightType
-    <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
-    <System.Xml.Serialization.XmlElement(Type:=GetType(Cartography.XsdGpx.linkType), ElementName:="link", IsNullable:=False, Form:=System.Xml.Schema.XmlSchemaForm.Qualified, [Namespace]:="http://www.topografix.com/GPX/1/1")> _
-    Public plinkCollection As Cartography.XsdGpx.linkTypeCollection
-    <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
     <System.Xml.Serialization.XmlElement(ElementName:="time", IsNullable:=False, Form:=System.Xml.Schema.XmlSchemaForm.Qualified, DataType:="dateTime", [Namespace]:="http://www.topografix.com/GPX/1/1")> _
     Public ptime As DateTime
     <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
     <System.Xml.Serialization.XmlIgnore()> _
     Public ptimeSpecified As Boolean
-    <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
-    <System.Xml.Serialization.XmlElement(ElementName:="keywords", IsNullable:=False, Form:=System.Xml.Schema.XmlSchemaForm.Qualified, DataType:="string", [Namespace]:="http://www.topografix.com/GPX/1/1")> _
-    Public pkeywords As String
     <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
     <System.Xml.Serialization.XmlElement(Type:=GetType(Cartography.XsdGpx.boundsType), ElementName:="bounds", IsNullable:=False, Form:=System.Xml.Schema.XmlSchemaForm.Qualified, [Namespace]:="http://www.topografix.com/GPX/1/1")> _
     Public pbounds As Cartography.XsdGpx.boundsType
@@ -152,45 +140,6 @@ Public Class metadataType
     End Property
 
     <System.Xml.Serialization.XmlIgnore()> _
-    Public Property author() As Cartography.XsdGpx.personType
-        Get
-            If (Me.pauthor Is Nothing) Then
-                Me.pauthor = New Cartography.XsdGpx.personType
-            End If
-            Return Me.pauthor
-        End Get
-        Set(ByVal value As Cartography.XsdGpx.personType)
-            Me.pauthor = value
-        End Set
-    End Property
-
-    <System.Xml.Serialization.XmlIgnore()> _
-    Public Property copyright() As Cartography.XsdGpx.copyrightType
-        Get
-            If (Me.pcopyright Is Nothing) Then
-                Me.pcopyright = New Cartography.XsdGpx.copyrightType
-            End If
-            Return Me.pcopyright
-        End Get
-        Set(ByVal value As Cartography.XsdGpx.copyrightType)
-            Me.pcopyright = value
-        End Set
-    End Property
-
-    <System.Xml.Serialization.XmlIgnore()> _
-    Public Property linkCollection() As Cartography.XsdGpx.linkTypeCollection
-        Get
-            If (Me.plinkCollection Is Nothing) Then
-                Me.plinkCollection = New Cartography.XsdGpx.linkTypeCollection
-            End If
-            Return Me.plinkCollection
-        End Get
-        Set(ByVal value As Cartography.XsdGpx.linkTypeCollection)
-            Me.plinkCollection = value
-        End Set
-    End Property
-
-    <System.Xml.Serialization.XmlIgnore()> _
     Public Property time() As DateTime
         Set(ByVal value As DateTime)
             Me.ptime = value
@@ -198,16 +147,6 @@ Public Class metadataType
         End Set
         Get
             Return Me.ptime
-        End Get
-    End Property
-
-    <System.Xml.Serialization.XmlIgnore()> _
-    Public Property keywords() As String
-        Set(ByVal value As String)
-            Me.pkeywords = value
-        End Set
-        Get
-            Return Me.pkeywords
         End Get
     End Property
 
@@ -313,146 +252,6 @@ Public Class boundsType
         End Set
         Get
             Return Me.pmaxlon
-        End Get
-    End Property
-
-End Class
-
-''' <summary>
-''' A person or organisation: name, e-mail and link.
-''' </summary>
-<System.Serializable> _
-<System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
-<System.Xml.Serialization.XmlType(TypeName:="personType", [Namespace]:="http://www.topografix.com/GPX/1/1")> _
-Public Class personType
-    <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
-    <System.Xml.Serialization.XmlElement(ElementName:="name", IsNullable:=False, Form:=System.Xml.Schema.XmlSchemaForm.Qualified, DataType:="string", [Namespace]:="http://www.topografix.com/GPX/1/1")> _
-    Public pname As String
-    <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
-    <System.Xml.Serialization.XmlElement(Type:=GetType(Cartography.XsdGpx.emailType), ElementName:="email", IsNullable:=False, Form:=System.Xml.Schema.XmlSchemaForm.Qualified, [Namespace]:="http://www.topografix.com/GPX/1/1")> _
-    Public pemail As Cartography.XsdGpx.emailType
-    <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
-    <System.Xml.Serialization.XmlElement(Type:=GetType(Cartography.XsdGpx.linkType), ElementName:="link", IsNullable:=False, Form:=System.Xml.Schema.XmlSchemaForm.Qualified, [Namespace]:="http://www.topografix.com/GPX/1/1")> _
-    Public plink As Cartography.XsdGpx.linkType
-
-    <System.Xml.Serialization.XmlIgnore()> _
-    Public Property name() As String
-        Set(ByVal value As String)
-            Me.pname = value
-        End Set
-        Get
-            Return Me.pname
-        End Get
-    End Property
-
-    <System.Xml.Serialization.XmlIgnore()> _
-    Public Property email() As Cartography.XsdGpx.emailType
-        Get
-            If (Me.pemail Is Nothing) Then
-                Me.pemail = New Cartography.XsdGpx.emailType
-            End If
-            Return Me.pemail
-        End Get
-        Set(ByVal value As Cartography.XsdGpx.emailType)
-            Me.pemail = value
-        End Set
-    End Property
-
-    <System.Xml.Serialization.XmlIgnore()> _
-    Public Property link() As Cartography.XsdGpx.linkType
-        Get
-            If (Me.plink Is Nothing) Then
-                Me.plink = New Cartography.XsdGpx.linkType
-            End If
-            Return Me.plink
-        End Get
-        Set(ByVal value As Cartography.XsdGpx.linkType)
-            Me.plink = value
-        End Set
-    End Property
-
-End Class
-
-''' <summary>
-''' An e-mail address split into its id and domain attributes.
-''' </summary>
-<System.Serializable> _
-<System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
-<System.Xml.Serialization.XmlType(TypeName:="emailType", [Namespace]:="http://www.topografix.com/GPX/1/1")> _
-Public Class emailType
-    <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
-    <System.Xml.Serialization.XmlAttribute(AttributeName:="id", DataType:="string")> _
-    Public pid As String
-    <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
-    <System.Xml.Serialization.XmlAttribute(AttributeName:="domain", DataType:="string")> _
-    Public pdomain As String
-
-    <System.Xml.Serialization.XmlIgnore()> _
-    Public Property id() As String
-        Set(ByVal value As String)
-            Me.pid = value
-        End Set
-        Get
-            Return Me.pid
-        End Get
-    End Property
-
-    <System.Xml.Serialization.XmlIgnore()> _
-    Public Property domain() As String
-        Set(ByVal value As String)
-            Me.pdomain = value
-        End Set
-        Get
-            Return Me.pdomain
-        End Get
-    End Property
-
-End Class
-
-''' <summary>
-''' Copyright holder as an attribute, with year and license as elements.
-''' </summary>
-<System.Serializable> _
-<System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
-<System.Xml.Serialization.XmlType(TypeName:="copyrightType", [Namespace]:="http://www.topografix.com/GPX/1/1")> _
-Public Class copyrightType
-    <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
-    <System.Xml.Serialization.XmlAttribute(AttributeName:="author", DataType:="string")> _
-    Public pauthor As String
-    <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
-    <System.Xml.Serialization.XmlElement(ElementName:="year", IsNullable:=False, Form:=System.Xml.Schema.XmlSchemaForm.Qualified, DataType:="gYear", [Namespace]:="http://www.topografix.com/GPX/1/1")> _
-    Public pyear As String
-    <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
-    <System.Xml.Serialization.XmlElement(ElementName:="license", IsNullable:=False, Form:=System.Xml.Schema.XmlSchemaForm.Qualified, DataType:="anyURI", [Namespace]:="http://www.topografix.com/GPX/1/1")> _
-    Public plicense As String
-
-    <System.Xml.Serialization.XmlIgnore()> _
-    Public Property author() As String
-        Set(ByVal value As String)
-            Me.pauthor = value
-        End Set
-        Get
-            Return Me.pauthor
-        End Get
-    End Property
-
-    <System.Xml.Serialization.XmlIgnore()> _
-    Public Property year() As String
-        Set(ByVal value As String)
-            Me.pyear = value
-        End Set
-        Get
-            Return Me.pyear
-        End Get
-    End Property
-
-    <System.Xml.Serialization.XmlIgnore()> _
-    Public Property license() As String
-        Set(ByVal value As String)
-            Me.plicense = value
-        End Set
-        Get
-            Return Me.plicense
         End Get
     End Property
 
