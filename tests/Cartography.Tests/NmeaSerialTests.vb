@@ -60,17 +60,22 @@ Public Class NmeaSerialTests
         Return "$" & body & "*" & body.Aggregate(0, Function(acc, c) acc Xor AscW(c)).ToString("X2") & vbCrLf
     End Function
 
-    <Fact>
-    Public Sub SerialPortPositionsArriveAndBadChecksumIsDropped()
+    ''' <summary>Starts the receiver on the slave side of a new pseudo-terminal and returns its master side.</summary>
+    Private Function StartOnPseudoTerminal() As Integer
         ' Mono 6.8 sets DTR/RTS with modem-control ioctls, which a pseudo-terminal refuses, so
         ' SerialPort.Open fails on it (later Mono versions let a pseudo-terminal pass). As there,
         ' the signal request here only checks that the port is a terminal.
         mono_dllmap_insert(IntPtr.Zero, "MonoPosixHelper", "set_signal", "libMonoPosixHelper.so", "isatty")
         Dim master As Integer = posix_openpt(O_RDWR Or O_NOCTTY)
         Assert.True(master >= 0 AndAlso grantpt(master) = 0 AndAlso unlockpt(master) = 0)
-        Dim port As String = Marshal.PtrToStringAnsi(ptsname(master))
+        mNmea.StartReceive(Marshal.PtrToStringAnsi(ptsname(master)), 4800, 8, Parity.None, StopBits.One, 4096, 4096)
+        Return master
+    End Function
+
+    <Fact>
+    Public Sub SerialPortPositionsArriveAndBadChecksumIsDropped()
+        Dim master As Integer = StartOnPseudoTerminal()
         Try
-            mNmea.StartReceive(port, 4800, 8, Parity.None, StopBits.One, 4096, 4096)
             ' Torino at 239.5 m with 3 satellites, and an RMC whose latitude was garbled after its
             ' checksum was computed (so 0.07 N would be reported if the checksum were not checked).
             Dim data As Byte() = Text.Encoding.ASCII.GetBytes(
@@ -98,6 +103,40 @@ Public Class NmeaSerialTests
             Next
             Assert.Equal(239.5, mAltitude)
             Assert.Equal(3, mSatellites)
+        Finally
+            close(master)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SentencesSplitAcrossChunksRaiseTheirPositionOnce()
+        Dim master As Integer = StartOnPseudoTerminal()
+        Dim send = Sub(chunk As String)
+                       write(master, Text.Encoding.ASCII.GetBytes(chunk), New IntPtr(chunk.Length))
+                       Threading.Thread.Sleep(500)
+                   End Sub
+        Try
+            ' Torino until the port is open and its position arrives.
+            Dim until As Date = Date.Now.AddSeconds(5)
+            Do While mPositions.Count = 0 AndAlso Date.Now < until
+                send(Sentence("GPGGA,101530.000,4504.2180,N,00741.2140,E,1,03,1.2,239.5,M,48.1,M,,"))
+            Loop
+            ' Then Milano up to its checksum, its line end with the start of Roma, and the rest of
+            ' Roma. The last two chunks do not start with "$", and no sentence may be parsed twice.
+            Dim roma As String = Sentence("GPGGA,101532.000,4153.6000,N,01229.5000,E,1,03,1.2,21.0,M,48.1,M,,")
+            send(Sentence("GPGGA,101531.000,4527.8520,N,00911.3400,E,1,03,1.2,120.0,M,48.1,M,,").TrimEnd())
+            send(vbCrLf & roma.Substring(0, 20))
+            send(roma.Substring(20))
+            mNmea.StopReceive()
+            Threading.Thread.Sleep(300)
+
+            Assert.Null(mFailure)
+            Dim latitudes As Double()
+            SyncLock mPositions
+                latitudes = mPositions.Select(Function(p) Math.Round(Deg(p(0)), 4)).ToArray
+            End SyncLock
+            Assert.Equal(1, latitudes.Count(Function(lat) lat = 45.4642))
+            Assert.Equal(1, latitudes.Count(Function(lat) lat = 41.8933))
         Finally
             close(master)
         End Try

@@ -1,5 +1,5 @@
 ''' <summary>
-''' An OziExplorer calibration file written here and read by OziMaps.
+''' OziExplorer and CompeGPS calibration files written here and read by OziMaps and CompeGpsMaps.
 ''' </summary>
 Public Class OziTests
 
@@ -60,6 +60,34 @@ IWH,Map Image Width/Height,4000,3000
             Assert.Equal({514876.75D, 5033885.08D}, {u.coordX, u.coordY})
             Assert.Equal({45.102D, 9.175D, 45.5D, 9.670833D}, {ozi.OziBoundsMinLat, ozi.OziBoundsMinLon, ozi.OziBoundsMaxLat, ozi.OziBoundsMaxLon})
             Assert.Equal({4000, 3000}, {ozi.OziSizeWidth, ozi.OziSizeHeight})
+        Finally
+            File.Delete(path)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A CompeGPS calibration on UTM zone 32N (projection 0) with points in the projection's metres
+    ''' (coordinates 2), read by CompeGpsMaps and unprojected with its parameters as the map import does.
+    ''' </summary>
+    <Fact>
+    Public Sub CompeGpsUtmProjectionPointsLieInTheirZone()
+        Dim path As String = IO.Path.GetTempFileName()
+        Try
+            File.WriteAllLines(path, {"CompeGPS MAP File", "<Header>", "Version=2", "Projection=0,UTM,32,N,", "Coordinates=2", "Datum=WGS 84", "</Header>",
+                                      "<Map>", "Bitmap=map.png", "BitmapWidth=400", "BitmapHeight=300", "</Map>",
+                                      "<Calibration>", "P0=0,0,,640000.5,5000000", "</Calibration>"})
+            Dim compe As New FunctionsCompeGps.CompeGpsMaps(path)
+            Dim wgs84 As XsdDatums.datumType = FunctionsMap.SetDatumDefault()
+            Dim proj As XsdMap.projType = NewProj(compe.CompeProjectionName, compe.CompeProjCenterLon, compe.CompeProjCenterLat, compe.CompeProjScaleX,
+                                                  compe.CompeProjFalseEasting, compe.CompeProjFalseNorthing)
+            Dim p As FunctionsCompeGps.CompeGpsMaps.CompeGrefPnt = compe.CompeGrefPntCollection(0)
+
+            Dim geo As GeoCoordRad = New CartMeters(p.coordX, p.coordY).ProjectionInverse(wgs84, proj)
+
+            ' The same point as the zone's own UTM conversion gives, about 10.78°E.
+            Dim utm As GeoCoordRad = New GeoCoordUTM(32, "N"c, 640000.5, 5000000).ToGeoCoordRad(wgs84)
+            Assert.Equal(Deg(utm.Longitude), Deg(geo.Longitude), 7)
+            Assert.Equal(Deg(utm.Latitude), Deg(geo.Latitude), 7)
         Finally
             File.Delete(path)
         End Try

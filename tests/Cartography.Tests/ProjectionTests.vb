@@ -43,6 +43,18 @@ Public Class ProjectionTests
         AssertSamePoint(start, utm.ToGeoCoordRad(Clarke1866()))
     End Sub
 
+    ''' <summary>Oblique Mercator centred on 9°E 46°N, centre line at azimuth 30° and the grid left unrotated along it (bearing 0).</summary>
+    <Fact>
+    Public Sub ObliqueMercatorForwardAndInverse()
+        Dim proj As XsdMap.projType = NewProj("Oblique Mercator", 9, 46, 1, 600000, 200000)
+        proj.centerLineAzimuth = 30 : proj.centerLineBearing = 0
+        Dim wgs84 As XsdDatums.datumType = FunctionsMap.SetDatumDefault()
+
+        For Each start As GeoCoordRad In {New GeoCoordRad(Rad(10.5), Rad(45.5)), New GeoCoordRad(Rad(7.25), Rad(47))}
+            AssertSamePoint(start, start.ProjectionForward(wgs84, proj).ProjectionInverse(wgs84, proj))
+        Next
+    End Sub
+
     ''' <summary>
     ''' WGS84 to Clarke 1866 with Datums.xml's shift (-8, 160, 176). Expected figures computed
     ''' independently: geocentric translation, then an iterated geocentric-to-geographic inverse.

@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Shapefile attributes: the dBase table that SaveMapToShp writes through ODBC beside the .shp,
-''' read back by AddShpToMap (labels) and AddShpToToponyms (fields), and by shapelib's dbfdump.
+''' read back by AddShpToMap (labels) and AddShpToToponyms (fields), and by shapelib's dbfdump;
+''' the geometry of each shape type is read back by shapelib's shpdump.
 ''' The dBase driver is the stand-in built beside the assemblies; its odbcinst.ini lies there too.
 ''' </summary>
 Public Class ShapefileDbfTests
@@ -58,6 +59,27 @@ Public Class ShapefileDbfTests
         Return map
     End Function
 
+    ''' <summary>Appends vertices at the given longitude/latitude pairs, projected as the map's.</summary>
+    Private Sub AddVertices(points As XsdMap.pntTypeCollection, ParamArray lonLat As Double())
+        For i As Integer = 0 To lonLat.Length - 1 Step 2
+            Dim utm As CartMeters = New GeoCoordRad(Rad(lonLat(i)), Rad(lonLat(i + 1))).ProjectionForward(mWgs84, mUtm32)
+            Dim p As XsdMap.pntType = points.Add()
+            p.x = CDec(utm.X) : p.y = CDec(utm.Y)
+        Next
+    End Sub
+
+    ''' <summary>Each shape of a .shp as shapelib's shpdump reads it through the .shx: "type vertices/parts".</summary>
+    Private Function ShpDump(name As String) As String()
+        Dim info As New Diagnostics.ProcessStartInfo("shpdump", """" & Path.Combine(mDir, name & ".shp") & """")
+        info.UseShellExecute = False : info.RedirectStandardOutput = True
+        Using p As Diagnostics.Process = Diagnostics.Process.Start(info)
+            Dim shapes As String() = Text.RegularExpressions.Regex.Matches(p.StandardOutput.ReadToEnd(), "Shape:\d+ \((\w+)\)\s+nVertices=(\d+), nParts=(\d+)").
+                Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value & " " & m.Groups(2).Value & "/" & m.Groups(3).Value).ToArray()
+            p.WaitForExit()
+            Return shapes
+        End Using
+    End Function
+
     ''' <summary>Rows of a .dbf as dbfdump -m prints them, "ID|NAME", each value trimmed.</summary>
     Private Shared Function DbfDump(file As String) As String()
         Dim info As New Diagnostics.ProcessStartInfo("dbfdump", "-m """ & file & """")
@@ -99,6 +121,36 @@ Public Class ShapefileDbfTests
         Assert.Equal({"Città alta", "Sant'Anna", "???"}, toponyms.toponymCollection.Cast(Of XsdToponyms.toponymType).Select(Function(t) t.name).ToArray())
         Assert.Equal({"1", "2", "3"}, toponyms.toponymCollection.Cast(Of XsdToponyms.toponymType).Select(Function(t) t.type1).ToArray())
         Assert.Equal({1D, 2D, 3D}, toponyms.toponymCollection.Cast(Of XsdToponyms.toponymType).Select(Function(t) t.ele).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub IndexOffsetsReachEveryShape()
+        Dim map As XsdMap.map = MapWithPoints("pts", {9.0, 9.5, 10.0}, {"a", "b", "c"})
+        Dim t As XsdMap.themeType = map.vect.themeCollection.Add()
+        t.desc = "mpts"
+        AddVertices(t.multiPointsCollection.Add().pointsCollection, 9.0, 45.0, 9.5, 45.5)
+        AddVertices(t.multiPointsCollection.Add().pointsCollection, 10.0, 45.0, 10.5, 45.5, 9.0, 46.0)
+        t = map.vect.themeCollection.Add()
+        t.desc = "lines"
+        Dim line As XsdMap.polyLineType = t.polyLinesCollection.Add()
+        AddVertices(line.partsCollection.Add().pointsCollection, 9.0, 45.0, 9.5, 45.5)
+        AddVertices(line.partsCollection.Add().pointsCollection, 10.0, 45.0, 10.5, 45.5, 10.5, 46.0)
+        AddVertices(t.polyLinesCollection.Add().partsCollection.Add().pointsCollection, 9.0, 46.0, 9.5, 46.0)
+        t = map.vect.themeCollection.Add()
+        t.desc = "areas"
+        For Each lon As Double In {9.0, 10.0}
+            AddVertices(t.polygonsCollection.Add().partsCollection.Add().pointsCollection, lon, 45.0, lon, 46.0, lon + 0.5, 46.0, lon, 45.0)
+        Next
+        FunctionsVect.SetVectBounds(map)
+
+        FunctionsVect.SaveMapToShp(map, LatLon(), mDir)
+
+        ' shpdump reaches each record at its .shx offset, which must count the 8-byte (4-word)
+        ' record headers before it; a shorter offset lands inside the previous record.
+        Assert.Equal({"Point 1/0", "Point 1/0", "Point 1/0"}, ShpDump("pts"))
+        Assert.Equal({"MultiPoint 2/0", "MultiPoint 3/0"}, ShpDump("mpts"))
+        Assert.Equal({"Arc 5/2", "Arc 2/1"}, ShpDump("lines"))
+        Assert.Equal({"Polygon 4/1", "Polygon 4/1"}, ShpDump("areas"))
     End Sub
 
     <Fact>

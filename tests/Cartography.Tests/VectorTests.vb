@@ -1,12 +1,14 @@
 ''' <summary>
 ''' Vector layers: shapefile geometry (written here byte by byte) and a DCW boundary file imported
-''' into a UTM map, the header alone, toponyms, bounds, reprojection, counts and selection.
+''' into a UTM map, the header alone, kilometre coordinates, toponyms, bounds, reprojection,
+''' counts and selection.
 ''' </summary>
 Public Class VectorTests
     Implements IDisposable
 
     Private ReadOnly mDir As String = NewTempDir()
     Private ReadOnly mSavedDatums As XsdDatums.datums = App.gDatums
+    Private ReadOnly mSavedUnits As XsdConversionUnits.conversionUnits = App.gConversionUnits
     Private ReadOnly mWgs84 As XsdDatums.datumType = FunctionsMap.SetDatumDefault()
     Private ReadOnly mUtm32 As XsdMap.projType = NewProj("Transverse Mercator", 9, 0, 0.9996D, 500000, 0)
 
@@ -18,6 +20,7 @@ Public Class VectorTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         App.gDatums = mSavedDatums
+        App.gConversionUnits = mSavedUnits
         Directory.Delete(mDir, True)
     End Sub
 
@@ -128,6 +131,27 @@ Public Class VectorTests
         ' Bounds grow over every converted vertex: west edge on the 9°E meridian, north at 10°E 46°N.
         Assert.Equal(Utm(9.0, 45.0).X, CDbl(map.vect.bounds.minx), 3)
         Assert.Equal(Utm(10.0, 46.0).Y, CDbl(map.vect.bounds.maxy), 3)
+    End Sub
+
+    <Fact>
+    Public Sub KilometreShapefileImportedInMetres()
+        App.gConversionUnits = New XsdConversionUnits.conversionUnits
+        Dim km As XsdConversionUnits.conversionUnitType = App.gConversionUnits.conversionUnitCollection.Add()
+        km.name = "Kilometer" : km.scale = 1000.0
+        Dim cs As FunctionsVect.CoordSystemType
+        cs.coordUnit = FunctionsVect.coordUnitType.Metric : cs.metricUnit = "Kilometer"
+        ' UTM 32N of 9.25°E 45.75°N, in kilometres.
+        Dim grid As CartMeters = Utm(9.25, 45.75)
+        Dim file As String = WriteShp("km", 1, Rec(1, grid.X / 1000, grid.Y / 1000))
+        Dim map As XsdMap.map = NewMap()
+        Dim toponyms As New XsdToponyms.toponyms
+
+        FunctionsVect.AddShpToMap(map, cs, mWgs84, mUtm32, Theme("km"), FunctionsVect.SetShapeFieldMapDefault(), file)
+        FunctionsVect.AddShpToToponyms(toponyms, mWgs84, cs, mWgs84, mUtm32, FunctionsVect.SetShapeFieldTopDefault(), file)
+
+        AssertAt(grid, map.vect.themeCollection(0).pointsCollection(0).x, map.vect.themeCollection(0).pointsCollection(0).y)
+        Assert.Equal(9.25, CDbl(toponyms.toponymCollection(0).lon), 7)
+        Assert.Equal(45.75, CDbl(toponyms.toponymCollection(0).lat), 7)
     End Sub
 
     <Fact>
