@@ -483,7 +483,7 @@ Module FunctionsMapLoad
             Dim mUnitConversion As XsdConversionUnits.conversionUnitType
             mUnitConversion = Nothing
             ' The unit chosen on the units page, defaulting to "Meter", scales the world-file
-            ' origin below.
+            ' numbers below.
             mUnitConversion = GetConversionUnit(gConversionUnits, gTmpMetricUnit)
 
             Dim mFwParam As FunctionsWorldFile
@@ -544,13 +544,13 @@ Module FunctionsMapLoad
             mCoordXImage = 0
             mCoordYImage = 0
 
-            ' World-file transform: easting = x * PixelSizeX + y * RotationX + CoordinateX *
-            ' scale, and northing = y * PixelSizeY + x * RotationY + CoordinateY * scale. Only the
-            ' origin is multiplied by the unit scale; the pixel terms are used as read. Example
+            ' World-file transform: easting = (x * PixelSizeX + y * RotationX + CoordinateX) *
+            ' scale, and northing = (y * PixelSizeY + x * RotationY + CoordinateY) * scale. All six
+            ' numbers are in the file's unit, so the whole sum is multiplied by the unit scale. Example
             ' with scale 1, PixelSizeX 2, RotationX 0 and CoordinateX 500000: x 0 gives 500000 and
             ' x 1000 gives 502000.
-            mCoordMeters = New CartMeters((mCoordXImage * mFwParam.PixelSizeX) + (mCoordYImage * mFwParam.RotationX) + (mFwParam.CoordinateX * mUnitConversion.scale),
-                (mCoordYImage * mFwParam.PixelSizeY) + (mCoordXImage * mFwParam.RotationY) + (mFwParam.CoordinateY * mUnitConversion.scale))
+            mCoordMeters = New CartMeters(((mCoordXImage * mFwParam.PixelSizeX) + (mCoordYImage * mFwParam.RotationX) + mFwParam.CoordinateX) * mUnitConversion.scale,
+                ((mCoordYImage * mFwParam.PixelSizeY) + (mCoordXImage * mFwParam.RotationY) + mFwParam.CoordinateY) * mUnitConversion.scale)
 
             mGeoCoordRad = mCoordMeters.ProjectionInverse(gTmpDatum, gTmpProjection)
 
@@ -565,8 +565,8 @@ Module FunctionsMapLoad
             mCoordXImage = mImgSize.Width
             mCoordYImage = mImgSize.Height
 
-            mCoordMeters = New CartMeters((mCoordXImage * mFwParam.PixelSizeX) + (mCoordYImage * mFwParam.RotationX) + (mFwParam.CoordinateX * mUnitConversion.scale),
-                (mCoordYImage * mFwParam.PixelSizeY) + (mCoordXImage * mFwParam.RotationY) + (mFwParam.CoordinateY * mUnitConversion.scale))
+            mCoordMeters = New CartMeters(((mCoordXImage * mFwParam.PixelSizeX) + (mCoordYImage * mFwParam.RotationX) + mFwParam.CoordinateX) * mUnitConversion.scale,
+                ((mCoordYImage * mFwParam.PixelSizeY) + (mCoordXImage * mFwParam.RotationY) + mFwParam.CoordinateY) * mUnitConversion.scale)
 
             mGeoCoordRad = mCoordMeters.ProjectionInverse(gTmpDatum, gTmpProjection)
 
@@ -587,8 +587,8 @@ Module FunctionsMapLoad
                 mCoordXImage = CType(mImgSize.Width * 3 / 4, Integer)
                 mCoordYImage = CType(mImgSize.Height / 4, Integer)
                 Dim mCartMetersM As CartMeters
-                mCartMetersM = New CartMeters((mCoordXImage * mFwParam.PixelSizeX) + (mCoordYImage * mFwParam.RotationX) + (mFwParam.CoordinateX * mUnitConversion.scale),
-                    (mCoordYImage * mFwParam.PixelSizeY) + (mCoordXImage * mFwParam.RotationY) + (mFwParam.CoordinateY * mUnitConversion.scale))
+                mCartMetersM = New CartMeters(((mCoordXImage * mFwParam.PixelSizeX) + (mCoordYImage * mFwParam.RotationX) + mFwParam.CoordinateX) * mUnitConversion.scale,
+                    ((mCoordYImage * mFwParam.PixelSizeY) + (mCoordXImage * mFwParam.RotationY) + mFwParam.CoordinateY) * mUnitConversion.scale)
                 Dim mGeoCoordRadT As GeoCoordRad
                 mGeoCoordRadT = mCartMetersM.ProjectionInverse(gTmpDatum, gTmpProjection)
                 mMapGref.x = mCoordXImage
@@ -600,8 +600,8 @@ Module FunctionsMapLoad
                 mMapGref = New XsdMap.grefpntType
                 mCoordXImage = CType(mImgSize.Width / 4, Integer)
                 mCoordYImage = CType(mImgSize.Height * 3 / 4, Integer)
-                mCartMetersM = New CartMeters((mCoordXImage * mFwParam.PixelSizeX) + (mCoordYImage * mFwParam.RotationX) + (mFwParam.CoordinateX * mUnitConversion.scale),
-                        (mCoordYImage * mFwParam.PixelSizeY) + (mCoordXImage * mFwParam.RotationY) + (mFwParam.CoordinateY * mUnitConversion.scale))
+                mCartMetersM = New CartMeters(((mCoordXImage * mFwParam.PixelSizeX) + (mCoordYImage * mFwParam.RotationX) + mFwParam.CoordinateX) * mUnitConversion.scale,
+                        ((mCoordYImage * mFwParam.PixelSizeY) + (mCoordXImage * mFwParam.RotationY) + mFwParam.CoordinateY) * mUnitConversion.scale)
                 mGeoCoordRadT = mCartMetersM.ProjectionInverse(gTmpDatum, gTmpProjection)
                 mMapGref.x = mCoordXImage
                 mMapGref.y = mCoordYImage
@@ -746,10 +746,10 @@ Module FunctionsMapLoad
             mCoordXImage = 0
             mCoordYImage = 0
             If gTmpCoordSystem.coordUnit = coordUnitType.meter Then
-                mCoordMeters = New CartMeters(mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
-                                                  mFwParam.CoordinateX * mUnitConversion.scale,
-                                              mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
-                                                  mFwParam.CoordinateY * mUnitConversion.scale)
+                mCoordMeters = New CartMeters((mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
+                                                  mFwParam.CoordinateX) * mUnitConversion.scale,
+                                              (mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
+                                                  mFwParam.CoordinateY) * mUnitConversion.scale)
                 mGeoCoordRad = mCoordMeters.ProjectionInverse(gTmpDatum, gTmpProjection)
             Else
                 ' Geographic world files skip projection. The origin and the pixel terms are all in
@@ -771,10 +771,10 @@ Module FunctionsMapLoad
             mCoordXImage = mImgSize.Width
             mCoordYImage = mImgSize.Height
             If gTmpCoordSystem.coordUnit = coordUnitType.meter Then
-                mCoordMeters = New CartMeters(mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
-                                                  mFwParam.CoordinateX * mUnitConversion.scale,
-                                              mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
-                                                  mFwParam.CoordinateY * mUnitConversion.scale)
+                mCoordMeters = New CartMeters((mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
+                                                  mFwParam.CoordinateX) * mUnitConversion.scale,
+                                              (mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
+                                                  mFwParam.CoordinateY) * mUnitConversion.scale)
                 mGeoCoordRad = mCoordMeters.ProjectionInverse(gTmpDatum, gTmpProjection)
             Else
                 mGeoCoordRad = New GeoCoordRad(DegToRad(mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
@@ -800,10 +800,10 @@ Module FunctionsMapLoad
                 Dim mGeoCoordRadT As GeoCoordRad
                 If gTmpCoordSystem.coordUnit = coordUnitType.meter Then
                     Dim mCartMetersM As CartMeters
-                    mCartMetersM = New CartMeters(mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
-                                                      mFwParam.CoordinateX * mUnitConversion.scale,
-                                                  mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
-                                                      mFwParam.CoordinateY * mUnitConversion.scale)
+                    mCartMetersM = New CartMeters((mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
+                                                      mFwParam.CoordinateX) * mUnitConversion.scale,
+                                                  (mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
+                                                      mFwParam.CoordinateY) * mUnitConversion.scale)
                     mGeoCoordRadT = mCartMetersM.ProjectionInverse(gTmpDatum, gTmpProjection)
                 Else
                     mGeoCoordRadT = New GeoCoordRad(DegToRad(mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
@@ -823,10 +823,10 @@ Module FunctionsMapLoad
                 mCoordYImage = CType(mImgSize.Height * 3 / 4, Integer)
                 If gTmpCoordSystem.coordUnit = coordUnitType.meter Then
                     Dim mCartMetersM As CartMeters
-                    mCartMetersM = New CartMeters(mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
-                                                      mFwParam.CoordinateX * mUnitConversion.scale,
-                                                  mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
-                                                      mFwParam.CoordinateY * mUnitConversion.scale)
+                    mCartMetersM = New CartMeters((mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +
+                                                      mFwParam.CoordinateX) * mUnitConversion.scale,
+                                                  (mCoordYImage * mFwParam.PixelSizeY + mCoordXImage * mFwParam.RotationY +
+                                                      mFwParam.CoordinateY) * mUnitConversion.scale)
                     mGeoCoordRadT = mCartMetersM.ProjectionInverse(gTmpDatum, gTmpProjection)
                 Else
                     mGeoCoordRadT = New GeoCoordRad(DegToRad(mCoordXImage * mFwParam.PixelSizeX + mCoordYImage * mFwParam.RotationX +

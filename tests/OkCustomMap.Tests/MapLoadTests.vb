@@ -131,6 +131,28 @@ Public Class MapLoadTests
     End Sub
 
     <Fact>
+    Public Sub World_file_in_feet_gives_the_corners_of_the_same_map_in_metres()
+        ' 2 m pixels and origin E 500000 / N 5100000 m, written in feet (0.3048 m).
+        Dim lFile As String = WriteText("map.pgw", "6.561679790026247", "0", "0", "-6.561679790026247", "1640419.9475065617", "16732283.464566929")
+        ' The wizard's first page answers Metric, Foot and Finish once it shows.
+        Dim lTimer As New Timer With {.Interval = 100}
+        AddHandler lTimer.Tick, Sub()
+                                    For Each lPage As frmSelectCoordSystem In Application.OpenForms.OfType(Of frmSelectCoordSystem)().ToList()
+                                        lPage.optMetric.Checked = True
+                                        lPage.cboMetricUnit.Text = "Foot"
+                                        lPage.cmdEnd.PerformClick()
+                                    Next
+                                End Sub
+        lTimer.Start()
+        Dim lMap = LoadMapFromWorldFile(lFile, "")
+        lTimer.Stop()
+
+        ' The corners the same map gives when written in metres.
+        AssertMap(lMap, cWgs84, "Longitude/Latitude", 0, 1,
+                  0, 0, 4.491576, 45.814079, 400, 300, 4.498763, 45.80869)
+    End Sub
+
+    <Fact>
     Public Sub TrackMaker_embedded_image_is_written_and_placed_by_its_corner_and_extent()
         Dim lPng As Byte() = PngBytes()
         Dim lFile As String = Path.Combine(mDir, "map.gtm")
