@@ -41,6 +41,20 @@ Public Module Fixtures
         Return p
     End Function
 
+    ''' <summary>A coordinate system in latitude/longitude, as the vector functions take it.</summary>
+    Public Function LatLon() As FunctionsVect.CoordSystemType
+        Dim cs As FunctionsVect.CoordSystemType
+        cs.coordUnit = FunctionsVect.coordUnitType.LatLon
+        Return cs
+    End Function
+
+    ''' <summary>A visible theme with the given description.</summary>
+    Public Function Theme(desc As String) As FunctionsVect.ThemeAttribType
+        Dim t As FunctionsVect.ThemeAttribType
+        t.desc = desc : t.shapevis = True
+        Return t
+    End Function
+
     ''' <summary>Writes obj to a file with XmlSerializer and reads it back as App.LoadMap does.</summary>
     Public Function RoundTrip(Of T)(obj As T) As T
         Dim path As String = IO.Path.GetTempFileName()

@@ -31,18 +31,6 @@ Public Class ShapefileDbfTests
         Return map
     End Function
 
-    Private Shared Function LatLon() As FunctionsVect.CoordSystemType
-        Dim cs As FunctionsVect.CoordSystemType
-        cs.coordUnit = FunctionsVect.coordUnitType.LatLon
-        Return cs
-    End Function
-
-    Private Shared Function Theme(desc As String) As FunctionsVect.ThemeAttribType
-        Dim t As FunctionsVect.ThemeAttribType
-        t.desc = desc : t.shapevis = True
-        Return t
-    End Function
-
     ''' <summary>A map with one theme of points at the given longitudes (45°N), each with its label.</summary>
     Private Function MapWithPoints(desc As String, lons As Double(), labels As String()) As XsdMap.map
         Dim map As XsdMap.map = NewMap()

@@ -31,18 +31,6 @@ Public Class VectorTests
         Return map
     End Function
 
-    Private Shared Function LatLon() As FunctionsVect.CoordSystemType
-        Dim cs As FunctionsVect.CoordSystemType
-        cs.coordUnit = FunctionsVect.coordUnitType.LatLon
-        Return cs
-    End Function
-
-    Private Shared Function Theme(desc As String) As FunctionsVect.ThemeAttribType
-        Dim t As FunctionsVect.ThemeAttribType
-        t.desc = desc : t.shapevis = True
-        Return t
-    End Function
-
     Private Function Utm(lon As Double, lat As Double) As CartMeters
         Return New GeoCoordRad(Rad(lon), Rad(lat)).ProjectionForward(mWgs84, mUtm32)
     End Function

@@ -60,6 +60,23 @@ Public Class MapLoadTests
         Return lFile
     End Function
 
+    ''' <summary>
+    ''' LoadMapFromWorldFile, with the wizard's first page answered by lAnswer and Finish once it shows.
+    ''' </summary>
+    Private Shared Function LoadWorldFile(ByVal lFile As String, ByVal lAnswer As Action(Of frmSelectCoordSystem)) As Cartography.XsdMap.map
+        Dim lTimer As New Timer With {.Interval = 100}
+        AddHandler lTimer.Tick, Sub()
+                                    For Each lPage As frmSelectCoordSystem In Application.OpenForms.OfType(Of frmSelectCoordSystem)().ToList()
+                                        lAnswer(lPage)
+                                        lPage.cmdEnd.PerformClick()
+                                    Next
+                                End Sub
+        lTimer.Start()
+        Dim lMap = LoadMapFromWorldFile(lFile, "")
+        lTimer.Stop()
+        Return lMap
+    End Function
+
     <Fact>
     Public Sub Okm_map_is_read_as_written()
         Dim lWritten As New Cartography.XsdMap.map
@@ -114,17 +131,7 @@ Public Class MapLoadTests
     <Fact>
     Public Sub World_file_in_degrees_places_each_corner_by_its_pixel_size()
         Dim lFile As String = WriteText("map.pgw", "0.0005", "0", "0", "-0.0005", "10.00025", "45.99975")
-        ' The wizard's first page answers Lat/long and Finish once it shows.
-        Dim lTimer As New Timer With {.Interval = 100}
-        AddHandler lTimer.Tick, Sub()
-                                    For Each lPage As frmSelectCoordSystem In Application.OpenForms.OfType(Of frmSelectCoordSystem)().ToList()
-                                        lPage.optLatLon.Checked = True
-                                        lPage.cmdEnd.PerformClick()
-                                    Next
-                                End Sub
-        lTimer.Start()
-        Dim lMap = LoadMapFromWorldFile(lFile, "")
-        lTimer.Stop()
+        Dim lMap = LoadWorldFile(lFile, Sub(lPage) lPage.optLatLon.Checked = True)
 
         AssertMap(lMap, cWgs84, "Longitude/Latitude", 0, 1,
                   0, 0, 10.00025, 45.99975, 400, 300, 10.20025, 45.84975)
@@ -134,18 +141,10 @@ Public Class MapLoadTests
     Public Sub World_file_in_feet_gives_the_corners_of_the_same_map_in_metres()
         ' 2 m pixels and origin E 500000 / N 5100000 m, written in feet (0.3048 m).
         Dim lFile As String = WriteText("map.pgw", "6.561679790026247", "0", "0", "-6.561679790026247", "1640419.9475065617", "16732283.464566929")
-        ' The wizard's first page answers Metric, Foot and Finish once it shows.
-        Dim lTimer As New Timer With {.Interval = 100}
-        AddHandler lTimer.Tick, Sub()
-                                    For Each lPage As frmSelectCoordSystem In Application.OpenForms.OfType(Of frmSelectCoordSystem)().ToList()
-                                        lPage.optMetric.Checked = True
-                                        lPage.cboMetricUnit.Text = "Foot"
-                                        lPage.cmdEnd.PerformClick()
-                                    Next
-                                End Sub
-        lTimer.Start()
-        Dim lMap = LoadMapFromWorldFile(lFile, "")
-        lTimer.Stop()
+        Dim lMap = LoadWorldFile(lFile, Sub(lPage)
+                                            lPage.optMetric.Checked = True
+                                            lPage.cboMetricUnit.Text = "Foot"
+                                        End Sub)
 
         ' The corners the same map gives when written in metres.
         AssertMap(lMap, cWgs84, "Longitude/Latitude", 0, 1,
