@@ -41,6 +41,14 @@ Public Module Fixtures
         Return p
     End Function
 
+    ''' <summary>An empty map on the given datum and projection.</summary>
+    Public Function NewMap(datum As XsdDatums.datumType, proj As XsdMap.projType) As XsdMap.map
+        Dim map As New XsdMap.map
+        map.datum = datum.name
+        map.proj = proj
+        Return map
+    End Function
+
     ''' <summary>A coordinate system in latitude/longitude, as the vector functions take it.</summary>
     Public Function LatLon() As FunctionsVect.CoordSystemType
         Dim cs As FunctionsVect.CoordSystemType

@@ -24,16 +24,9 @@ Public Class ShapefileDbfTests
         Directory.Delete(mDir, True)
     End Sub
 
-    Private Function NewMap() As XsdMap.map
-        Dim map As New XsdMap.map
-        map.datum = mWgs84.name
-        map.proj = mUtm32
-        Return map
-    End Function
-
     ''' <summary>A map with one theme of points at the given longitudes (45°N), each with its label.</summary>
     Private Function MapWithPoints(desc As String, lons As Double(), labels As String()) As XsdMap.map
-        Dim map As XsdMap.map = NewMap()
+        Dim map As XsdMap.map = NewMap(mWgs84, mUtm32)
         Dim t As New XsdMap.themeType
         t.desc = desc
         For i As Integer = 0 To lons.Length - 1
@@ -97,7 +90,7 @@ Public Class ShapefileDbfTests
 
         Dim fieldMap As FunctionsVect.FieldAttribMapType = FunctionsVect.SetShapeFieldMapDefault()
         fieldMap.labelField = "NAME"
-        Dim back As XsdMap.map = NewMap()
+        Dim back As XsdMap.map = NewMap(mWgs84, mUtm32)
         FunctionsVect.AddShpToMap(back, LatLon(), mWgs84, mUtm32, Theme("peaks"), fieldMap, file)
         Assert.Equal({"Città alta", "Sant'Anna", Nothing}, back.vect.themeCollection(0).pointsCollection.Cast(Of XsdMap.pointType).Select(Function(p) p.label).ToArray())
 

@@ -24,13 +24,6 @@ Public Class VectorTests
         Directory.Delete(mDir, True)
     End Sub
 
-    Private Function NewMap() As XsdMap.map
-        Dim map As New XsdMap.map
-        map.datum = mWgs84.name
-        map.proj = mUtm32
-        Return map
-    End Function
-
     Private Function Utm(lon As Double, lat As Double) As CartMeters
         Return New GeoCoordRad(Rad(lon), Rad(lat)).ProjectionForward(mWgs84, mUtm32)
     End Function
@@ -97,7 +90,7 @@ Public Class VectorTests
             PolyRec(3, {0, 2}, {9.0, 45.0, 9.5, 45.5, 10.0, 45.0, 10.25, 45.25, 10.5, 45.5}),
             PolyRec(5, {0}, {9.0, 45.0, 9.0, 46.0, 10.0, 46.0, 9.0, 45.0}),
             Rec(8, 9.0, 45.0, 10.0, 46.0, 2, 9.0, 45.0, 10.0, 46.0))
-        Dim map As XsdMap.map = NewMap()
+        Dim map As XsdMap.map = NewMap(mWgs84, mUtm32)
 
         Dim header As FunctionsVect.ShpHeaderType = FunctionsVect.AddShpToMap(map, LatLon(), mWgs84, mUtm32, Theme("roads"), FunctionsVect.SetShapeFieldMapDefault(), file)
 
@@ -131,7 +124,7 @@ Public Class VectorTests
         ' UTM 32N of 9.25°E 45.75°N, in kilometres.
         Dim grid As CartMeters = Utm(9.25, 45.75)
         Dim file As String = WriteShp("km", 1, Rec(1, grid.X / 1000, grid.Y / 1000))
-        Dim map As XsdMap.map = NewMap()
+        Dim map As XsdMap.map = NewMap(mWgs84, mUtm32)
         Dim toponyms As New XsdToponyms.toponyms
 
         FunctionsVect.AddShpToMap(map, cs, mWgs84, mUtm32, Theme("km"), FunctionsVect.SetShapeFieldMapDefault(), file)
@@ -170,7 +163,7 @@ Public Class VectorTests
 
     <Fact>
     Public Sub UnsupportedOrCorruptRecordsStopTheImport()
-        Dim map As XsdMap.map = NewMap()
+        Dim map As XsdMap.map = NewMap(mWgs84, mUtm32)
         Dim multiPatch As String = WriteShp("patch", 31, Rec(31, 0))
         Dim unknown As String = WriteShp("unknown", 7, Rec(7, 0))
         ' A polyline record that announces 1000 points but holds two.
@@ -191,7 +184,7 @@ Public Class VectorTests
         IO.File.WriteAllText(file, "bounds" & vbLf &
             "1" & vbLf & "  9.5  45.5" & vbLf & "  9.0  45.0" & vbLf & "  10.0  45.0" & vbLf & "  10.0  46.0" & vbLf & "  9.0  45.0" & vbLf & "END" & vbLf &
             "2" & vbLf & "  8.75,44.75" & vbLf & "  8.5,44.5" & vbLf & "  9.0,44.5" & vbLf & "  8.5,44.5" & vbLf & "END" & vbLf & "END" & vbLf)
-        Dim map As XsdMap.map = NewMap()
+        Dim map As XsdMap.map = NewMap(mWgs84, mUtm32)
 
         FunctionsVect.AddDcwToMap(map, LatLon(), Clarke1866(), mUtm32, Theme("borders"), file)
 
@@ -206,7 +199,7 @@ Public Class VectorTests
 
     <Fact>
     Public Sub BoundsRecomputedAndVectorReprojected()
-        Dim map As XsdMap.map = NewMap()
+        Dim map As XsdMap.map = NewMap(mWgs84, mUtm32)
         FunctionsVect.AddShpToMap(map, LatLon(), mWgs84, mUtm32, Theme("pts"), FunctionsVect.SetShapeFieldMapDefault(),
                                   WriteShp("pts", 1, Rec(1, 9.25, 45.75), Rec(1, 10.5, 44.5)))
         Dim icon As XsdMap.iconType = map.vect.iconCollection.Add()
@@ -234,7 +227,7 @@ Public Class VectorTests
 
     <Fact>
     Public Sub SelectionFindsFlaggedObjects()
-        Dim map As XsdMap.map = NewMap()
+        Dim map As XsdMap.map = NewMap(mWgs84, mUtm32)
         For Each desc As String In {"a", "b"}
             Dim t As New XsdMap.themeType
             t.desc = desc
