@@ -286,10 +286,10 @@ Module FunctionsMapLoad
                     mGeoCoordRadMaxRad = mCartMetersMaxM.ProjectionInverse(GetDatum(gDatums, mMap.datum), mMap.proj)
                 Case PictureBoxPlus.GetCellUnitsEnum.ECW_CELL_UNITS_FEET
                     mConvUnit = GetConversionUnit(gConversionUnits, "Foot")
-                    ' Foot values are divided by the "Foot" unit scale to get meters. The meter
-                    ' branch applies no scale.
-                    mCartMetersMinM = New CartMeters(mMinX / mConvUnit.scale, mMinY / mConvUnit.scale)
-                    mCartMetersMaxM = New CartMeters(mMaxX / mConvUnit.scale, mMaxY / mConvUnit.scale)
+                    ' Foot values are multiplied by the "Foot" unit scale (meters per foot) to get
+                    ' meters. The meter branch applies no scale.
+                    mCartMetersMinM = New CartMeters(mMinX * mConvUnit.scale, mMinY * mConvUnit.scale)
+                    mCartMetersMaxM = New CartMeters(mMaxX * mConvUnit.scale, mMaxY * mConvUnit.scale)
                     mGeoCoordRadMinRad = mCartMetersMinM.ProjectionInverse(GetDatum(gDatums, mMap.datum), mMap.proj)
                     mGeoCoordRadMaxRad = mCartMetersMaxM.ProjectionInverse(GetDatum(gDatums, mMap.datum), mMap.proj)
             End Select
