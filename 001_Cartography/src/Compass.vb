@@ -286,12 +286,15 @@ Public Class Compass
             'Sfondo interno
             lGraphics.FillPath(New SolidBrush(lInBackColor), lPath)
             'disegno le linee
-            For iiO = 0 To 350 Step 10
-                lLineMatrix = New Drawing2D.Matrix
-                lLineMatrix.RotateAt(iiO, New PointF(lint_X, lint_Y))
-                lGraphics.Transform = lLineMatrix
-                lGraphics.DrawLine(New Pen(lLinesColor), lint_X, 0, lint_X, lRadius + 8)
-            Next iiO
+            Using lLinePen As New Pen(lLinesColor)
+                For iiO = 0 To 350 Step 10
+                    lLineMatrix = New Drawing2D.Matrix
+                    lLineMatrix.RotateAt(iiO, New PointF(lint_X, lint_Y))
+                    lGraphics.Transform = lLineMatrix
+                    lLineMatrix.Dispose()
+                    lGraphics.DrawLine(lLinePen, lint_X, 0, lint_X, lRadius + 8)
+                Next iiO
+            End Using
 
             lGraphics.ResetTransform()
             'Resetta la trasformazione
@@ -327,6 +330,8 @@ Public Class Compass
         tipa.Y = 0
 
         'Disegno l'Ago 1
+        lArea1 = Nothing
+        lArea2 = Nothing
         If Not lValue1 = Single.MinValue Then
             Dim lMatrix1 As New Drawing2D.Matrix
             ' The Graphics still holds lMatrix, so on screen the needle points NorthValue + Value1
@@ -404,7 +409,7 @@ Public Class Compass
         Dim lY As Integer
 
         ' Needle 1 is tested first, so where both needles overlap its tip is the one shown.
-        If Not IsNothing(lArea1) AndAlso lArea1.IsVisible(e.X, e.Y) AndAlso Not lNeedleTip1 = "" AndAlso lblTip.Visible = False Then
+        If Not IsNothing(lArea1) AndAlso lArea1.IsVisible(e.X, e.Y) AndAlso Not lNeedleTip1 = "" Then
             'Metto la label al centro
             lblTip.Text = lNeedleTip1
             'Coordinate di centratura
