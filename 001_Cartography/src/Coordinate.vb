@@ -100,6 +100,7 @@ Public Class Coordinate
             ToolTip1.SetToolTip(Me.DMM, mDatumRif.name)
             ToolTip1.SetToolTip(Me.DMS, mDatumRif.name)
             ToolTip1.SetToolTip(Me.Rad, mDatumRif.name)
+            ToolTip1.SetToolTip(Me.UTM, mDatumRif.name)
             ToolTip1.SetToolTip(DegtxtLatitudeDeg, mDatumRif.name)
             ToolTip1.SetToolTip(DegtxtLongitudeDeg, mDatumRif.name)
             ToolTip1.SetToolTip(DegcboLongitudeEW, mDatumRif.name)
@@ -668,7 +669,8 @@ Public Class Coordinate
                     Exit Select
                 End If
 
-                If CInt(DMMtxtLongitudeDeg.Text) < 0 Or CInt(DMMtxtLongitudeDeg.Text) > 180 Then
+                If CInt(DMMtxtLongitudeDeg.Text) < 0 Or CInt(DMMtxtLongitudeDeg.Text) > 180 Or
+                   (CInt(DMMtxtLongitudeDeg.Text) = 180 And CDbl(DMMtxtLongitudeMin.Text) > 0) Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "180"), "Coordinates", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ValidateFields = False
                     Exit Select
@@ -680,7 +682,8 @@ Public Class Coordinate
                     Exit Select
                 End If
 
-                If CInt(DMMtxtLatitudeDeg.Text) < 0 Or CInt(DMMtxtLatitudeDeg.Text) > 90 Then
+                If CInt(DMMtxtLatitudeDeg.Text) < 0 Or CInt(DMMtxtLatitudeDeg.Text) > 90 Or
+                   (CInt(DMMtxtLatitudeDeg.Text) = 90 And CDbl(DMMtxtLatitudeMin.Text) > 0) Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "90"), "Coordinates", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ValidateFields = False
                     Exit Select
@@ -714,13 +717,15 @@ Public Class Coordinate
                     Exit Select
                 End If
 
-                If CInt(DMStxtLongitudeDeg.Text) < 0 Or CInt(DMStxtLongitudeDeg.Text) > 180 Then
+                If CInt(DMStxtLongitudeDeg.Text) < 0 Or CInt(DMStxtLongitudeDeg.Text) > 180 Or
+                   (CInt(DMStxtLongitudeDeg.Text) = 180 And
+                    (CDbl(DMStxtLongitudeMin.Text) > 0 Or CDbl(DMStxtLongitudeSec.Text) > 0)) Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "180"), "Coordinates", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ValidateFields = False
                     Exit Select
                 End If
                 ' DMS minutes are whole, from 0 to 59, and the seconds take the fraction.
-                If CInt(DMStxtLongitudeMin.Text) < 0 Or CInt(DMStxtLongitudeMin.Text) > 59 Then
+                If CDbl(DMStxtLongitudeMin.Text) <> Math.Truncate(CDbl(DMStxtLongitudeMin.Text)) Or CInt(DMStxtLongitudeMin.Text) < 0 Or CInt(DMStxtLongitudeMin.Text) > 59 Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "59"), "Coordinates", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ValidateFields = False
                     Exit Select
@@ -731,12 +736,14 @@ Public Class Coordinate
                     Exit Select
                 End If
 
-                If CInt(DMStxtLatitudeDeg.Text) < 0 Or CInt(DMStxtLatitudeDeg.Text) > 90 Then
+                If CInt(DMStxtLatitudeDeg.Text) < 0 Or CInt(DMStxtLatitudeDeg.Text) > 90 Or
+                   (CInt(DMStxtLatitudeDeg.Text) = 90 And
+                    (CDbl(DMStxtLatitudeMin.Text) > 0 Or CDbl(DMStxtLatitudeSec.Text) > 0)) Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "90"), "Coordinates", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ValidateFields = False
                     Exit Select
                 End If
-                If CInt(DMStxtLatitudeMin.Text) < 0 Or CInt(DMStxtLatitudeMin.Text) > 59 Then
+                If CDbl(DMStxtLatitudeMin.Text) <> Math.Truncate(CDbl(DMStxtLatitudeMin.Text)) Or CInt(DMStxtLatitudeMin.Text) < 0 Or CInt(DMStxtLatitudeMin.Text) > 59 Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "59"), "Coordinates", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ValidateFields = False
                     Exit Select
