@@ -391,7 +391,8 @@ Public Class CoordinateLat
                     Return False
                 End If
 
-                If CInt(DMMtxtLatitudeDeg.Text) < 0 Or CInt(DMMtxtLatitudeDeg.Text) > 90 Then
+                If CInt(DMMtxtLatitudeDeg.Text) < 0 Or CInt(DMMtxtLatitudeDeg.Text) > 90 Or
+                   (CInt(DMMtxtLatitudeDeg.Text) = 90 And CDbl(DMMtxtLatitudeMin.Text) > 0) Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "90"), "Coordinates",
                                     MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Return False
@@ -425,14 +426,16 @@ Public Class CoordinateLat
                     Return False
                 End If
 
-                If CInt(DMStxtLatitudeDeg.Text) < 0 Or CInt(DMStxtLatitudeDeg.Text) > 90 Then
+                If CInt(DMStxtLatitudeDeg.Text) < 0 Or CInt(DMStxtLatitudeDeg.Text) > 90 Or
+                   (CInt(DMStxtLatitudeDeg.Text) = 90 And
+                    (CDbl(DMStxtLatitudeMin.Text) > 0 Or CDbl(DMStxtLatitudeSec.Text) > 0)) Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "90"), "Coordinates",
                                     MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Return False
                 End If
                 ' DMS minutes are whole numbers, so the upper bound is 59 rather than the "<60"
                 ' used for the decimal seconds below.
-                If CInt(DMStxtLatitudeMin.Text) < 0 Or CInt(DMStxtLatitudeMin.Text) > 59 Then
+                If CDbl(DMStxtLatitudeMin.Text) <> Math.Truncate(CDbl(DMStxtLatitudeMin.Text)) Or CInt(DMStxtLatitudeMin.Text) < 0 Or CInt(DMStxtLatitudeMin.Text) > 59 Then
                     MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "59"), "Coordinates",
                                     MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Return False
