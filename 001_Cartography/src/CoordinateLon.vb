@@ -357,6 +357,7 @@ Public Class CoordinateLon
                 ' Minutes may hold decimals but must stay below 60, so 59.999 passes and 60 does
                 ' not.
                 If CDbl(DMMtxtLongitudeMin.Text) < 0 Or CDbl(DMMtxtLongitudeMin.Text) >= 60 Then MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "<60"), "Coordinates", MessageBoxButtons.OK, MessageBoxIcon.Error) : ValidateFields = False : Exit Function
+                If CInt(DMMtxtLongitudeDeg.Text) = 180 And CDbl(DMMtxtLongitudeMin.Text) > 0 Then MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "180"), "Coordinates", MessageBoxButtons.OK, MessageBoxIcon.Error) : ValidateFields = False : Exit Function
             Case 2
                 If DMStxtLongitudeDeg.Text = "" And DMStxtLongitudeMin.Text = "" And DMStxtLongitudeSec.Text = "" Then BlankDeg() : BlankDMM() : BlankRad() : Exit Function
 
@@ -367,8 +368,9 @@ Public Class CoordinateLon
                 If CInt(DMStxtLongitudeDeg.Text) < 0 Or CInt(DMStxtLongitudeDeg.Text) > 180 Then MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "180"), "Coordinates", MessageBoxButtons.OK, MessageBoxIcon.Error) : ValidateFields = False : Exit Function
                 ' In DMS, minutes are whole numbers from 0 to 59, and only seconds may carry
                 ' decimals.
-                If CInt(DMStxtLongitudeMin.Text) < 0 Or CInt(DMStxtLongitudeMin.Text) > 59 Then MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "59"), "Coordinates", MessageBoxButtons.OK, MessageBoxIcon.Error) : ValidateFields = False : Exit Function
+                If CDbl(DMStxtLongitudeMin.Text) <> Math.Truncate(CDbl(DMStxtLongitudeMin.Text)) Or CInt(DMStxtLongitudeMin.Text) < 0 Or CInt(DMStxtLongitudeMin.Text) > 59 Then MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "59"), "Coordinates", MessageBoxButtons.OK, MessageBoxIcon.Error) : ValidateFields = False : Exit Function
                 If CDbl(DMStxtLongitudeSec.Text) < 0 Or CDbl(DMStxtLongitudeSec.Text) >= 60 Then MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "<60"), "Coordinates", MessageBoxButtons.OK, MessageBoxIcon.Error) : ValidateFields = False : Exit Function
+                If CInt(DMStxtLongitudeDeg.Text) = 180 And (CInt(DMStxtLongitudeMin.Text) > 0 Or CDbl(DMStxtLongitudeSec.Text) > 0) Then MessageBox.Show(My.Resources.Messages.RangeValue.Replace("{0}", "0").Replace("{1}", "180"), "Coordinates", MessageBoxButtons.OK, MessageBoxIcon.Error) : ValidateFields = False : Exit Function
             Case 3
                 If RadtxtLongitudeRad.Text = "" Then BlankDeg() : BlankDMM() : BlankDMS() : Exit Function
                 If RadtxtLongitudeRad.Text = "" Then RadtxtLongitudeRad.Text = "0"
