@@ -147,6 +147,7 @@ Public Module Functions
                             AuxMet(k, i) = Temp
                         Next
                         Det = -Det
+                        SignVar = True
                     End If
                 Loop Until SignVar
             End If
@@ -212,7 +213,7 @@ Public Module Functions
         Else
             ' When MinDeg > MaxDeg the range wraps through north. For example, 350 to 10 accepts
             ' 355 and 5.
-            Return (Degrees >= MinDeg And Degrees <= 359) Or (Degrees >= 0 And Degrees <= MaxDeg)
+            Return (Degrees >= MinDeg And Degrees < 360) Or (Degrees >= 0 And Degrees <= MaxDeg)
         End If
 
     End Function
@@ -1416,7 +1417,7 @@ NextPoint:
             SQLitename = SQLitename & (Format(1, StrDup(nameMaxLen - (SQLitename.Length), "0")))
         Else
             i = 0 ' count of trailing digits
-            For j = SQLitename.Length To 0 Step -1
+            For j = SQLitename.Length To 1 Step -1
                 If Not IsNumeric(Mid(SQLitename, j, 1)) Then Exit For
                 i = i + 1
             Next
