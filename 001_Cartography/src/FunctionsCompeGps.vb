@@ -87,6 +87,7 @@ Public Module FunctionsCompeGps
             ' The outer reader wraps only the base stream, so text is decoded with the system
             ' default ANSI code page.
             Dim filereader As New StreamReader(New StreamReader(filestream).BaseStream, System.Text.Encoding.Default)
+            Try
             Dim line As Integer = -1
             Do While filereader.Peek >= 0
 
@@ -222,11 +223,13 @@ Public Module FunctionsCompeGps
 
             Loop
 
+            Finally
             filereader.Close()
             filestream.Close()
 
             filereader.Dispose()
             filestream.Dispose()
+            End Try
 
         End Sub
 
@@ -371,7 +374,7 @@ Public Module FunctionsCompeGps
                     CompeProjFalseEasting = 700000
                     CompeProjFalseNorthing = 6600000
                     CompeProjCenterLon = 3
-                    CompeProjCenterLat = 46.3
+                    CompeProjCenterLat = 46.5
                     CompeProjFirstStdLat = 49
                     CompeProjSecondStdLat = 44
 
