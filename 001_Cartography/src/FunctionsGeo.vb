@@ -35,7 +35,7 @@ Public Module FunctionsGeo
     ''' </summary>
     Public Function Geocoding(ByVal PlaceText As String) As GeocodingOutput
         Dim result As New GeocodingOutput
-        Dim urlGeocoding As String = cUrlGeocoding.Replace("@ADDR@", PlaceText)
+        Dim urlGeocoding As String = cUrlGeocoding.Replace("@ADDR@", System.Uri.EscapeDataString(If(PlaceText, "")))
         Dim pageHtml As String = ""
 
         Try
