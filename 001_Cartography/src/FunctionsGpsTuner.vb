@@ -36,6 +36,8 @@ Public Module FunctionsGpsTuner
         Public Sub ReadFile(ByVal FileGpsTuner As String)
             Dim fsReader1 As New System.IO.FileStream(FileGpsTuner, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             Dim srReader1 As New System.IO.StreamReader(New System.IO.StreamReader(fsReader1).BaseStream, System.Text.Encoding.Default)
+            Try
+            GpsTunerGrefPntCollection = Nothing
 
             Dim recNumber As Integer = -1
             ' Holds Int32.MaxValue until the Border line is seen, so every line after the header
@@ -102,8 +104,10 @@ Public Module FunctionsGpsTuner
                 End Select
             Loop
 
+            Finally
             srReader1.Close()
             fsReader1.Close()
+            End Try
         End Sub
 
         ''' <summary>
