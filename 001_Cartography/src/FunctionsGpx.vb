@@ -200,7 +200,7 @@ Public Module FunctionsGpx
                 ' Zero-padding to 20 digits makes the string sort in Array.Sort match numeric
                 ' order for non-negative names: 2 and 10 become "…02" and "…10", so 2 sorts first
                 ' instead of after 10.
-                newniqid(uniquenum) = Format(CInt(gpx.wptCollection(i).name), "00000000000000000000")
+                newniqid(uniquenum) = Format(CDbl(gpx.wptCollection(i).name), "00000000000000000000")
             End If
         Next
         ' Route points are counted alongside waypoints, so a new waypoint number collides with
@@ -210,7 +210,7 @@ Public Module FunctionsGpx
                 If IsNumeric(gpx.rteCollection(i).rteptCollection(j).name) Then
                     uniquenum = uniquenum + 1
                     ReDim Preserve newniqid(uniquenum)
-                    newniqid(uniquenum) = Format(CInt(gpx.rteCollection(i).rteptCollection(j).name), "00000000000000000000")
+                    newniqid(uniquenum) = Format(CDbl(gpx.rteCollection(i).rteptCollection(j).name), "00000000000000000000")
                 End If
             Next
         Next
@@ -221,7 +221,7 @@ Public Module FunctionsGpx
         ' Walk the sorted numbers and stop at the first gap. Names 1, 2, 4 give 3. Names 2, 3 give
         ' 1, because 2 is already above 1. Duplicates are harmless: 1, 1, 2 give 3.
         For i = 0 To newniqid.Length - 1
-            If CInt(newniqid(i)) > newwptname Then Exit For
+            If CDbl(newniqid(i)) > newwptname Then Exit For
             newwptname = CInt(newniqid(i)) + 1
         Next
         Return newwptname
@@ -238,14 +238,14 @@ Public Module FunctionsGpx
             If IsNumeric(gpx.rteCollection(i).name) Then
                 uniquenum = uniquenum + 1
                 ReDim Preserve newniqid(uniquenum)
-                newniqid(uniquenum) = Format(CInt(gpx.rteCollection(i).name), "00000000000000000000")
+                newniqid(uniquenum) = Format(CDbl(gpx.rteCollection(i).name), "00000000000000000000")
             End If
         Next
         If IsNothing(newniqid) Then Return 1
         Array.Sort(newniqid)
         newrtename = 1
         For i = 0 To newniqid.Length - 1
-            If CInt(newniqid(i)) > newrtename Then Exit For
+            If CDbl(newniqid(i)) > newrtename Then Exit For
             newrtename = CInt(newniqid(i)) + 1
         Next
         Return newrtename
@@ -262,14 +262,14 @@ Public Module FunctionsGpx
             If IsNumeric(gpx.trkCollection(i).name) Then
                 uniquenum = uniquenum + 1
                 ReDim Preserve newniqid(uniquenum)
-                newniqid(uniquenum) = Format(CInt(gpx.trkCollection(i).name), "00000000000000000000")
+                newniqid(uniquenum) = Format(CDbl(gpx.trkCollection(i).name), "00000000000000000000")
             End If
         Next
         If IsNothing(newniqid) Then Return 1
         Array.Sort(newniqid)
         newtrkname = 1
         For i = 0 To newniqid.Length - 1
-            If CInt(newniqid(i)) > newtrkname Then Exit For
+            If CDbl(newniqid(i)) > newtrkname Then Exit For
             newtrkname = CInt(newniqid(i)) + 1
         Next
         Return newtrkname
