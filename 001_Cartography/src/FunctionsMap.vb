@@ -438,13 +438,13 @@ Public Module FunctionsMap
         ' Slave grid
         '-----------
         If Not (IsNothing(lMap.altGrid)) Then
-            If lMap.altGrid.pnorthIncrementSpecified Or lMap.altGrid.pnorthIncrementSpecified Then
+            If lMap.altGrid.peastIncrementSpecified Or lMap.altGrid.pnorthIncrementSpecified Then
 
                 linfo = linfo & ControlChars.CrLf
                 linfo = linfo & My.Resources.Messages.MapAltGrid & ControlChars.CrLf
 
                 ' Alternate grid
-                If lMap.altGrid.pnorthIncrementSpecified Then
+                If lMap.altGrid.peastIncrementSpecified Then
                     linfo = linfo & ctabs & My.Resources.Messages.MapEast & ": " & lMap.altGrid.eastIncrement.ToString(App.AppCultureInfo) & My.Resources.Messages.MapMeters & ControlChars.CrLf
                 End If
                 If lMap.altGrid.pnorthIncrementSpecified Then
