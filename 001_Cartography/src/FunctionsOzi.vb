@@ -38,6 +38,7 @@ Public Module FunctionsOzi
             Dim o As FileStream = New FileStream(Filename, FileMode.Open, FileAccess.Read)
             ' Text is decoded with the system default code page, not UTF-8.
             Dim sr As StreamReader = New StreamReader(New StreamReader(o).BaseStream, System.Text.Encoding.Default)
+            Try
             Dim i As Integer = -1
             ' These locals shadow the bound fields and start at the opposite extremes so the first
             ' MMPLL corner always replaces them; if the file has no MMPLL line, the fields end up
@@ -151,8 +152,10 @@ Public Module FunctionsOzi
             ' Runs only after every line is read, since UTM needs the first calibration point and
             ' Lambert needs the standard parallels from the Projection Setup line.
             ImpostaProiezioni()
+            Finally
             sr.Close() : o.Close()
             sr.Dispose() : o.Dispose()
+            End Try
         End Sub
         ''' <summary>
         ''' Maps the file's datum names to the application's names; any name not listed returns
