@@ -47,7 +47,9 @@ Module FunctionsTop
         m = Nothing
 
         For i As Integer = 0 To top.toponymCollection.Count - 1
-            If IsNumeric(top.toponymCollection(i).name) Then
+            If IsNumeric(top.toponymCollection(i).name) AndAlso _
+                Math.Round(CDbl(top.toponymCollection(i).name)) >= Integer.MinValue AndAlso _
+                Math.Round(CDbl(top.toponymCollection(i).name)) <= Integer.MaxValue Then
                 n += 1
                 ReDim Preserve m(n)
                 ' Zero-padding to a fixed width makes the string sort below match numeric order
