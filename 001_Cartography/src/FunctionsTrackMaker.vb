@@ -55,6 +55,7 @@ Public Module FunctionsTrackMaker
             ' Binary mode reads each structure field by field, in declaration order, with no
             ' record length.
             FileOpen(ff, Filename, OpenMode.Binary, OpenAccess.Read)
+            Try
 
             Me.Header = New headerType
             FileGet(ff, Me.Header)
@@ -147,6 +148,10 @@ Public Module FunctionsTrackMaker
                     Next
                 End If
             End If
+            Catch
+                FileClose(ff)
+                Throw
+            End Try
             FileClose(ff)
 
             ' This must run after the images are loaded, because several grids take their central
@@ -187,6 +192,7 @@ Public Module FunctionsTrackMaker
                     ' Cases 4, 7, 11, 13 and 14 set only GridName. ProjectionName stays empty and
                     ' the Grids values stay as read from the file.
                     Me.Grids.falseeast = 500000
+                    If Me.Header.n_maps > 0 Then
                     ' UTM false northing is 0 in the northern hemisphere and 10,000,000 in the
                     ' southern. The sign of the top edge of the first image decides which one
                     ' applies.
@@ -201,6 +207,7 @@ Public Module FunctionsTrackMaker
                     ' The central meridian is the middle of the zone: (zone - 31) * 6 + 3. Zone 32
                     ' gives 9, and zone 30 gives -3.
                     Me.Grids.origin = CDec((zona - Int(30.0) - 1) * cZoneDeg + Int(3.0))
+                    End If
                     ' This is the UTM scale factor on the central meridian.
                     Me.Grids.scale1 = 0.9996
                 Case 1 'Custom
@@ -259,7 +266,7 @@ Public Module FunctionsTrackMaker
                     ' This rounds the longitude toward zero to an even number and adds 1, so
                     ' meridians fall on odd degrees. For example, 12.3 gives 6 * 2 + 1 = 13, and
                     ' -7.5 gives -3 * 2 + 1 = -5.
-                    Me.Grids.origin = Truncate(Me.Images(0).gposx / 2) * 2 + 1
+                    If Me.Header.n_maps > 0 Then Me.Grids.origin = Truncate(Me.Images(0).gposx / 2) * 2 + 1
                     Me.Grids.scale1 = 0.9999995
                 Case 10
                     Me.GridName = "LTM (Reserved for GTM PRO)"
@@ -268,7 +275,7 @@ Public Module FunctionsTrackMaker
                     Me.Grids.falsenorthing = 5000000
                     ' This truncates the longitude toward zero and adds half a degree. For
                     ' example, 12.3 gives 12.5, and -7.5 gives -6.5.
-                    Me.Grids.origin = Truncate(Me.Images(0).gposx) + 0.5
+                    If Me.Header.n_maps > 0 Then Me.Grids.origin = Truncate(Me.Images(0).gposx) + 0.5
                     Me.Grids.scale1 = 0.9999995
                 Case 11
                     Me.GridName = "Grid of Colombia (Reserved to GTM PRO)"
