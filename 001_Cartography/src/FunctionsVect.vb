@@ -1196,7 +1196,7 @@ Public Module FunctionsVect
       ' so an exception from the body propagates unchanged.
       Try
         If fieldAttrib.labelField <> "" Then
-          dtrd.Close()
+          If Not IsNothing(dtrd) Then dtrd.Close()
           conn.Close()
         End If
         streamInp.Close()
@@ -1304,6 +1304,7 @@ Public Module FunctionsVect
     ' The work is done on a converted copy, so the map itself is not changed. The copy's bounds
     ' are in the output system, and they are the ones written into the headers.
     newVect = VectConvertCoord(map.vect, datumMap, map.proj, coordSystem)
+    Try
     'Apre la connessione al file dbf
     conn.ConnectionString = cConnStr.Replace("<dir>", dirShp)
     ' One connection serves every table created in dirShp during the save.
@@ -1820,8 +1821,20 @@ Public Module FunctionsVect
         fileOutpShxStr.Close()
       End If
     Next
-    'Chiude la connessione al file dbf
-    conn.Close()
+    Finally
+      Try
+        If Not IsNothing(streamOutpShp) Then streamOutpShp.Close()
+        If Not IsNothing(fileOutpShpStr) Then fileOutpShpStr.Close()
+      Catch ex As Exception
+      End Try
+      Try
+        If Not IsNothing(streamOutpShx) Then streamOutpShx.Close()
+        If Not IsNothing(fileOutpShxStr) Then fileOutpShxStr.Close()
+      Catch ex As Exception
+      End Try
+      'Chiude la connessione al file dbf
+      conn.Close()
+    End Try
   End Sub
 
   ''' <summary>
@@ -2666,6 +2679,7 @@ Public Module FunctionsVect
       geoCoordInp = cartMeters.ProjectionInverse(datumInp, projectionInp)
     End If
     'Trasforma dal datum di input a quello di output
+    If IsNothing(geoCoordInp) Then Return Nothing
     If datumOut.name = datumInp.name Then
       ' Datums are matched by name. With equal names the geographic coordinates pass through
       ' without ConvDatum.
