@@ -122,9 +122,9 @@ Public Module PjOrthographic
 
             delY = CosZee - SinLON * Math.Sin(Latitude)
 
-            ' Atan2 copes with a zero second argument. The update is skipped only when both delY
-            ' and Easting are within 1e-10 of zero, which keeps the earlier longitude.
-            If (Math.Abs(delY) >= 1.0E-10) Or (Math.Abs(Easting) >= 1.0E-10) Then
+            ' Atan2 copes with a zero second argument. The update is skipped in the polar aspect, or
+            ' when both delY and Easting are within 1e-10 of zero, which keeps the earlier longitude.
+            If Math.Abs(Math.Abs(LatitudeZero) - Math.PI / 2) > 1.0E-10 And ((Math.Abs(delY) >= 1.0E-10) Or (Math.Abs(Easting) >= 1.0E-10)) Then
                 ' 2.22
                 Longitude = AdjustRad(LongZero + Math.Atan2(Easting * SinZee * CosLON, delY * AbsX), Math.PI)
             End If
