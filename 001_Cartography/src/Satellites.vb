@@ -100,8 +100,11 @@ Public Class Satellites
                 Dim outerRec As New Rectangle(cMargine, cMargine, NewRadius * 2, NewRadius * 2)
                 gp.AddArc(outerRec, 0, 360)
                 gp.CloseFigure()
-                .FillPath(New SolidBrush(_ringColor), gp)
-                .DrawPath(New Pen(Color.Black, 1), gp)
+                Dim ringBrush As New SolidBrush(_ringColor)
+                .FillPath(ringBrush, gp)
+                ringBrush.Dispose()
+                .DrawPath(Pens.Black, gp)
+                gp.Dispose()
                 'Disegno il cerchio interno
                 Dim gpHead As New Drawing2D.GraphicsPath
                 ' Half the outer radius, which under the cosine mapping is where a 60° elevation
@@ -109,13 +112,15 @@ Public Class Satellites
                 Dim headRec As New Rectangle(cMargine + NewRadius / 2, cMargine + NewRadius / 2, NewRadius, NewRadius)
                 gpHead.AddArc(headRec, 0, 360)
                 gpHead.CloseFigure()
-                .DrawPath(New Pen(Color.Black, 1), gpHead)
+                .DrawPath(Pens.Black, gpHead)
+                gpHead.Dispose()
                 'Disegno le 8 righe: una linea ogni 45°
                 For ang As Integer = 0 To 350 Step 45
                     Dim mtx As New Matrix
                     mtx.RotateAt(ang, New PointF(OperationsRadius, OperationsRadius))
                     .Transform = mtx
                     .DrawLine(Pens.Black, OperationsRadius, cMargine, OperationsRadius, OperationsRadius)
+                    mtx.Dispose()
                 Next
                 ' Without the reset, the letters and satellites would be drawn under the last 315°
                 ' rotation.
@@ -135,6 +140,11 @@ Public Class Satellites
                 .DrawString("S", fontNESW, Brushes.Black, xS, yS)
                 .DrawString("W", fontNESW, Brushes.Black, xW, yW)
                 'Creazione array grafica
+                If mArea IsNot Nothing Then
+                    For Each oldArea As GraphicsPath In mArea
+                        If oldArea IsNot Nothing Then oldArea.Dispose()
+                    Next
+                End If
                 Erase mArea
                 If IsNothing(mSatellites) OrElse mSatellites.NumChannels <= 0 Then Exit Try
                 ReDim mArea(0 To mSatellites.NumChannels - 1)
@@ -160,11 +170,12 @@ Public Class Satellites
                     gpS.CloseFigure()
                     ' Unused satellites are grey whatever their SNR; used ones are red up to 10,
                     ' yellow from 11 to 20, green above 20.
-                    If Not mSatellites.Used(i) Then .FillPath(New SolidBrush(Color.LightGray), gpS) Else _
-                    If mSatellites.SignalToNoiseRatio(i) <= 10 Then .FillPath(New SolidBrush(Color.Red), gpS) Else _
-                    If mSatellites.SignalToNoiseRatio(i) > 10 And mSatellites.SignalToNoiseRatio(i) <= 20 Then .FillPath(New SolidBrush(Color.Yellow), gpS) Else _
-                    .FillPath(New SolidBrush(Color.LightGreen), gpS)
-                    .DrawPath(New Pen(Color.Black, 1), gpS)
+                    If Not mSatellites.Used(i) Then .FillPath(Brushes.LightGray, gpS) Else _
+                    If mSatellites.SignalToNoiseRatio(i) <= 10 Then .FillPath(Brushes.Red, gpS) Else _
+                    If mSatellites.SignalToNoiseRatio(i) > 10 And mSatellites.SignalToNoiseRatio(i) <= 20 Then .FillPath(Brushes.Yellow, gpS) Else _
+                    .FillPath(Brushes.LightGreen, gpS)
+                    .DrawPath(Pens.Black, gpS)
+                    gpS.Dispose()
                     'Disegno il nome del pallino
                     .DrawString(Format(mSatellites.PseudoRandomCode(i), "00"), fontSat, Brushes.Black, px - cCircleSat + 1, py - cCircleSat + 1)
                     ' The hit area is the square around the dot, so its corners also show the tip.
@@ -221,10 +232,10 @@ Public Class Satellites
                     lblTip.Location = New System.Drawing.Point(xTip, yTip)
                     'Setto la proprietà di visibilità
                     lblTip.Visible = True
-                    ' Leaving here ends the loop, so later channels that miss the pointer cannot
-                    ' hide the tip just shown.
-                    Exit Sub
                 End If
+                ' Leaving here ends the loop, so later channels that miss the pointer cannot
+                ' hide the tip just shown.
+                Exit Sub
             Else
                 'Sono fuori dallo spazio ridisegnato. La tip
                 'sarà visibile quando lo spazio si inizializza al successivo 
