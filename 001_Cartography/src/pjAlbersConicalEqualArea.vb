@@ -111,7 +111,7 @@ Public Module PjAlbersConicalEqualArea
             ' f is the radius at the origin. Math.Atan returns only (-pi/2, pi/2), and dE = 0 with
             ' dN = f gives 0/0, which is NaN.
             theta = Math.Atan(dE / (f - dN))
-            rho = (dE ^ 2 + (f - dN) ^ 2) ^ 0.5
+            rho = (dE ^ 2 + (f - dN) ^ 2) ^ 0.5 / Projection.scaleY
 
             q3 = (q - ((rho ^ 2) * (n ^ 2) / (Datum.rMajor ^ 2))) / n
             ' The divisor is q at the pole. A q3 outside its range makes Asin return NaN and the
