@@ -122,9 +122,9 @@ Public Module PjCassiniSoldner
             Dim X1 As Double = D
             Dim T1D3 As Double = T1 * (D ^ 3) / 3
             Dim T1SqD5_15 As Double = (1 + 3 * T1) * T1 * (D ^ 5) / 15
-            Lon = centerLon + (X1 - T1D3 + T1SqD5_15) / Math.Cos(phi1)      ' using a French Gov document
+            Lon = Functions.AdjustRad(centerLon + (X1 - T1D3 + T1SqD5_15) / Math.Cos(phi1), Math.PI)      ' using a French Gov document
 
-            ' A longitude beyond plus or minus pi is rejected as Nothing and is not wrapped.
+            ' The longitude is wrapped into plus or minus pi, as in the forward function.
             If Math.Abs(Lon) > Math.PI Then Return Nothing
 
             Z = CartPoint.Z
