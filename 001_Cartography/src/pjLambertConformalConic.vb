@@ -53,7 +53,7 @@ Public Module PjLambertConformalConic
             ' maps to northing 0.
             Y2 = datum.rMajor * El * (t2 ^ n) * Projection.scaleY
 
-            S2 = n * (GeoPoint.Longitude - centerLon)
+            S2 = n * Math.IEEERemainder(GeoPoint.Longitude - centerLon, 2 * Math.PI)
             E = X2 * Math.Sin(S2)
             ' E holds the easting and X the northing, and they are returned in that order.
             X = Y2 - (X2 * Math.Cos(S2))
