@@ -59,7 +59,7 @@ Public Module PjLambertConformalConic2SP
             ' to (0, 0) before the false values are added.
             a2 = datum.rMajor * El * (t2 ^ n) * Projection.scaleY
 
-            dLon = n * (GeoPoint.Longitude - centerLon)
+            dLon = n * Math.IEEERemainder(GeoPoint.Longitude - centerLon, 2 * Math.PI)
 
             X = a1 * Math.Sin(dLon)
             ' Only scaleY is applied, through a1 and a2, and it scales both axes.
