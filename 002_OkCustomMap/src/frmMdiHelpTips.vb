@@ -107,10 +107,11 @@ Friend Class frmMdiHelpTips
 
     Private Sub Pnltop_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlTop.Paint
         Try
-            Dim pBitmap As Drawing.Bitmap = My.Resources.Immagini.tipsoftheday
-            ' With no color given, the bottom-left pixel's color becomes transparent.
-            pBitmap.MakeTransparent()
-            e.Graphics.DrawImage(pBitmap, 10, 15)
+            Using pBitmap As Drawing.Bitmap = My.Resources.Immagini.tipsoftheday
+                ' With no color given, the bottom-left pixel's color becomes transparent.
+                pBitmap.MakeTransparent()
+                e.Graphics.DrawImage(pBitmap, 10, 15)
+            End Using
         Catch excp As Exception
             Dim errMsg As New ErrorMessage(excp)
             FatalError(errMsg)
