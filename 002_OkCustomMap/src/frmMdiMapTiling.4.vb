@@ -67,7 +67,7 @@ Partial Friend Class frmMdiMapTiling
             lXmlDocument = lXml.CreateElement("Document")
             lXmlKml.AppendChild(lXmlDocument)
 
-            lXmlName = lXml.CreateElement("Name")
+            lXmlName = lXml.CreateElement("name")
             lXmlName.AppendChild(lXml.CreateTextNode("BelriFen"))
             lXmlDocument.AppendChild(lXmlName)
 
@@ -169,19 +169,24 @@ Partial Friend Class frmMdiMapTiling
                         lImg = New ImgFreeimage(lTempFileJpg)
                     Catch ex As Exception
                         MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        mStatus = StatusType.Inactive
                         Exit Sub
                     End Try
 
-                    lImg.Rescale(trkImgScale.Value, lImageFilter)
                     Try
+                        lImg.Rescale(trkImgScale.Value, lImageFilter)
                         If Not lImg.Save(lFilenameImg, Convert.ToInt32(numJpegQuality.Value)) Then
                             Me.Cursor = Cursors.Default
                             MessageBox.Show(My.Resources.Messages.UnableSaveImage, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            lImg.Dispose()
+                            mStatus = StatusType.Inactive
                             Exit Sub
                         End If
                     Catch ex As Exception
                         Me.Cursor = Cursors.Default
                         MessageBox.Show(My.Resources.Messages.UnableSaveImage, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        lImg.Dispose()
+                        mStatus = StatusType.Inactive
                         Exit Sub
                     End Try
                     lImg.Dispose()
@@ -270,7 +275,7 @@ Partial Friend Class frmMdiMapTiling
                     lXmlGroundOverlay.AppendChild(lXmlColor)
 
                     Dim lXmlDescription As XmlElement
-                    lXmlDescription = lXml.CreateElement("Description")
+                    lXmlDescription = lXml.CreateElement("description")
                     lXmlDescription.AppendChild(lXml.CreateTextNode(mMap.metadata.desc))
                     lXmlGroundOverlay.AppendChild(lXmlDescription)
 
