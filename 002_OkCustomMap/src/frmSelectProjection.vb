@@ -116,8 +116,9 @@ Friend Class frmSelectProjection
             ' Stores the current choice in gTmpProjection before the parameter dialog opens.
             AcceptData()
 
-            Dim frm As New frmSelectProjectionParam
-            frm.ShowDialog()
+            Using frm As New frmSelectProjectionParam
+                frm.ShowDialog()
+            End Using
         Catch ex As Exception
             Dim myErr As New WinForm.ErrorMessage(ex)
             FatalError(myErr)
