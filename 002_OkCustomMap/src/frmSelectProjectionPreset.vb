@@ -108,7 +108,7 @@ Friend Class frmSelectProjectionPreset
                 ' only ever see a preset name or "Customized". Setting Text on a drop-down list
                 ' selects the matching item. That raises SelectedIndexChanged, which overrides the
                 ' Next/End visibility set in Load.
-                If IsNothing(gTmpProjectionPredef) = True OrElse gTmpProjectionPredef = "" OrElse gTmpProjectionPredef = "Customized" Then
+                If IsNothing(gTmpProjectionPredef) = True OrElse gTmpProjectionPredef = "" OrElse gTmpProjectionPredef = "Customized" OrElse Not .Items.Contains(gTmpProjectionPredef) Then
                     .Text = My.Resources.Messages.ComboUserData
                     gTmpProjectionPredef = "Customized"
                 Else
