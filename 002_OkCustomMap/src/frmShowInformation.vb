@@ -89,7 +89,7 @@ Class frmShowInformation
         Try
             Clipboard.Clear()
             ' Copies the whole text, regardless of any selection in the box.
-            Clipboard.SetText(Me.txtInfo.Text)
+            If Me.txtInfo.Text.Length > 0 Then Clipboard.SetText(Me.txtInfo.Text)
         Catch ex As Exception
             Dim em As New ErrorMessage(ex)
             FatalError(em)
