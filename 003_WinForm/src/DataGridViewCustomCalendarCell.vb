@@ -74,10 +74,12 @@ Public Class DataGridViewCustomCalendarCell
         MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, cellState, value, formattedValue, errorText, cellStyle, advancedBorderStyle, DataGridViewPaintParts.ContentBackground Or DataGridViewPaintParts.ContentForeground Or DataGridViewPaintParts.Background Or DataGridViewPaintParts.Focus Or DataGridViewPaintParts.Border Or DataGridViewPaintParts.SelectionBackground)
 
         'é‚£å€‹å€’ä¸‰è§’å½¢è¦åœ¨é€™ç•«ï¼Œä¸ç„¶æœƒè¢«è“‹æŽ‰
-        graphics.DrawImage(My.Resources.combo, New Point(cellBounds.X + cellBounds.Width - My.Resources.combo.Width - 3, cellBounds.Y + 2))
-        ' As in the combo cell, the error icon is painted on its own, shifted left by the arrow
-        ' width plus 3 px so it sits beside the arrow.
-        graphics.TranslateTransform(0 - My.Resources.combo.Width - 3, 0)
+        Using imgCombo As System.Drawing.Image = My.Resources.combo
+            graphics.DrawImage(imgCombo, New Point(cellBounds.X + cellBounds.Width - imgCombo.Width - 3, cellBounds.Y + 2))
+            ' As in the combo cell, the error icon is painted on its own, shifted left by the arrow
+            ' width plus 3 px so it sits beside the arrow.
+            graphics.TranslateTransform(0 - imgCombo.Width - 3, 0)
+        End Using
         MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, cellState, value, formattedValue, errorText, cellStyle, advancedBorderStyle, DataGridViewPaintParts.ErrorIcon)
         graphics.ResetTransform()
 
