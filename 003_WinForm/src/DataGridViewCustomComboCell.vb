@@ -12,9 +12,9 @@ Public Class DataGridViewCustomComboColumn
             Return MyBase.CellTemplate
         End Get
         Set(ByVal value As DataGridViewCell)
-            ' Accepts Nothing, or a cell whose type DataGridViewCustomComboCell can be assigned
-            ' to, that is, the class itself or one of its base types. Any other type throws.
-            If value IsNot Nothing AndAlso Not value.GetType().IsAssignableFrom(GetType(DataGridViewCustomComboCell)) Then
+            ' Accepts Nothing, or a cell whose type can be assigned to DataGridViewCustomComboCell,
+            ' that is, the class itself or one of its subclasses. Any other type throws.
+            If value IsNot Nothing AndAlso Not GetType(DataGridViewCustomComboCell).IsAssignableFrom(value.GetType()) Then
                 Throw (New InvalidCastException("Must be a DataGridViewCustomComboCell"))
             End If
             MyBase.CellTemplate = value
@@ -100,11 +100,13 @@ Public Class DataGridViewCustomComboCell
         MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, cellState, value, formattedValue, errorText, cellStyle, advancedBorderStyle, DataGridViewPaintParts.ContentBackground Or DataGridViewPaintParts.ContentForeground Or DataGridViewPaintParts.Background Or DataGridViewPaintParts.Focus Or DataGridViewPaintParts.Border Or DataGridViewPaintParts.SelectionBackground)
 
         'é‚£å€‹å€’ä¸‰è§’å½¢è¦åœ¨é€™ç•«ï¼Œä¸ç„¶æœƒè¢«è“‹æŽ‰
-        graphics.DrawImage(My.Resources.combo, New Point(cellBounds.X + cellBounds.Width - My.Resources.combo.Width - 3, cellBounds.Y + 2))
+        Using arrow As System.Drawing.Image = My.Resources.combo
+        graphics.DrawImage(arrow, New Point(cellBounds.X + cellBounds.Width - arrow.Width - 3, cellBounds.Y + 2))
         ' The arrow sits 3 px in from the right edge and 2 px down. Shifting left by its width
         ' plus 3 puts the error icon beside it. For example, with cell X=100, Width=120 and a 16
         ' px arrow, the arrow is at X=201 and the icon moves 19 px left.
-        graphics.TranslateTransform(0 - My.Resources.combo.Width - 3, 0)
+        graphics.TranslateTransform(0 - arrow.Width - 3, 0)
+        End Using
         MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, cellState, value, formattedValue, errorText, cellStyle, advancedBorderStyle, DataGridViewPaintParts.ErrorIcon)
         ' This clears the whole transform, so any transform set before Paint is dropped too.
         graphics.ResetTransform()
