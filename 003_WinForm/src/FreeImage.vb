@@ -26,6 +26,7 @@ Public Class ImgFreeimage
             ' A loaded image with zero width or height counts as invalid.
             If FreeImageAPI.FreeImage.GetWidth(mImage) = 0 Or FreeImageAPI.FreeImage.GetHeight(mImage) = 0 Then
                 UnloadImage(mImage)
+                mImage = Nothing
                 Throw New Exception(My.Resources.Messages.InvalidImage.Replace("{0}", filename))
             End If
         Catch ex As Exception
@@ -83,7 +84,9 @@ Public Class ImgFreeimage
   End Function
     <System.ComponentModel.Description("Imposta una porzione dell'immagine")>
   Public Function SetBitmap(ByVal bitmap As Bitmap, ByVal srcRect As Rectangle, ByVal destPoint As Point, Optional ByVal alpha As Integer = 256) As Boolean
-    Dim fi As FIBITMAP = FreeImageAPI.FreeImage.CreateFromBitmap(bitmap.Clone(srcRect, System.Drawing.Imaging.PixelFormat.Format32bppPArgb))
+    Dim srcBitmap As Bitmap = bitmap.Clone(srcRect, System.Drawing.Imaging.PixelFormat.Format32bppPArgb)
+    Dim fi As FIBITMAP = FreeImageAPI.FreeImage.CreateFromBitmap(srcBitmap)
+    srcBitmap.Dispose()
     Dim bpp As UInteger = FreeImageAPI.FreeImage.GetBPP(fi)
     Dim bppTo As UInteger = FreeImageAPI.FreeImage.GetBPP(mImage)
     ' The source is always 32 bpp after the Clone above. It is converted only when the target is
@@ -93,20 +96,20 @@ Public Class ImgFreeimage
             Case 1
                 ' For 1, 4 and 8 bpp targets the source goes to grey first, so its indices match
                 ' the grey palettes set when images are created.
-                fi = FreeImageAPI.FreeImage.ConvertToGreyscale(fi)
-                fi = FreeImageAPI.FreeImage.ConvertColorDepth(fi, FREE_IMAGE_COLOR_DEPTH.FICD_01_BPP)
+                fi = ReplaceImage(fi, FreeImageAPI.FreeImage.ConvertToGreyscale(fi))
+                fi = ReplaceImage(fi, FreeImageAPI.FreeImage.ConvertColorDepth(fi, FREE_IMAGE_COLOR_DEPTH.FICD_01_BPP))
             Case 4
-                fi = FreeImageAPI.FreeImage.ConvertToGreyscale(fi)
-                fi = FreeImageAPI.FreeImage.ConvertColorDepth(fi, FREE_IMAGE_COLOR_DEPTH.FICD_04_BPP)
+                fi = ReplaceImage(fi, FreeImageAPI.FreeImage.ConvertToGreyscale(fi))
+                fi = ReplaceImage(fi, FreeImageAPI.FreeImage.ConvertColorDepth(fi, FREE_IMAGE_COLOR_DEPTH.FICD_04_BPP))
             Case 8
-                fi = FreeImageAPI.FreeImage.ConvertToGreyscale(fi)
-                fi = FreeImageAPI.FreeImage.ConvertColorDepth(fi, FREE_IMAGE_COLOR_DEPTH.FICD_08_BPP)
+                fi = ReplaceImage(fi, FreeImageAPI.FreeImage.ConvertToGreyscale(fi))
+                fi = ReplaceImage(fi, FreeImageAPI.FreeImage.ConvertColorDepth(fi, FREE_IMAGE_COLOR_DEPTH.FICD_08_BPP))
             Case 16
-                fi = FreeImageAPI.FreeImage.ConvertColorDepth(fi, FREE_IMAGE_COLOR_DEPTH.FICD_16_BPP)
+                fi = ReplaceImage(fi, FreeImageAPI.FreeImage.ConvertColorDepth(fi, FREE_IMAGE_COLOR_DEPTH.FICD_16_BPP))
             Case 24
-                fi = FreeImageAPI.FreeImage.ConvertColorDepth(fi, FREE_IMAGE_COLOR_DEPTH.FICD_24_BPP)
+                fi = ReplaceImage(fi, FreeImageAPI.FreeImage.ConvertColorDepth(fi, FREE_IMAGE_COLOR_DEPTH.FICD_24_BPP))
             Case 32
-                fi = FreeImageAPI.FreeImage.ConvertColorDepth(fi, FREE_IMAGE_COLOR_DEPTH.FICD_32_BPP)
+                fi = ReplaceImage(fi, FreeImageAPI.FreeImage.ConvertColorDepth(fi, FREE_IMAGE_COLOR_DEPTH.FICD_32_BPP))
             End Select
         End If
     ' The default alpha of 256 is above 255, so the source is copied without blending.
@@ -135,7 +138,7 @@ Public Class ImgFreeimage
         End Select
         ' The scale is a percentage: 800x600 at scale 50 gives 400x300. The division is
         ' floating-point and the result is rounded back to whole pixels.
-        mImage = FreeImageAPI.FreeImage.Rescale(mImage, FreeImageAPI.FreeImage.GetWidth(mImage) * scale / 100, FreeImageAPI.FreeImage.GetHeight(mImage) * scale / 100, filt)
+        mImage = ReplaceImage(mImage, FreeImageAPI.FreeImage.Rescale(mImage, FreeImageAPI.FreeImage.GetWidth(mImage) * scale / 100, FreeImageAPI.FreeImage.GetHeight(mImage) * scale / 100, filt))
     End Sub
     <System.ComponentModel.Description("Restituisce la profondità del colore dell'immagine")>
   Public Function GetBpp() As UInteger
@@ -143,7 +146,7 @@ Public Class ImgFreeimage
   End Function
     <System.ComponentModel.Description("Converte l'immagine in scala di grigi")>
   Public Sub ConvertToGreyscale()
-    mImage = FreeImageAPI.FreeImage.ConvertToGreyscale(mImage)
+    mImage = ReplaceImage(mImage, FreeImageAPI.FreeImage.ConvertToGreyscale(mImage))
   End Sub
 
 #Region " IDisposable Support "
@@ -166,6 +169,11 @@ Public Class ImgFreeimage
         Dispose(True)
         GC.SuppressFinalize(Me)
     End Sub
+
+    Private Function ReplaceImage(ByVal oldImage As FIBITMAP, ByVal newImage As FIBITMAP) As FIBITMAP
+        If Not newImage.Equals(oldImage) Then FreeImageAPI.FreeImage.Unload(oldImage)
+        Return newImage
+    End Function
 
     Private Sub UnloadImage(ByVal lImage As FIBITMAP)
         If Not IsNothing(lImage) Then FreeImageAPI.FreeImage.Unload(lImage)
