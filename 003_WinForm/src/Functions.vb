@@ -20,6 +20,11 @@ Public Module Functions
     Friend fTrue As String
     Friend fFalse As String
 
+    ''' <summary>
+    ''' Qualifier of the current Evaluate call, read by the match callbacks.
+    ''' </summary>
+    Friend fQualif As String
+
 #End Region
 
 #Region " Metodi "
@@ -152,6 +157,7 @@ Public Module Functions
         ' of the latest call. Calls that use different literals must not overlap.
         fTrue = lTrue
         fFalse = lFalse
+        fQualif = qualificatore
 
         ' fTrue and fFalse go into the pattern as regex text, so they must not contain
         ' metacharacters. With the defaults 1 and 0, every boolean is also a number: comparisons
@@ -200,7 +206,10 @@ Public Module Functions
 
         Dim power As Regex = _
             New Regex(qualifOut & _
-                      numArgS & _
+                      spaces & _
+                      "(?<!\d\s*)" & _
+                      numArg & _
+                      spaces & _
                       "(\^)" & _
                       numArgS, RegexOptions.IgnoreCase)
 
@@ -994,18 +1003,18 @@ Public Module Functions
             Case "pi" : Return AddSpaces(Math.PI.ToString)
             Case "e" : Return AddSpaces(Math.E.ToString)
 
-            Case "back" : Return AddQualifier(ControlChars.Back)
-            Case "cr" : Return AddQualifier(ControlChars.Cr)
-            Case "crlf" : Return AddQualifier(ControlChars.CrLf)
-            Case "escape" : Return AddQualifier(Chr(27))
-            Case "formfeed" : Return AddQualifier(ControlChars.FormFeed)
-            Case "lf" : Return AddQualifier(ControlChars.Lf)
-            Case "newline" : Return AddQualifier(ControlChars.NewLine)
-            Case "nullchar" : Return AddQualifier(ControlChars.NullChar)
-            Case "quote" : Return AddQualifier(ControlChars.Quote)
-            Case "space" : Return AddQualifier(" ")
-            Case "tab" : Return AddQualifier(ControlChars.Tab)
-            Case "verticaltab" : Return AddQualifier(ControlChars.VerticalTab)
+            Case "back" : Return AddQualifier(ControlChars.Back, fQualif)
+            Case "cr" : Return AddQualifier(ControlChars.Cr, fQualif)
+            Case "crlf" : Return AddQualifier(ControlChars.CrLf, fQualif)
+            Case "escape" : Return AddQualifier(Chr(27), fQualif)
+            Case "formfeed" : Return AddQualifier(ControlChars.FormFeed, fQualif)
+            Case "lf" : Return AddQualifier(ControlChars.Lf, fQualif)
+            Case "newline" : Return AddQualifier(ControlChars.NewLine, fQualif)
+            Case "nullchar" : Return AddQualifier(ControlChars.NullChar, fQualif)
+            Case "quote" : Return AddQualifier(ControlChars.Quote, fQualif)
+            Case "space" : Return AddQualifier(" ", fQualif)
+            Case "tab" : Return AddQualifier(ControlChars.Tab, fQualif)
+            Case "verticaltab" : Return AddQualifier(ControlChars.VerticalTab, fQualif)
 
             Case Else : Return Nothing
 
@@ -1020,14 +1029,17 @@ Public Module Functions
     ''' </summary>
     Private Function DoStrFunc(ByVal m As Match) As String
 
-        Dim arg1Qualificato As Boolean = BetweenQualifier(m.Groups.Item(2).Value)
-        Dim arg2Qualificato As Boolean = BetweenQualifier(m.Groups.Item(3).Value)
-        Dim arg3Qualificato As Boolean = BetweenQualifier(m.Groups.Item(4).Value)
+        Dim arg1Qualificato As Boolean = BetweenQualifier(m.Groups.Item(2).Value, fQualif)
+        Dim arg2Qualificato As Boolean = BetweenQualifier(m.Groups.Item(3).Value, fQualif)
+        Dim arg3Qualificato As Boolean = BetweenQualifier(m.Groups.Item(4).Value, fQualif)
 
         Dim func As String = m.Groups.Item(1).Value
-        Dim arg1 As String = RemoveQualifier(m.Groups.Item(2).Value)
-        Dim arg2 As String = RemoveQualifier(m.Groups.Item(3).Value)
-        Dim arg3 As String = RemoveQualifier(m.Groups.Item(4).Value)
+        Dim arg1 As String = RemoveQualifier(m.Groups.Item(2).Value, fQualif)
+        Dim arg2 As String = RemoveQualifier(m.Groups.Item(3).Value, fQualif)
+        Dim arg3 As String = RemoveQualifier(m.Groups.Item(4).Value, fQualif)
+
+        ' Inside this function, text results are wrapped in the qualifier of the current call.
+        Dim AddQualifier As Func(Of String, String) = Function(s As String) Functions.AddQualifier(s, fQualif)
 
         Select Case func.ToLower
 
@@ -1098,10 +1110,10 @@ Public Module Functions
                     ' replaced by the character at the same position in the pattern. Separators
                     ' therefore come out exactly as written, for example / in dd/MM/yyyy, even
                     ' where the culture's separator differs. Positions are paired one to one, so
-                    ' this holds only when the output and the pattern have the same length; an
-                    ' output longer than the pattern raises IndexOutOfRangeException.
+                    ' this holds only when the output and the pattern have the same length;
+                    ' output characters past the end of the pattern are kept as formatted.
                     For i As Integer = 0 To date2.Length - 1
-                        If Array.IndexOf(digits, CStr(date2(i)).ToLower) = -1 Then date2(i) = arg1c(i)
+                        If i < arg1c.Length AndAlso Array.IndexOf(digits, CStr(date2(i)).ToLower) = -1 Then date2(i) = arg1c(i)
                     Next
 
                     date1 = date2
@@ -1182,7 +1194,7 @@ Public Module Functions
 
             Case "stringformat"
 
-                Dim args() As String = Nothing
+                Dim args() As String = New String() {}
 
                 ' Group 3 sits in a repeated group, so its Captures hold every argument after the
                 ' format string. For example, stringformat('{0}-{1}','a','b') gives 'a-b'. All
@@ -1191,7 +1203,7 @@ Public Module Functions
 
                     ReDim Preserve args(i)
 
-                    args(i) = RemoveQualifier(m.Groups.Item(3).Captures.Item(i).Value)
+                    args(i) = RemoveQualifier(m.Groups.Item(3).Captures.Item(i).Value, fQualif)
 
                 Next
 
@@ -1320,8 +1332,8 @@ Public Module Functions
 
                 Dim date1 As Date = CDate(arg1)
 
-                ' Gives the DayOfWeek name, such as Monday, unquoted.
-                Return AddSpaces(date1.DayOfWeek.ToString)
+                ' Gives the DayOfWeek name, such as Monday, quoted as text.
+                Return AddQualifier(date1.DayOfWeek.ToString)
 
             Case "dayofyear"
 
@@ -1522,13 +1534,13 @@ Public Module Functions
 
     Private Function DoOperatS(ByVal m As Match) As String
 
-        Dim value1 As String = RemoveQualifier(m.Groups.Item(1).Value)
-        Dim value2 As String = RemoveQualifier(m.Groups.Item(3).Value)
+        Dim value1 As String = RemoveQualifier(m.Groups.Item(1).Value, fQualif)
+        Dim value2 As String = RemoveQualifier(m.Groups.Item(3).Value, fQualif)
 
         Select Case m.Groups.Item(2).Value.ToLower
 
             ' Joins two literals: 'ab'+'c' gives 'abc'.
-            Case "+", "&" : Return AddSpaces(AddQualifier(value1 & value2))
+            Case "+", "&" : Return AddSpaces(AddQualifier(value1 & value2, fQualif))
 
             Case "=" : Return AddSpaces(IIf(value1 = value2, fTrue, fFalse))
             Case "<>" : Return AddSpaces(IIf(value1 <> value2, fTrue, fFalse))
@@ -1594,7 +1606,7 @@ Public Module Functions
     ''' </summary>
     Public Function RemoveQualifier(ByVal expr As String, Optional ByVal qualificatore As String = "'") As String
 
-        If BetweenQualifier(expr) Then
+        If BetweenQualifier(expr, qualificatore) Then
 
             expr = expr.Remove(0, 1)
             expr = expr.Remove(expr.Length - 1, 1)
