@@ -170,25 +170,27 @@ Partial Public Class LineGraph
             If ShowGridLines Then
                 Dim i, j As Integer ' indici
                 Dim x, y As Single
+                Using gridPen As New Pen(GridColor)
 
                 ' Disegna linee veticali su asse X
                 For i = 1 To mXPoints
                     ' i starts at 1, so no line is drawn at the minimum. Each line runs from the
                     ' bottom margin up to the top edge.
-                    mBufferedGraphicsImage.Graphics.DrawLine(New Pen(GridColor), ((i * mXAxisScale) + MarginX), Me.Height - MarginY, ((i * mXAxisScale) + MarginX), 0)
+                    mBufferedGraphicsImage.Graphics.DrawLine(gridPen, ((i * mXAxisScale) + MarginX), Me.Height - MarginY, ((i * mXAxisScale) + MarginX), 0)
                     x = ((i * mXAxisScale) + MarginX)
                     ' Unit labels sit 20 pixels above the bottom margin.
                     y = Height - MarginY - 20
-                    If XDisplayUnits Then mBufferedGraphicsImage.Graphics.DrawString(CType(i * XScaleUnits, String), UnitFont, UnitSBrush, x, y)
+                    If XDisplayUnits Then mBufferedGraphicsImage.Graphics.DrawString(CType(XScaleMin + i * XScaleUnits, String), UnitFont, UnitSBrush, x, y)
                 Next
 
                 ' Disegna linee orizzontali su asse Y
                 For j = 1 To mYPoints
-                    mBufferedGraphicsImage.Graphics.DrawLine(New Pen(GridColor), 0 + MarginX, j * mYAxisScale, Width, j * mYAxisScale)
+                    mBufferedGraphicsImage.Graphics.DrawLine(gridPen, 0 + MarginX, j * mYAxisScale, Width, j * mYAxisScale)
                     x = 0 + MarginX + 2
                     y = (j * mYAxisScale)
                     If YDisplayUnits Then mBufferedGraphicsImage.Graphics.DrawString(CType(YScaleMax - (j * YScaleUnits), String), UnitFont, UnitSBrush, x, y)
                 Next
+                End Using
             End If
             ' Attenzione, l'ultimo punto massimo è Ymax - Yscaleunits
         Catch ex As Exception
@@ -238,10 +240,11 @@ Partial Public Class LineGraph
 
             ' The buffer is not cleared, so repeated calls overlay several series. Only the last
             ' call's points keep tooltip areas.
+            Using linePen As New Pen(LineColor), pointBrush As New SolidBrush(LineColor)
             If PlotType = PlotType.Curve Then
-                mBufferedGraphicsImage.Graphics.DrawCurve(New Pen(LineColor), mPoints)
+                mBufferedGraphicsImage.Graphics.DrawCurve(linePen, mPoints)
             Else
-                mBufferedGraphicsImage.Graphics.DrawLines(New Pen(LineColor), mPoints)
+                mBufferedGraphicsImage.Graphics.DrawLines(linePen, mPoints)
             End If
 
             ' Disegna i cerchi dei punti
@@ -258,8 +261,9 @@ Partial Public Class LineGraph
                 gp = New GraphicsPath
                 gp.AddEllipse(X, Y, pointSize, pointSize)
                 mAree(i) = gp
-                If bMarkPoints Then mBufferedGraphicsImage.Graphics.FillEllipse(New SolidBrush(LineColor), X, Y, pointSize, pointSize)
+                If bMarkPoints Then mBufferedGraphicsImage.Graphics.FillEllipse(pointBrush, X, Y, pointSize, pointSize)
             Next i
+            End Using
 
         Catch ex As Exception
             Return False
@@ -318,7 +322,9 @@ Partial Public Class LineGraph
         Else
             sNewFormat = Imaging.ImageFormat.Jpeg
         End If
-        GetBitmap(imageFormat).Save(filename, sNewFormat)
+        Using bmp As Bitmap = GetBitmap(imageFormat)
+            bmp.Save(filename, sNewFormat)
+        End Using
     End Sub
 
     ''' <summary>
@@ -337,7 +343,9 @@ Partial Public Class LineGraph
 
         ' The buffer needs a Graphics of the control, so the window handle must exist at this
         ' point.
-        mBufferedGraphicsImage = mBufferedGraphicsContextImage.Allocate(CreateGraphics(), New Rectangle(0, 0, Width, Height))
+        Using controlGraphics As Graphics = CreateGraphics()
+            mBufferedGraphicsImage = mBufferedGraphicsContextImage.Allocate(controlGraphics, New Rectangle(0, 0, Width, Height))
+        End Using
         mBufferedGraphicsImage.Graphics.Clear(BackColor)
     End Sub
 
@@ -381,11 +389,11 @@ Partial Public Class LineGraph
                                     y = IIf(e.Y + lblTip.Height > Height, e.Y - lblTip.Height + 1, e.Y - 1)
                                     lblTip.Location = New Point(x, y)
                                     lblTip.Visible = True
-
-                                    ' Stops the scan so later points do not hide the label just
-                                    ' shown.
-                                    Exit Try
                                 End If
+
+                                ' Stops the scan so later points do not hide the label just
+                                ' shown.
+                                Exit Try
                             Else
                                 lblTip.Visible = False
                             End If
@@ -412,11 +420,12 @@ Partial Public Class LineGraph
         Dim vImage As Bitmap = Nothing
         Try
             vImage = New Bitmap(Width, Height, imageFormat)
-            Dim G As Graphics = Graphics.FromImage(vImage)
+            Using G As Graphics = Graphics.FromImage(vImage)
             Dim pea As New PaintEventArgs(G, New Rectangle(Point.Empty, vImage.Size))
             ' Raises Paint on a bitmap Graphics, so the image holds the buffer contents. The
             ' tooltip label is a child control and is not included.
             InvokePaint(Me, pea)
+            End Using
 
         Catch ex As Exception
             Throw New Exception(ex.Message)
