@@ -56,6 +56,7 @@ Public Class PictureBoxPlus
     Private mBufferedGraphicsImage As BufferedGraphics                                  ' Buffer dell'immagine grafica
     Private mBufferedGraphicsThumbnail As BufferedGraphics                              ' Buffer di thumbnail
     Private mBufferedGraphicsLens As BufferedGraphics                                   ' Buffer della lente
+    Private mTargetGraphicsImage As Graphics                                            ' Graphics di destinazione del buffer dell'immagine
 
     ''' <summary>
     ''' mBits and mInfo are the pixel data and header handed to StretchDIBits for mImage, and they
@@ -288,6 +289,13 @@ Public Class PictureBoxPlus
 
         End If
 
+        If Not Me.mTargetGraphicsImage Is Nothing Then
+
+            Me.mTargetGraphicsImage.Dispose()
+            Me.mTargetGraphicsImage = Nothing
+
+        End If
+
         ' Garbage collector
 
         GC.Collect()
@@ -436,7 +444,9 @@ Public Class PictureBoxPlus
 
         ' Ricrea il buffer
 
-        mBufferedGraphicsImage = mBufferedGraphicsContextImage.Allocate(Me.CreateGraphics, New Rectangle(0, 0, Me.Width, Me.Height))
+        If mTargetGraphicsImage IsNot Nothing Then mTargetGraphicsImage.Dispose()
+        mTargetGraphicsImage = Me.CreateGraphics
+        mBufferedGraphicsImage = mBufferedGraphicsContextImage.Allocate(mTargetGraphicsImage, New Rectangle(0, 0, Me.Width, Me.Height))
 
         ' Cancella il buffer non visibile
 
@@ -682,7 +692,9 @@ Public Class PictureBoxPlus
 
         ' Ricrea il buffer
 
-        mBufferedGraphicsLens = mBufferedGraphicsContextLens.Allocate(Me.frmPictureBoxPlusLens.picLens.CreateGraphics, New Rectangle(0, 0, Me.frmPictureBoxPlusLens.picLens.Width, Me.frmPictureBoxPlusLens.picLens.Height))
+        Using lGraphicsLens As Graphics = Me.frmPictureBoxPlusLens.picLens.CreateGraphics
+            mBufferedGraphicsLens = mBufferedGraphicsContextLens.Allocate(lGraphicsLens, New Rectangle(0, 0, Me.frmPictureBoxPlusLens.picLens.Width, Me.frmPictureBoxPlusLens.picLens.Height))
+        End Using
 
         ' Cancella il buffer non visibile
 
@@ -1041,7 +1053,9 @@ Public Class PictureBoxPlus
 
         ' Ricrea il buffer
 
-        mBufferedGraphicsThumbnail = mBufferedGraphicsContextThumbnail.Allocate(Me.frmPictureBoxPlusThumbnail.picThumbnail.CreateGraphics, New Rectangle(0, 0, Me.frmPictureBoxPlusThumbnail.picThumbnail.Width, Me.frmPictureBoxPlusThumbnail.picThumbnail.Height))
+        Using lGraphicsThumbnail As Graphics = Me.frmPictureBoxPlusThumbnail.picThumbnail.CreateGraphics
+            mBufferedGraphicsThumbnail = mBufferedGraphicsContextThumbnail.Allocate(lGraphicsThumbnail, New Rectangle(0, 0, Me.frmPictureBoxPlusThumbnail.picThumbnail.Width, Me.frmPictureBoxPlusThumbnail.picThumbnail.Height))
+        End Using
 
         ' Cancella il buffer non visibile
 
@@ -1192,7 +1206,7 @@ Public Class PictureBoxPlus
 
             ' Controlla se l'immagine è stata caricata
 
-            If IsNothing(Me.mImage) Then
+            If Me.mImage.IsNull Then
 
                 Throw New Exception(My.Resources.Messages.NoImageLoaded)
 
@@ -1240,6 +1254,7 @@ Public Class PictureBoxPlus
             Dim lrec As Rectangle = New Rectangle(Point.Empty, lbmp.Size)
             Dim lpe As PaintEventArgs = New PaintEventArgs(lgr, lrec)
             Me.InvokePaint(Me, lpe)
+            lgr.Dispose()
 
         Catch ex As Exception
 

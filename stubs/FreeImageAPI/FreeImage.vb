@@ -16,7 +16,7 @@ Namespace FreeImageAPI
     Public Structure FIBITMAP
         Private data As IntPtr
 
-        Friend ReadOnly Property IsNull() As Boolean
+        Public ReadOnly Property IsNull() As Boolean
             Get
                 Return data = IntPtr.Zero
             End Get
