@@ -66,6 +66,7 @@ Public Class SplitContainerSettings
         mBooleanResult = False
         mXmlSerializerVariable = New XmlSerializer(GetType(SplitContainerSettings))
         mFileInfo = New FileInfo(settingsFile)
+        Try
         If mFileInfo.Exists Then
             mFileStream = mFileInfo.OpenRead
             ' Deserialize returns a new instance, so the values are copied from it into this one.
@@ -77,9 +78,11 @@ Public Class SplitContainerSettings
             mBooleanResult = True
         End If
 
+        Finally
         If Not mFileStream Is Nothing Then
             mFileStream.Close()
         End If
+        End Try
 
         Return mBooleanResult
     End Function
