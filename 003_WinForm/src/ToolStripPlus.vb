@@ -239,6 +239,7 @@ Public Class ToolStripPlus
             Me.ResumeLayout()
         ElseIf lDialogResult = Windows.Forms.DialogResult.Cancel Then
         End If
+        lFrmToolStrip.Dispose()
         Return lDialogResult
     End Function
 #End Region
