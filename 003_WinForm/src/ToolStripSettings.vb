@@ -74,22 +74,27 @@ Public Class ToolStripSettings
         mBooleanResult = False
         mXmlSerializerVariable = New XmlSerializer(GetType(ToolStripSettings))
         mFileInfo = New FileInfo(settingsFile)
+        Try
         If mFileInfo.Exists Then
             mFileStream = mFileInfo.OpenRead
             mToolStripSettingsVariable = CType(mXmlSerializerVariable.Deserialize(mFileStream), ToolStripSettings)
 
             ' Existing entries are replaced, not merged, and only after the file has been read.
             Me.Clear()
+            If Not IsNothing(mToolStripSettingsVariable.mToolStripItemSettings) Then
             For lCount As Integer = 0 To mToolStripSettingsVariable.mToolStripItemSettings.Count - 1
                 Me.Add(mToolStripSettingsVariable.mToolStripItemSettings(lCount).ToolStripItemName, mToolStripSettingsVariable.mToolStripItemSettings(lCount).ToolStripItemVisible)
             Next
+            End If
 
             mBooleanResult = True
         End If
 
+        Finally
         If Not mFileStream Is Nothing Then
             mFileStream.Close()
         End If
+        End Try
 
         Return mBooleanResult
     End Function
