@@ -102,7 +102,7 @@ Public Class frmEdit
     End Sub
 
     Private Sub mnuCopyToClipboard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCopyToClipboard.Click
-        Clipboard.SetText(Me.txtTesto.Text)
+        If Not String.IsNullOrEmpty(Me.txtTesto.Text) Then Clipboard.SetText(Me.txtTesto.Text)
     End Sub
 
     Private Sub ToolStrip_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolStrip1.ItemClicked
