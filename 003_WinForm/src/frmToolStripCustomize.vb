@@ -172,7 +172,7 @@ Class frmToolStripCustomize
                     srcItem.Remove()
                 End If
 
-                If dstItem IsNot Nothing Then
+                If dstItem IsNot Nothing AndAlso dstItem IsNot srcItem Then
                     ' Inserting at dstItem's index pushes dstItem down one place, so Index - 1 is
                     ' the new item. For example, dropping on index 2 inserts at 2, dstItem moves
                     ' to 3, and index 2 is selected.
