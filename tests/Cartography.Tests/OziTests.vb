@@ -93,6 +93,28 @@ IWH,Map Image Width/Height,4000,3000
         End Try
     End Sub
 
+    ''' <summary>France Lambert 93 (projection 27): the false origin 700000 / 6600000 lies at 3°E 46°30'N.</summary>
+    <Fact>
+    Public Sub CompeGpsLambert93OriginLiesAt3East46Point5North()
+        Dim path As String = IO.Path.GetTempFileName()
+        Try
+            File.WriteAllLines(path, {"CompeGPS MAP File", "<Header>", "Version=2", "Projection=27,Lambert 93,", "Coordinates=2", "Datum=WGS 84", "</Header>",
+                                      "<Map>", "Bitmap=map.png", "BitmapWidth=400", "BitmapHeight=300", "</Map>",
+                                      "<Calibration>", "P0=0,0,,700000,6600000", "</Calibration>"})
+            Dim compe As New FunctionsCompeGps.CompeGpsMaps(path)
+            Dim proj As XsdMap.projType = NewProj(compe.CompeProjectionName, compe.CompeProjCenterLon, compe.CompeProjCenterLat, compe.CompeProjScaleX,
+                                                  compe.CompeProjFalseEasting, compe.CompeProjFalseNorthing, compe.CompeProjFirstStdLat, compe.CompeProjSecondStdLat)
+            Dim p As FunctionsCompeGps.CompeGpsMaps.CompeGrefPnt = compe.CompeGrefPntCollection(0)
+
+            Dim geo As GeoCoordRad = New CartMeters(p.coordX, p.coordY).ProjectionInverse(FunctionsMap.SetDatumDefault(), proj)
+
+            Assert.Equal(3.0, Deg(geo.Longitude), 7)
+            Assert.Equal(46.5, Deg(geo.Latitude), 7)
+        Finally
+            File.Delete(path)
+        End Try
+    End Sub
+
     Private Sub AssertLatLon(p As OziMaps.OziGrefPnt, x As Integer, y As Integer, lat As Double, lon As Double)
         Assert.Equal("L"c, p.latlonUtm)
         Assert.Equal({x, y}, {p.x, p.y})

@@ -68,6 +68,47 @@ Public Class ProjectionTests
         Assert.Equal(35.216, shifted.Height, 0.01)
     End Sub
 
+    ''' <summary>A scale factor other than 1 is undone by the Albers inverse, as the forward applies it.</summary>
+    <Fact>
+    Public Sub AlbersWithScaleFactorForwardAndInverse()
+        Dim proj As XsdMap.projType = NewProj("Albers Conical Equal Area", -96, 23, 0.9996D, 0, 0, 29.5D, 45.5D)
+        Dim start As New GeoCoordRad(Rad(-75), Rad(35))
+
+        ' The inverse's latitude series stops at the e2 cubed terms, which leaves about 1e-7 degrees.
+        Dim back As GeoCoordRad = start.ProjectionForward(Clarke1866(), proj).ProjectionInverse(Clarke1866(), proj)
+        Assert.Equal(-75.0, Deg(back.Longitude), 0.000001)
+        Assert.Equal(35.0, Deg(back.Latitude), 0.000001)
+    End Sub
+
+    ''' <summary>Orthographic centred on the north pole: the inverse keeps the longitude of a point off the central meridian.</summary>
+    <Fact>
+    Public Sub OrthographicPolarForwardAndInverse()
+        Dim proj As XsdMap.projType = NewProj("Orthographic", 0, 90, 1, 0, 0)
+        Dim start As New GeoCoordRad(Rad(30), Rad(80))
+
+        AssertSamePoint(start, start.ProjectionForward(FunctionsMap.SetDatumDefault(), proj).ProjectionInverse(FunctionsMap.SetDatumDefault(), proj))
+    End Sub
+
+    ''' <summary>
+    ''' Central meridian 179°E: a point 2° east of it, at 179°W across the antimeridian, lies as far east as a point 2°
+    ''' west lies west, and comes back from the inverse (as 181°E where the inverse does not wrap).
+    ''' </summary>
+    <Fact>
+    Public Sub ConicAndCassiniAcrossTheAntimeridian()
+        For Each proj As XsdMap.projType In {NewProj("Lambert Conformal Conic", 179, 40, 1, 0, 0),
+                                             NewProj("Lambert Conformal Conic 2SP", 179, 40, 1, 0, 0, 35, 45),
+                                             NewProj("Cassini", 179, 40, 1, 0, 0)}
+            Dim east As New GeoCoordRad(Rad(-179), Rad(40))
+            Dim eastGrid As CartMeters = east.ProjectionForward(Clarke1866(), proj)
+            Dim westGrid As CartMeters = New GeoCoordRad(Rad(177), Rad(40)).ProjectionForward(Clarke1866(), proj)
+
+            Assert.Equal(-westGrid.X, eastGrid.X, 0.001)
+            Dim back As GeoCoordRad = eastGrid.ProjectionInverse(Clarke1866(), proj)
+            Assert.Equal(0.0, Math.IEEERemainder(Deg(back.Longitude) + 179, 360), 7)
+            Assert.Equal(40.0, Deg(back.Latitude), 7)
+        Next
+    End Sub
+
     Private Sub AssertSamePoint(expected As GeoCoordRad, actual As GeoCoordRad)
         Assert.NotNull(actual)
         Assert.Equal(Deg(expected.Longitude), Deg(actual.Longitude), 0.0000001)

@@ -156,6 +156,9 @@ IWH,Map Image Width/Height,400,300
             lNs.AddNamespace("k", "http://www.opengis.net/kml/2.2")
             Dim lOverlays As XmlNodeList = lDoc.SelectNodes("//k:GroundOverlay", lNs)
             Assert.Equal(3, lOverlays.Count)
+            ' KML names its elements in lower case: a document name and an overlay description.
+            Assert.NotNull(lDoc.SelectSingleNode("/k:kml/k:Document/k:name", lNs))
+            Assert.NotNull(lOverlays(0).SelectSingleNode("k:description", lNs))
             ' The first tile is the upper-left quarter: 9..9.5 E, 45.5..46 N.
             Dim lBox As XmlNode = lOverlays(0).SelectSingleNode("k:LatLonBox", lNs)
             Assert.Equal(46.0, CDbl(lBox.SelectSingleNode("k:north", lNs).InnerText), 2)

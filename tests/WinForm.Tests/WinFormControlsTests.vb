@@ -532,6 +532,8 @@ Public Class WinFormControlsTests
         Assert.Equal("4", Functions.Evaluate("sqrt(16)"))
         Assert.Equal("29", Functions.Evaluate("daysinmonth(2024, 2)"))
         Assert.Equal("'bc'", Functions.Evaluate("substring('abcdef', 1, 2)"))
+        Assert.Equal("-3", Functions.Evaluate("1-2^2"))
+        Assert.Equal("""bc""", Functions.Evaluate("substring(""abcdef"", 1, 2)", qualificatore:=""""))
         ' A name it does not know is an invalid expression.
         Assert.Equal("Espressione non valida.", Assert.ThrowsAny(Of Exception)(Function() Functions.Evaluate("foo(3)")).Message)
     End Sub
