@@ -69,21 +69,21 @@ Public Module FunctionsGpsTuner
                             ' Declared without an initializer, so it keeps its value across loop
                             ' passes. Adding "= 0" would make every point after the first
                             ' overwrite index 1.
-                            Dim tmpCasino As Integer
+                            Dim pointIndex As Integer
                             If IsNothing(GpsTunerGrefPntCollection) Then
                                 ReDim GpsTunerGrefPntCollection(0)
-                                tmpCasino = 0
+                                pointIndex = 0
                             Else
-                                tmpCasino = tmpCasino + 1
-                                ReDim Preserve GpsTunerGrefPntCollection(tmpCasino)
+                                pointIndex = pointIndex + 1
+                                ReDim Preserve GpsTunerGrefPntCollection(pointIndex)
                             End If
 
                             Dim valGrePnt() As String = line.Split(";")
-                            GpsTunerGrefPntCollection(tmpCasino).x = valGrePnt(0).Trim
-                            GpsTunerGrefPntCollection(tmpCasino).y = valGrePnt(1).Trim
+                            GpsTunerGrefPntCollection(pointIndex).x = valGrePnt(0).Trim
+                            GpsTunerGrefPntCollection(pointIndex).y = valGrePnt(1).Trim
                             ' Parsed with AppCultureInfo, matching the format WriteFile produces.
-                            GpsTunerGrefPntCollection(tmpCasino).lon = Decimal.Parse(valGrePnt(2).Trim, AppCultureInfo)
-                            GpsTunerGrefPntCollection(tmpCasino).lat = Decimal.Parse(valGrePnt(3).Trim, AppCultureInfo)
+                            GpsTunerGrefPntCollection(pointIndex).lon = Decimal.Parse(valGrePnt(2).Trim, AppCultureInfo)
+                            GpsTunerGrefPntCollection(pointIndex).lat = Decimal.Parse(valGrePnt(3).Trim, AppCultureInfo)
                         End If
 
                         ' The first line after Border holds maxLat;minLon;minLat;maxLon. Lines

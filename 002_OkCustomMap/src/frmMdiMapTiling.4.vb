@@ -73,9 +73,9 @@ Partial Friend Class frmMdiMapTiling
 
 
             Dim lProjDefault As Cartography.XsdMap.projType = Cartography.FunctionsMap.SetProjDefault
-            Dim lMapRotationDegree As Double = Cartography.FunctionsMap.GetMapRotation(mMap, mMapDatum, lProjDefault)
+            Dim lMapRotationRad As Double = Cartography.FunctionsMap.GetMapRotation(mMap, mMapDatum, lProjDefault)
             ' GetMapRotation signals failure with Double.MinValue.
-            If lMapRotationDegree = Double.MinValue Then
+            If lMapRotationRad = Double.MinValue Then
                 Me.Cursor = Cursors.Default
                 MessageBox.Show(My.Resources.Messages.ErrCoordinate, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 mStatus = StatusType.Inactive
@@ -217,10 +217,10 @@ Partial Friend Class frmMdiMapTiling
 
                     ' Each corner is rotated about the tile centre by the negative map rotation,
                     ' which aligns the box with north before the bounds are taken.
-                    lUlPoint = RotatePointMeters(lUlPoint, lRotCn, -lMapRotationDegree)
-                    lUrPoint = RotatePointMeters(lUrPoint, lRotCn, -lMapRotationDegree)
-                    lLrPoint = RotatePointMeters(lLrPoint, lRotCn, -lMapRotationDegree)
-                    lLlPoint = RotatePointMeters(lLlPoint, lRotCn, -lMapRotationDegree)
+                    lUlPoint = RotatePointMeters(lUlPoint, lRotCn, -lMapRotationRad)
+                    lUrPoint = RotatePointMeters(lUrPoint, lRotCn, -lMapRotationRad)
+                    lLrPoint = RotatePointMeters(lLrPoint, lRotCn, -lMapRotationRad)
+                    lLlPoint = RotatePointMeters(lLlPoint, lRotCn, -lMapRotationRad)
 
                     ' A failure in rotation, inverse projection or datum conversion for any corner
                     ' aborts the whole run, not just this tile.
@@ -332,7 +332,7 @@ Partial Friend Class frmMdiMapTiling
 
                     Dim lXmlRotation As XmlElement
                     lXmlRotation = lXml.CreateElement("rotation")
-                    lXmlRotation.AppendChild(lXml.CreateTextNode(RadToDeg(lMapRotationDegree).ToString(gAppCultureInfo)))
+                    lXmlRotation.AppendChild(lXml.CreateTextNode(RadToDeg(lMapRotationRad).ToString(gAppCultureInfo)))
                     lXmlLatLonBox.AppendChild(lXmlRotation)
 
                     ' The progress bar's Maximum must be at least the number of checked tiles, or
