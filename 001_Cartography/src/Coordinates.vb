@@ -71,7 +71,7 @@ Public Module Coordinates
 
         Public Function ToGeoCoordUTM(ByVal Datum As XsdDatums.datumType) As GeoCoordUTM
             ' De coordonnées géographiques en coordonnées cartésiennes
-            Dim avoidVBWarningsX As CartMeters
+            Dim utmMeters As CartMeters
 
             Dim ZoneHoriz As Integer
             Dim ZoneNS As Char
@@ -106,10 +106,10 @@ Public Module Coordinates
             sysCoordUTM.centerLon = CDec((ZoneHoriz - Int(180 / increment) - 1) * increment + Int(increment / 2))
 
             ' Conversion sur ellipsodïde (Datum est ellipsoïde)
-            avoidVBWarningsX = ProjectionForward(Datum, sysCoordUTM)
+            utmMeters = ProjectionForward(Datum, sysCoordUTM)
 
             ' The third component returned by the projection is passed through as Z.
-            Return New GeoCoordUTM(ZoneHoriz, ZoneNS, avoidVBWarningsX.X, avoidVBWarningsX.Y, avoidVBWarningsX.Z)
+            Return New GeoCoordUTM(ZoneHoriz, ZoneNS, utmMeters.X, utmMeters.Y, utmMeters.Z)
         End Function
 
         ''' <summary>
@@ -259,7 +259,7 @@ Public Module Coordinates
 
             ' This must equal the zone width used in ToGeoCoordUTM, or a zone number maps to a
             ' different central meridian than the one it was computed with.
-            Dim sensesPJ As Integer = 6
+            Dim increment As Integer = 6
 
             sysCoordUTM.name = "Transverse Mercator"
             sysCoordUTM.falseEasting = 500000
@@ -271,7 +271,7 @@ Public Module Coordinates
             sysCoordUTM.centerLat = 0
 
             ' Meridian Central
-            sysCoordUTM.centerLon = CDec((Zone - Int(180 / sensesPJ) - 1) * sensesPJ + Int(sensesPJ / 2))
+            sysCoordUTM.centerLon = CDec((Zone - Int(180 / increment) - 1) * increment + Int(increment / 2))
 
             ' Conversion to GeoCoordRad
             CartMeters = New CartMeters(X, Y, Z)

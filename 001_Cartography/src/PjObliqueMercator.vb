@@ -107,20 +107,20 @@ Module PjObliqueMercator
 
 
             ' Rotates (v, u) by the centre line bearing into easting and northing. With a bearing
-            ' of 0, Journey is VeeBY and Juncture is UeiBY.
-            Dim Journey As Double = VeeBY * Math.Cos(AngleO) + UeiBY * Math.Sin(AngleO)
+            ' of 0, RotEasting is VeeBY and RotNorthing is UeiBY.
+            Dim RotEasting As Double = VeeBY * Math.Cos(AngleO) + UeiBY * Math.Sin(AngleO)
 
 
-            Dim Juncture As Double = UeiBY * Math.Cos(AngleO) - VeeBY * Math.Sin(AngleO)
+            Dim RotNorthing As Double = UeiBY * Math.Cos(AngleO) - VeeBY * Math.Sin(AngleO)
 
 
             Dim AXIS3 As Double = GeoPoint.Height
 
 
             ' 2.78
-            Dim X As Double = Journey + CDbl(Projection.falseEasting)
+            Dim X As Double = RotEasting + CDbl(Projection.falseEasting)
 
-            Dim Y As Double = Juncture + CDbl(Projection.falseNorthing)
+            Dim Y As Double = RotNorthing + CDbl(Projection.falseNorthing)
 
             Dim Z As Double = AXIS3
 

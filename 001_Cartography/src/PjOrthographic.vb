@@ -14,27 +14,27 @@ Public Module PjOrthographic
             Dim LongZero As Double = DegToRad(CDbl(Projection.centerLon))
             Dim LatitudeZero As Double = DegToRad(CDbl(Projection.centerLat))
 
-            Dim Lonka As Double = AdjustRad(GeoPoint.Longitude - LongZero, Math.PI)
+            Dim DeltaLon As Double = AdjustRad(GeoPoint.Longitude - LongZero, Math.PI)
 
             Dim SinLATX As Double = Math.Sin(GeoPoint.Latitude)
             Dim CosLATX As Double = Math.Cos(GeoPoint.Latitude)
-            ' SinLON and CosLON are taken from LatitudeZero, the centre latitude.
-            Dim SinLON As Double = Math.Sin(LatitudeZero)
-            Dim CosLON As Double = Math.Cos(LatitudeZero)
-            Dim CosDELX As Double = Math.Cos(Lonka)
+            ' SinLat0 and CosLat0 are taken from LatitudeZero, the centre latitude.
+            Dim SinLat0 As Double = Math.Sin(LatitudeZero)
+            Dim CosLat0 As Double = Math.Cos(LatitudeZero)
+            Dim CosDELX As Double = Math.Cos(DeltaLon)
 
             ' Zee is the cosine of the angular distance from the centre. Points with Zee below
             ' −1e-10 lie on the far hemisphere and yield Nothing, while the tolerance keeps points
             ' on the horizon.
-            Dim Zee As Double = SinLON * SinLATX + CosLON * CosLATX * CosDELX
+            Dim Zee As Double = SinLat0 * SinLATX + CosLat0 * CosLATX * CosDELX
 
             ' 2.8
             If Not (Zee > 0 Or Math.Abs(Zee) <= 1.0E-10) Then Return Nothing
 
             ' Spherical form on rMajor only: eccentricity, scaleX and scaleY are not used.
-            Dim X As Double = Datum.rMajor * CosLATX * Math.Sin(Lonka)
+            Dim X As Double = Datum.rMajor * CosLATX * Math.Sin(DeltaLon)
 
-            Dim Y As Double = Datum.rMajor * (CosLON * SinLATX - SinLON * CosLATX * CosDELX)
+            Dim Y As Double = Datum.rMajor * (CosLat0 * SinLATX - SinLat0 * CosLATX * CosDELX)
 
             Dim Z As Double = GeoPoint.Height
 
@@ -87,8 +87,8 @@ Public Module PjOrthographic
             Dim Z As Double = Asinz(AbsX / Datum.rMajor)
 
 
-            Dim SinLON As Double = Math.Sin(LatitudeZero)
-            Dim CosLON As Double = Math.Cos(LatitudeZero)
+            Dim SinLat0 As Double = Math.Sin(LatitudeZero)
+            Dim CosLat0 As Double = Math.Cos(LatitudeZero)
 
             Dim SinZee As Double = Math.Sin(Z)
             Dim CosZee As Double = Math.Cos(Z)
@@ -103,7 +103,7 @@ Public Module PjOrthographic
             If Math.Abs(AbsX) <= 1.0E-10 Then
                 Latitude = LatitudeZero
             Else
-                Latitude = Asinz(CosZee * SinLON + (Northing * SinZee * CosLON / AbsX))
+                Latitude = Asinz(CosZee * SinLat0 + (Northing * SinZee * CosLat0 / AbsX))
             End If
 
             ' 2.8
@@ -120,13 +120,13 @@ Public Module PjOrthographic
                 End If
             End If
 
-            delY = CosZee - SinLON * Math.Sin(Latitude)
+            delY = CosZee - SinLat0 * Math.Sin(Latitude)
 
             ' Atan2 copes with a zero second argument. The update is skipped in the polar aspect, or
             ' when both delY and Easting are within 1e-10 of zero, which keeps the earlier longitude.
             If Math.Abs(Math.Abs(LatitudeZero) - Math.PI / 2) > 1.0E-10 And ((Math.Abs(delY) >= 1.0E-10) Or (Math.Abs(Easting) >= 1.0E-10)) Then
                 ' 2.22
-                Longitude = AdjustRad(LongZero + Math.Atan2(Easting * SinZee * CosLON, delY * AbsX), Math.PI)
+                Longitude = AdjustRad(LongZero + Math.Atan2(Easting * SinZee * CosLat0, delY * AbsX), Math.PI)
             End If
 
 

@@ -21,7 +21,7 @@ Public Module PjLambertConformalConic
             Dim centerLon, centerLat, stdLat, stdLat2, e2, t1, t2, n, k As Double
             Dim Y2, X2 As Double
             Dim A, E, S2, El As Double
-            Dim X, Z As Double
+            Dim Northing, Z As Double
 
             ' convert user input units (degrees) into SI units (radians)
             centerLon = Functions.DegToRad(Convert.ToDouble(Projection.centerLon))
@@ -55,19 +55,18 @@ Public Module PjLambertConformalConic
 
             S2 = n * Math.IEEERemainder(GeoPoint.Longitude - centerLon, 2 * Math.PI)
             E = X2 * Math.Sin(S2)
-            ' E holds the easting and X the northing, and they are returned in that order.
-            X = Y2 - (X2 * Math.Cos(S2))
+            Northing = Y2 - (X2 * Math.Cos(S2))
 
             Z = GeoPoint.Height
 
             ' add false values 
             E += Convert.ToDouble(Projection.falseEasting)
-            X += Convert.ToDouble(Projection.falseNorthing)
+            Northing += Convert.ToDouble(Projection.falseNorthing)
 
-            If Double.IsNaN(E) Or Double.IsNaN(X) Or Double.IsNaN(Z) Then
+            If Double.IsNaN(E) Or Double.IsNaN(Northing) Or Double.IsNaN(Z) Then
                 Return Nothing
             Else
-                Return New Coordinates.CartMeters(E, X, Z)
+                Return New Coordinates.CartMeters(E, Northing, Z)
             End If
 
         Catch ex As Exception
@@ -88,7 +87,7 @@ Public Module PjLambertConformalConic
 
             Dim centerLon, centerLat, stdLat, stdLat2, e2, A, t1, n, k As Double
             Dim Y2, X2, t0 As Double
-            Dim Z, El, E, X, S2Theta As Double
+            Dim Z, El, E, Northing, S2Theta As Double
             Dim GlLat, GLon, NewGlLat, TestGlLat As Double
 
             ' convert user input units (degrees) into SI units (radians)
@@ -99,7 +98,7 @@ Public Module PjLambertConformalConic
 
             'convert projection coordinates (given in meters or feet) into geodetic coordinates (in radians)
             E = CartPoint.X - Convert.ToDouble(Projection.falseEasting)
-            X = CartPoint.Y - Convert.ToDouble(Projection.falseNorthing)
+            Northing = CartPoint.Y - Convert.ToDouble(Projection.falseNorthing)
 
             A = math.Cos(centerLat)
             e2 = datum.eccentricity ^ 2
@@ -112,9 +111,9 @@ Public Module PjLambertConformalConic
             El = k / (n * (t0 ^ n))
 
             Y2 = datum.rMajor * El * (t0 ^ n) * projection.scaleY
-            ' Math.Atan returns only (-pi/2, pi/2), and Y2 - X = 0 with E = 0 gives NaN.
-            S2Theta = Math.Atan(E / (Y2 - X))
-            X2 = (E ^ 2 + (Y2 - X) ^ 2) ^ 0.5
+            ' Math.Atan returns only (-pi/2, pi/2), and Y2 - Northing = 0 with E = 0 gives NaN.
+            S2Theta = Math.Atan(E / (Y2 - Northing))
+            X2 = (E ^ 2 + (Y2 - Northing) ^ 2) ^ 0.5
 
             ' For a southern cone n and El are negative. Giving X2 the sign of n keeps the base of
             ' the 1/n power positive, which avoids NaN.
