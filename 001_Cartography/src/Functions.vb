@@ -397,7 +397,7 @@ Public Module Functions
         ' Datum       : Datum to use for resolution
 
         Dim s, C, e, _A, _B, x, y, Delta_lambda, Delta_lambda_n, g, AA, BB, sin_Delta_lambda_n, cristoffel1, cristoffel2, _
-            cos_Delta_lambda_n, sin2_sigma_m, cos2sigma_m, sigma_m, sin_alpha1, cos2_alpha, cos2sigma_mm, _C As Double
+            cos_Delta_lambda_n, sin_sigma, cos_sigma, sigma_m, sin_alpha1, cos2_alpha, cos2sigma_mm, _C As Double
         Dim i As Integer
 
         ' A datum with zero eccentricity is a sphere, so the haversine formula on rMajor is used.
@@ -436,23 +436,23 @@ Public Module Functions
             cos_Delta_lambda_n = Math.Cos(Delta_lambda)
             x = C * sin_Delta_lambda_n
             y = g - AA * C * cos_Delta_lambda_n
-            ' Despite the names, sin2_sigma_m holds sin σ and cos2sigma_m holds cos σ. sigma_m is
-            ' σ itself, taken with Atan2 so that it covers 0 to π.
-            sin2_sigma_m = Math.Sqrt(Math.Pow(x, 2) + Math.Pow(y, 2))
-            cos2sigma_m = BB * cos_Delta_lambda_n + cristoffel1
-            sigma_m = Math.Atan2(sin2_sigma_m, cos2sigma_m)
+            ' sin_sigma and cos_sigma hold sin σ and cos σ. sigma_m is σ itself, taken with Atan2
+            ' so that it covers 0 to π.
+            sin_sigma = Math.Sqrt(Math.Pow(x, 2) + Math.Pow(y, 2))
+            cos_sigma = BB * cos_Delta_lambda_n + cristoffel1
+            sigma_m = Math.Atan2(sin_sigma, cos_sigma)
 
-            sin_alpha1 = BB * sin_Delta_lambda_n / sin2_sigma_m
+            sin_alpha1 = BB * sin_Delta_lambda_n / sin_sigma
             cos2_alpha = 1 - sin_alpha1 * sin_alpha1
             cristoffel2 = cristoffel1 + cristoffel1
             ' cristoffel1 is 2·sin U1·sin U2 after doubling. When cos²α > 0 this becomes cos 2σm =
             ' cos σ − 2 sin U1 sin U2 / cos²α. The guard skips the division for a geodesic along
             ' the equator, where cos²α is 0.
-            If cos2_alpha > 0 Then cristoffel2 = -cristoffel2 / cos2_alpha + cos2sigma_m
+            If cos2_alpha > 0 Then cristoffel2 = -cristoffel2 / cos2_alpha + cos_sigma
             cos2sigma_mm = cristoffel2 * cristoffel2 * 2 - 1
             _C = ((-3 * cos2_alpha + 4) * _A + 4) * cos2_alpha * _A / 16
             Delta_lambda_n = Delta_lambda
-            Delta_lambda = ((cos2sigma_mm * cos2sigma_m * _C + cristoffel2) * sin2_sigma_m * _C + sigma_m) * sin_alpha1
+            Delta_lambda = ((cos2sigma_mm * cos_sigma * _C + cristoffel2) * sin_sigma * _C + sigma_m) * sin_alpha1
             Delta_lambda = (1 - _C) * Delta_lambda * _A + ToPoint.Longitude - FromPoint.Longitude
 
             ' If |λn+1 - λn| ≤ € then end
@@ -466,10 +466,10 @@ Public Module Functions
                 _C = 1 - Delta_lambda
                 _C = (Delta_lambda * Delta_lambda / 4 + 1) / _C
                 Delta_lambda_n = (0.375 * Delta_lambda * Delta_lambda - 1) * Delta_lambda
-                Delta_lambda = cos2sigma_mm * cos2sigma_m
+                Delta_lambda = cos2sigma_mm * cos_sigma
                 BB = 1 - 2 * cos2sigma_mm
-                BB = ((((sin2_sigma_m * sin2_sigma_m * 4 - 3) * BB * cristoffel2 * Delta_lambda_n / 6 - Delta_lambda) * _
-                        Delta_lambda_n / 4 + cristoffel2) * sin2_sigma_m * Delta_lambda_n + sigma_m) * _C * _B * Datum.rMajor
+                BB = ((((sin_sigma * sin_sigma * 4 - 3) * BB * cristoffel2 * Delta_lambda_n / 6 - Delta_lambda) * _
+                        Delta_lambda_n / 4 + cristoffel2) * sin_sigma * Delta_lambda_n + sigma_m) * _C * _B * Datum.rMajor
                 Return BB
             End If
         Next i
@@ -1133,7 +1133,7 @@ NextPoint:
         ' only with exactly two points. Pixel offsets are measured from the image centre.
         Dim CoeffMatrixX(Map.gref.grefpntCollection.Count - 1, Map.gref.grefpntCollection.Count - 1) As Double
         Dim CoeffMatrixY(Map.gref.grefpntCollection.Count - 1, Map.gref.grefpntCollection.Count - 1) As Double
-        Dim boundsX() As Double, boundsY() As Double, RGeoProj As Coordinates.GeoCoordRad, i As Integer
+        Dim projX() As Double, projY() As Double, RGeoProj As Coordinates.GeoCoordRad, i As Integer
         Dim PGeo As Coordinates.CartMeters, j As Integer, k As Integer
 
         For i = 0 To Map.gref.grefpntCollection.Count - 1
@@ -1143,16 +1143,16 @@ NextPoint:
             CoeffMatrixY(i, 1) = 1
         Next i
 
-        ReDim boundsX(Map.gref.grefpntCollection.Count - 1), boundsY(Map.gref.grefpntCollection.Count - 1)
+        ReDim projX(Map.gref.grefpntCollection.Count - 1), projY(Map.gref.grefpntCollection.Count - 1)
         For i = 0 To Map.gref.grefpntCollection.Count - 1
             RGeoProj = New Coordinates.GeoCoordRad(Functions.DegToRad(Map.gref.grefpntCollection(i).lon), Functions.DegToRad(Map.gref.grefpntCollection(i).lat), 0)
             PGeo = RGeoProj.ProjectionForward(Datum, Map.proj)
-            boundsX(i) = PGeo.X
-            boundsY(i) = PGeo.Y
+            projX(i) = PGeo.X
+            projY(i) = PGeo.Y
         Next i
 
-        a = Functions.LinearEqSystem(CoeffMatrixX, boundsX)
-        b = Functions.LinearEqSystem(CoeffMatrixY, boundsY)
+        a = Functions.LinearEqSystem(CoeffMatrixX, projX)
+        b = Functions.LinearEqSystem(CoeffMatrixY, projY)
         ' Stored order is X scale, X offset, Y scale, Y offset, matching the indexes read by
         ' PixToDist and DistToPix.
         If Map.gref.forCoeffCollection.Count > 0 Then Map.gref.forCoeffCollection.RemoveRange(0, Map.gref.forCoeffCollection.Count)
@@ -1181,7 +1181,7 @@ NextPoint:
         ' The stored order is a, b, c for X and d, e, f for Y.
         Dim CoeffMatrixX(Map.gref.grefpntCollection.Count - 1, Map.gref.grefpntCollection.Count - 1) As Double
 
-        Dim boundsX() As Double, boundsY() As Double, RGeoProj As Coordinates.GeoCoordRad, i As Integer
+        Dim projX() As Double, projY() As Double, RGeoProj As Coordinates.GeoCoordRad, i As Integer
         Dim PGeo As Coordinates.CartMeters, j As Integer, k As Integer
 
         For i = 0 To Map.gref.grefpntCollection.Count - 1
@@ -1190,16 +1190,16 @@ NextPoint:
             CoeffMatrixX(i, 2) = 1
         Next i
 
-        ReDim boundsX(Map.gref.grefpntCollection.Count - 1), boundsY(Map.gref.grefpntCollection.Count - 1)
+        ReDim projX(Map.gref.grefpntCollection.Count - 1), projY(Map.gref.grefpntCollection.Count - 1)
         For i = 0 To (Map.gref.grefpntCollection.Count - 1)
             RGeoProj = New Coordinates.GeoCoordRad(DegToRad((Map.gref.grefpntCollection(i).lon)), DegToRad(Map.gref.grefpntCollection(i).lat), 0)
             PGeo = RGeoProj.ProjectionForward(Datum, Map.proj)
-            boundsX(i) = PGeo.X
-            boundsY(i) = PGeo.Y
+            projX(i) = PGeo.X
+            projY(i) = PGeo.Y
         Next i
 
-        a = Functions.LinearEqSystem(CoeffMatrixX, boundsX)
-        b = Functions.LinearEqSystem(CoeffMatrixX, boundsY)
+        a = Functions.LinearEqSystem(CoeffMatrixX, projX)
+        b = Functions.LinearEqSystem(CoeffMatrixX, projY)
         If Map.gref.forCoeffCollection.Count > 0 Then Map.gref.forCoeffCollection.RemoveRange(0, Map.gref.forCoeffCollection.Count)
         For j = 0 To a.Length - 1
             Map.gref.forCoeffCollection.Add(a(j))
@@ -1387,50 +1387,50 @@ NextPoint:
         lRandomKeyGenerator.KeyLetters = "abcdefghijklmnopqrstuvwxyz"
         lRandomKeyGenerator.KeyNumbers = "0123456789"
         lRandomKeyGenerator.OnlyCapitals = True
-        Dim SQLitename As String = name
+        Dim newName As String = name
         ' Longer names are only cut to nameMaxLen. Otherwise up to half the maximum is kept and
         ' the rest is filled by the generator. Example: "river" with a maximum of 10 keeps "river"
         ' and asks for 5 generated chars. CInt rounds the half to even, so a maximum of 5 keeps at
         ' most 2.
-        If SQLitename.Length > nameMaxLen Then
-            SQLitename = Mid(SQLitename, 1, nameMaxLen)
+        If newName.Length > nameMaxLen Then
+            newName = Mid(newName, 1, nameMaxLen)
         Else
             Dim lKeyName As String
-            Dim lKeyLen As Integer = Math.Min(SQLitename.Length, CInt(nameMaxLen / 2))
-            lKeyName = Mid(SQLitename, 1, lKeyLen)
+            Dim lKeyLen As Integer = Math.Min(newName.Length, CInt(nameMaxLen / 2))
+            lKeyName = Mid(newName, 1, lKeyLen)
             lRandomKeyGenerator.KeyChars = nameMaxLen - lKeyLen
-            SQLitename = lKeyName & lRandomKeyGenerator.Generate()
+            newName = lKeyName & lRandomKeyGenerator.Generate()
         End If
-        Return SQLitename
+        Return newName
 
     End Function
 
     Public Function _GetNewName(ByVal name As String, ByVal nameMaxLen As Integer) As String
         Dim i As Integer, j As Integer
-        Dim SQLitename As String = name
+        Dim newName As String = name
         ' Short names are padded with zeros ending in 1, so "abc" with a maximum of 6 gives
         ' "abc001". A name of exactly the maximum has its trailing digits increased: "road09"
         ' gives "road10", "road99" gives "roa100", and "roads" (maximum 5) gives "road1".
-        If SQLitename.Length > nameMaxLen Then
-            SQLitename = Mid(SQLitename, 1, nameMaxLen)
-        ElseIf SQLitename.Length < nameMaxLen Then
-            SQLitename = SQLitename & (Format(1, StrDup(nameMaxLen - (SQLitename.Length), "0")))
+        If newName.Length > nameMaxLen Then
+            newName = Mid(newName, 1, nameMaxLen)
+        ElseIf newName.Length < nameMaxLen Then
+            newName = newName & (Format(1, StrDup(nameMaxLen - (newName.Length), "0")))
         Else
             i = 0 ' count of trailing digits
-            For j = SQLitename.Length To 1 Step -1
-                If Not IsNumeric(Mid(SQLitename, j, 1)) Then Exit For
+            For j = newName.Length To 1 Step -1
+                If Not IsNumeric(Mid(newName, j, 1)) Then Exit For
                 i = i + 1
             Next
             If i = 0 Then
-                SQLitename = Left(SQLitename, nameMaxLen - 1) & "1"
-            ElseIf Mid(SQLitename, nameMaxLen - i + 1) = StrDup(i, "9") Then
-                SQLitename = Mid(SQLitename, 1, nameMaxLen - i - 1) & "1" & StrDup(i, "0")
+                newName = Left(newName, nameMaxLen - 1) & "1"
+            ElseIf Mid(newName, nameMaxLen - i + 1) = StrDup(i, "9") Then
+                newName = Mid(newName, 1, nameMaxLen - i - 1) & "1" & StrDup(i, "0")
             Else
-                SQLitename = Mid(SQLitename, 1, nameMaxLen - i) & _
-                    (Format(CInt(Mid(SQLitename, (nameMaxLen - i + 1))) + 1, StrDup(i, "0")))
+                newName = Mid(newName, 1, nameMaxLen - i) & _
+                    (Format(CInt(Mid(newName, (nameMaxLen - i + 1))) + 1, StrDup(i, "0")))
             End If
         End If
-        Return SQLitename
+        Return newName
 
     End Function
 

@@ -191,16 +191,16 @@ Public Module FunctionsGpx
 
     Public Function GetNewWaypointNum(gpx As XsdGpx.gpx) As Integer
         Dim uniquenum, newwptname As Integer
-        Dim newniqid() As String = Nothing
+        Dim numericNames() As String = Nothing
         uniquenum = -1
         For i = 0 To gpx.wptCollection.Count - 1
             If IsNumeric(gpx.wptCollection(i).name) Then
                 uniquenum = uniquenum + 1
-                ReDim Preserve newniqid(uniquenum)
+                ReDim Preserve numericNames(uniquenum)
                 ' Zero-padding to 20 digits makes the string sort in Array.Sort match numeric
                 ' order for non-negative names: 2 and 10 become "…02" and "…10", so 2 sorts first
                 ' instead of after 10.
-                newniqid(uniquenum) = Format(CDbl(gpx.wptCollection(i).name), "00000000000000000000")
+                numericNames(uniquenum) = Format(CDbl(gpx.wptCollection(i).name), "00000000000000000000")
             End If
         Next
         ' Route points are counted alongside waypoints, so a new waypoint number collides with
@@ -209,20 +209,20 @@ Public Module FunctionsGpx
             For j = 0 To gpx.rteCollection(i).rteptCollection.Count - 1
                 If IsNumeric(gpx.rteCollection(i).rteptCollection(j).name) Then
                     uniquenum = uniquenum + 1
-                    ReDim Preserve newniqid(uniquenum)
-                    newniqid(uniquenum) = Format(CDbl(gpx.rteCollection(i).rteptCollection(j).name), "00000000000000000000")
+                    ReDim Preserve numericNames(uniquenum)
+                    numericNames(uniquenum) = Format(CDbl(gpx.rteCollection(i).rteptCollection(j).name), "00000000000000000000")
                 End If
             Next
         Next
         ' With no numeric names, numbering starts at 1.
-        If IsNothing(newniqid) Then Return 1
-        Array.Sort(newniqid)
+        If IsNothing(numericNames) Then Return 1
+        Array.Sort(numericNames)
         newwptname = 1
         ' Walk the sorted numbers and stop at the first gap. Names 1, 2, 4 give 3. Names 2, 3 give
         ' 1, because 2 is already above 1. Duplicates are harmless: 1, 1, 2 give 3.
-        For i = 0 To newniqid.Length - 1
-            If CDbl(newniqid(i)) > newwptname Then Exit For
-            newwptname = CInt(newniqid(i)) + 1
+        For i = 0 To numericNames.Length - 1
+            If CDbl(numericNames(i)) > newwptname Then Exit For
+            newwptname = CInt(numericNames(i)) + 1
         Next
         Return newwptname
     End Function
@@ -232,21 +232,21 @@ Public Module FunctionsGpx
     ''' </summary>
     Public Function GetNewRouteNum(gpx As XsdGpx.gpx) As Integer
         Dim uniquenum, newrtename As Integer
-        Dim newniqid() As String = Nothing
+        Dim numericNames() As String = Nothing
         uniquenum = -1
         For i = 0 To gpx.rteCollection.Count - 1
             If IsNumeric(gpx.rteCollection(i).name) Then
                 uniquenum = uniquenum + 1
-                ReDim Preserve newniqid(uniquenum)
-                newniqid(uniquenum) = Format(CDbl(gpx.rteCollection(i).name), "00000000000000000000")
+                ReDim Preserve numericNames(uniquenum)
+                numericNames(uniquenum) = Format(CDbl(gpx.rteCollection(i).name), "00000000000000000000")
             End If
         Next
-        If IsNothing(newniqid) Then Return 1
-        Array.Sort(newniqid)
+        If IsNothing(numericNames) Then Return 1
+        Array.Sort(numericNames)
         newrtename = 1
-        For i = 0 To newniqid.Length - 1
-            If CDbl(newniqid(i)) > newrtename Then Exit For
-            newrtename = CInt(newniqid(i)) + 1
+        For i = 0 To numericNames.Length - 1
+            If CDbl(numericNames(i)) > newrtename Then Exit For
+            newrtename = CInt(numericNames(i)) + 1
         Next
         Return newrtename
     End Function
@@ -256,21 +256,21 @@ Public Module FunctionsGpx
     ''' </summary>
     Public Function GetNewTrackNum(gpx As XsdGpx.gpx) As Integer
         Dim uniquenum, newtrkname As Integer
-        Dim newniqid() As String = Nothing
+        Dim numericNames() As String = Nothing
         uniquenum = -1
         For i = 0 To gpx.trkCollection.Count - 1
             If IsNumeric(gpx.trkCollection(i).name) Then
                 uniquenum = uniquenum + 1
-                ReDim Preserve newniqid(uniquenum)
-                newniqid(uniquenum) = Format(CDbl(gpx.trkCollection(i).name), "00000000000000000000")
+                ReDim Preserve numericNames(uniquenum)
+                numericNames(uniquenum) = Format(CDbl(gpx.trkCollection(i).name), "00000000000000000000")
             End If
         Next
-        If IsNothing(newniqid) Then Return 1
-        Array.Sort(newniqid)
+        If IsNothing(numericNames) Then Return 1
+        Array.Sort(numericNames)
         newtrkname = 1
-        For i = 0 To newniqid.Length - 1
-            If CDbl(newniqid(i)) > newtrkname Then Exit For
-            newtrkname = CInt(newniqid(i)) + 1
+        For i = 0 To numericNames.Length - 1
+            If CDbl(numericNames(i)) > newtrkname Then Exit For
+            newtrkname = CInt(numericNames(i)) + 1
         Next
         Return newtrkname
     End Function

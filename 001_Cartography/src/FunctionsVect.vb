@@ -414,12 +414,12 @@ Public Module FunctionsVect
     Dim buff() As Char
     Dim coordDatum As Coordinates.GeoCoordRad
     Dim fileInfoShp As IO.FileInfo
-    Dim recLen As Integer
+    Dim recNumber As Integer
     Dim curPos As Integer
     Dim shpType As Integer
     Dim cntCoord As Integer
     Dim toponym As XsdToponyms.toponymType
-    Dim cont9 As Integer
+    Dim nPntMp As Integer
     Dim indPrt As Integer
     Dim nPrt As Integer
     Dim indPnt As Integer
@@ -476,11 +476,11 @@ Public Module FunctionsVect
       Do While streamInp.Peek >= 0
         ReDim buff(7)
         streamInp.Read(buff, 0, 8)
-        ' Despite its name, recLen receives the record number. cntCoord receives the record
+        ' recNumber receives the record number. cntCoord receives the record
         ' content length in 16-bit words. Both are big-endian in the 8-byte record header. curPos
         ' counts the content words already consumed, so it starts at 0 and the shape type just
         ' read adds 2.
-        recLen = GetInteger(buff, 0, True)
+        recNumber = GetInteger(buff, 0, True)
         cntCoord = GetInteger(buff, 4, True)
         curPos = 0
         ReDim buff(3)
@@ -535,11 +535,11 @@ Public Module FunctionsVect
             streamInp.Read(buff, 0, 36)
             curPos = curPos + 18
             'Legge il numero totale di punti
-            cont9 = GetInteger(buff, 32, False)
+            nPntMp = GetInteger(buff, 32, False)
             ' Each point is 16 bytes, 8 words, so the point count must fit in the words left in
             ' the record.
-            CheckShpSize(CLng(cont9) * 8, cntCoord - curPos)
-            For indAllPnt = 0 To cont9 - 1
+            CheckShpSize(CLng(nPntMp) * 8, cntCoord - curPos)
+            For indAllPnt = 0 To nPntMp - 1
               ReDim buff(15)
               streamInp.Read(buff, 0, 16)
               curPos = curPos + 8
@@ -663,14 +663,14 @@ Public Module FunctionsVect
     Dim datumType As XsdDatums.datumType
     Dim fileInfoShp As IO.FileInfo
     Dim theme As XsdMap.themeType
-    Dim recLen As Integer
+    Dim recNumber As Integer
     Dim curPos As Integer
     Dim shpType As Integer
     Dim cntCoord As Integer
     Dim pnt As XsdMap.pointType
     Dim multiPoint As XsdMap.multiPointType
     Dim boolOk As Boolean
-    Dim cont9 As Integer
+    Dim nPntMp As Integer
     Dim indPnt As Integer
     Dim newpoint As XsdMap.pntType
     Dim indPrt As Integer
@@ -747,7 +747,7 @@ Public Module FunctionsVect
         ' One iteration per record. The Peek test stops at the end of the stream.
         ReDim buff(7)
         streamInp.Read(buff, 0, 8)
-        recLen = GetInteger(buff, 0, True)
+        recNumber = GetInteger(buff, 0, True)
         cntCoord = GetInteger(buff, 4, True)
         curPos = 0
         ReDim buff(3)
@@ -830,10 +830,10 @@ Public Module FunctionsVect
               If fieldAttrib.labelField <> "" AndAlso Not IsDBNull(dtrd.Item(fieldAttrib.labelField)) Then multiPoint.label = dtrd.Item(fieldAttrib.labelField).ToString
             End If
             'Legge il numero totale di punti
-            cont9 = GetInteger(buff, 32, False)
+            nPntMp = GetInteger(buff, 32, False)
             ' Each point is 8 words, so the point count must fit in the words left in the record.
-            CheckShpSize(CLng(cont9) * 8, cntCoord - curPos)
-            For indAllPnt = 0 To cont9 - 1
+            CheckShpSize(CLng(nPntMp) * 8, cntCoord - curPos)
+            For indAllPnt = 0 To nPntMp - 1
               ReDim buff(15)
               streamInp.Read(buff, 0, 16)
               curPos = curPos + 8
@@ -1982,12 +1982,12 @@ Public Module FunctionsVect
   ''' since every stored bound refers to the old system.
   ''' </summary>
   Public Sub VectConvertDatumProj(ByRef map As XsdMap.map, ByVal datumOld As XsdDatums.datumType, ByVal projectionOld As XsdMap.projType, ByVal datumNew As XsdDatums.datumType, ByVal projectionNew As XsdMap.projType)
-    Dim indTheme As Integer
+    Dim indItem As Integer
     Dim indPoint As Integer
     Dim geoCoord As Coordinates.GeoCoordRad
     Dim cartMeters As Coordinates.CartMeters
     Dim cartOut As Coordinates.CartMeters
-    Dim indMune As Integer
+    Dim indTheme As Integer
     Dim indMpnt As Integer
     Dim indPunt As Integer
     Dim indPoly As Integer
@@ -2003,86 +2003,86 @@ Public Module FunctionsVect
     ' projection parameter that is not compared here, or in ConvertCoordinatesToMetric, would let
     ' maps differing only in it go through unconverted.
     If datumOld.name = datumNew.name And projectionOld.name = projectionNew.name And projectionOld.falseEasting = projectionNew.falseEasting And projectionOld.falseNorthing = projectionNew.falseNorthing And projectionOld.centerLon = projectionNew.centerLon And projectionOld.centerLat = projectionNew.centerLat And projectionOld.scaleX = projectionNew.scaleX And projectionOld.scaleY = projectionNew.scaleY And projectionOld.centerLineAzimuth = projectionNew.centerLineAzimuth And projectionOld.centerLineBearing = projectionNew.centerLineBearing And projectionOld.firstStdLat = projectionNew.firstStdLat And projectionOld.secondStdLat = projectionNew.secondStdLat Then Exit Sub
-    For indTheme = 0 To map.vect.iconCollection.Count - 1
-      cartMeters = New Coordinates.CartMeters(map.vect.iconCollection(indTheme).x, map.vect.iconCollection(indTheme).y, 0.0)
+    For indItem = 0 To map.vect.iconCollection.Count - 1
+      cartMeters = New Coordinates.CartMeters(map.vect.iconCollection(indItem).x, map.vect.iconCollection(indItem).y, 0.0)
       geoCoord = cartMeters.ProjectionInverse(datumOld, projectionOld)
       ' A point whose inverse or forward projection fails keeps its old coordinates, which remain
       ' in the old system.
       If Not IsNothing(geoCoord) Then
         cartOut = geoCoord.ProjectionForward(datumNew, projectionNew)
         If Not IsNothing(cartOut) Then
-          map.vect.iconCollection(indTheme).x = cartOut.X
-          map.vect.iconCollection(indTheme).y = cartOut.Y
+          map.vect.iconCollection(indItem).x = cartOut.X
+          map.vect.iconCollection(indItem).y = cartOut.Y
         End If
       End If
     Next
-    For indTheme = 0 To map.vect.commentCollection.Count - 1
-      cartMeters = New Coordinates.CartMeters(map.vect.commentCollection(indTheme).x, map.vect.commentCollection(indTheme).y, 0.0)
+    For indItem = 0 To map.vect.commentCollection.Count - 1
+      cartMeters = New Coordinates.CartMeters(map.vect.commentCollection(indItem).x, map.vect.commentCollection(indItem).y, 0.0)
       geoCoord = cartMeters.ProjectionInverse(datumOld, projectionOld)
       If Not IsNothing(geoCoord) Then
         cartOut = geoCoord.ProjectionForward(datumNew, projectionNew)
         If Not IsNothing(cartOut) Then
-          map.vect.commentCollection(indTheme).x = cartOut.X
-          map.vect.commentCollection(indTheme).y = cartOut.Y
+          map.vect.commentCollection(indItem).x = cartOut.X
+          map.vect.commentCollection(indItem).y = cartOut.Y
         End If
       End If
     Next
     ' Points, multipoint vertices, polyline vertices and polygon vertices of each theme are
     ' converted the same way.
-    For indMune = 0 To map.vect.themeCollection.Count - 1
+    For indTheme = 0 To map.vect.themeCollection.Count - 1
       'Riproietta i punti
-      For indPoint = 0 To map.vect.themeCollection(indMune).pointsCollection.Count - 1
-        cartMeters = New Coordinates.CartMeters(map.vect.themeCollection(indMune).pointsCollection(indPoint).x, map.vect.themeCollection(indMune).pointsCollection(indPoint).y, 0.0)
+      For indPoint = 0 To map.vect.themeCollection(indTheme).pointsCollection.Count - 1
+        cartMeters = New Coordinates.CartMeters(map.vect.themeCollection(indTheme).pointsCollection(indPoint).x, map.vect.themeCollection(indTheme).pointsCollection(indPoint).y, 0.0)
         geoCoord = cartMeters.ProjectionInverse(datumOld, projectionOld)
         If Not IsNothing(geoCoord) Then
           cartOut = geoCoord.ProjectionForward(datumNew, projectionNew)
           If Not IsNothing(cartOut) Then
-            map.vect.themeCollection(indMune).pointsCollection(indPoint).x = cartOut.X
-            map.vect.themeCollection(indMune).pointsCollection(indPoint).y = cartOut.Y
+            map.vect.themeCollection(indTheme).pointsCollection(indPoint).x = cartOut.X
+            map.vect.themeCollection(indTheme).pointsCollection(indPoint).y = cartOut.Y
           End If
         End If
       Next
       'Riproietta i multipunti
-      For indMpnt = 0 To map.vect.themeCollection(indMune).multiPointsCollection.Count - 1
-        For indPpnt = 0 To map.vect.themeCollection(indMune).multiPointsCollection(indMpnt).pointsCollection.Count - 1
-          cartMeters = New Coordinates.CartMeters(map.vect.themeCollection(indMune).multiPointsCollection(indMpnt).pointsCollection(indPpnt).x, map.vect.themeCollection(indMune).multiPointsCollection(indMpnt).pointsCollection(indPpnt).y, 0.0)
+      For indMpnt = 0 To map.vect.themeCollection(indTheme).multiPointsCollection.Count - 1
+        For indPpnt = 0 To map.vect.themeCollection(indTheme).multiPointsCollection(indMpnt).pointsCollection.Count - 1
+          cartMeters = New Coordinates.CartMeters(map.vect.themeCollection(indTheme).multiPointsCollection(indMpnt).pointsCollection(indPpnt).x, map.vect.themeCollection(indTheme).multiPointsCollection(indMpnt).pointsCollection(indPpnt).y, 0.0)
           geoCoord = cartMeters.ProjectionInverse(datumOld, projectionOld)
           If Not IsNothing(geoCoord) Then
             cartOut = geoCoord.ProjectionForward(datumNew, projectionNew)
             If Not IsNothing(cartOut) Then
-              map.vect.themeCollection(indMune).multiPointsCollection(indMpnt).pointsCollection(indPpnt).x = cartOut.X
-              map.vect.themeCollection(indMune).multiPointsCollection(indMpnt).pointsCollection(indPpnt).y = cartOut.Y
+              map.vect.themeCollection(indTheme).multiPointsCollection(indMpnt).pointsCollection(indPpnt).x = cartOut.X
+              map.vect.themeCollection(indTheme).multiPointsCollection(indMpnt).pointsCollection(indPpnt).y = cartOut.Y
             End If
           End If
         Next
       Next
       'Riproietta le linee
-      For indPoly = 0 To map.vect.themeCollection(indMune).polyLinesCollection.Count - 1
-        For indPrt1 = 0 To map.vect.themeCollection(indMune).polyLinesCollection(indPoly).partsCollection.Count - 1
-          For indp1 = 0 To map.vect.themeCollection(indMune).polyLinesCollection(indPoly).partsCollection(indPrt1).pointsCollection.Count - 1
-            cartMeters = New Coordinates.CartMeters(map.vect.themeCollection(indMune).polyLinesCollection(indPoly).partsCollection(indPrt1).pointsCollection(indp1).x, map.vect.themeCollection(indMune).polyLinesCollection(indPoly).partsCollection(indPrt1).pointsCollection(indp1).y, 0.0)
+      For indPoly = 0 To map.vect.themeCollection(indTheme).polyLinesCollection.Count - 1
+        For indPrt1 = 0 To map.vect.themeCollection(indTheme).polyLinesCollection(indPoly).partsCollection.Count - 1
+          For indp1 = 0 To map.vect.themeCollection(indTheme).polyLinesCollection(indPoly).partsCollection(indPrt1).pointsCollection.Count - 1
+            cartMeters = New Coordinates.CartMeters(map.vect.themeCollection(indTheme).polyLinesCollection(indPoly).partsCollection(indPrt1).pointsCollection(indp1).x, map.vect.themeCollection(indTheme).polyLinesCollection(indPoly).partsCollection(indPrt1).pointsCollection(indp1).y, 0.0)
             geoCoord = cartMeters.ProjectionInverse(datumOld, projectionOld)
             If Not IsNothing(geoCoord) Then
               cartOut = geoCoord.ProjectionForward(datumNew, projectionNew)
               If Not IsNothing(cartOut) Then
-                map.vect.themeCollection(indMune).polyLinesCollection(indPoly).partsCollection(indPrt1).pointsCollection(indp1).x = cartOut.X
-                map.vect.themeCollection(indMune).polyLinesCollection(indPoly).partsCollection(indPrt1).pointsCollection(indp1).y = cartOut.Y
+                map.vect.themeCollection(indTheme).polyLinesCollection(indPoly).partsCollection(indPrt1).pointsCollection(indp1).x = cartOut.X
+                map.vect.themeCollection(indTheme).polyLinesCollection(indPoly).partsCollection(indPrt1).pointsCollection(indp1).y = cartOut.Y
               End If
             End If
           Next
         Next
       Next
       'Riproietta i poligoni
-      For indPpol = 0 To map.vect.themeCollection(indMune).polygonsCollection.Count - 1
-        For indPrt1 = 0 To map.vect.themeCollection(indMune).polygonsCollection(indPpol).partsCollection.Count - 1
-          For indp1 = 0 To map.vect.themeCollection(indMune).polygonsCollection(indPpol).partsCollection(indPrt1).pointsCollection.Count - 1
-            cartMeters = New Coordinates.CartMeters(map.vect.themeCollection(indMune).polygonsCollection(indPpol).partsCollection(indPrt1).pointsCollection(indp1).x, map.vect.themeCollection(indMune).polygonsCollection(indPpol).partsCollection(indPrt1).pointsCollection(indp1).y, 0.0)
+      For indPpol = 0 To map.vect.themeCollection(indTheme).polygonsCollection.Count - 1
+        For indPrt1 = 0 To map.vect.themeCollection(indTheme).polygonsCollection(indPpol).partsCollection.Count - 1
+          For indp1 = 0 To map.vect.themeCollection(indTheme).polygonsCollection(indPpol).partsCollection(indPrt1).pointsCollection.Count - 1
+            cartMeters = New Coordinates.CartMeters(map.vect.themeCollection(indTheme).polygonsCollection(indPpol).partsCollection(indPrt1).pointsCollection(indp1).x, map.vect.themeCollection(indTheme).polygonsCollection(indPpol).partsCollection(indPrt1).pointsCollection(indp1).y, 0.0)
             geoCoord = cartMeters.ProjectionInverse(datumOld, projectionOld)
             If Not IsNothing(geoCoord) Then
               cartOut = geoCoord.ProjectionForward(datumNew, projectionNew)
               If Not IsNothing(cartOut) Then
-                map.vect.themeCollection(indMune).polygonsCollection(indPpol).partsCollection(indPrt1).pointsCollection(indp1).x = cartOut.X
-                map.vect.themeCollection(indMune).polygonsCollection(indPpol).partsCollection(indPrt1).pointsCollection(indp1).y = cartOut.Y
+                map.vect.themeCollection(indTheme).polygonsCollection(indPpol).partsCollection(indPrt1).pointsCollection(indp1).x = cartOut.X
+                map.vect.themeCollection(indTheme).polygonsCollection(indPpol).partsCollection(indPrt1).pointsCollection(indp1).y = cartOut.Y
               End If
             End If
           Next

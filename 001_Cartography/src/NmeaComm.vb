@@ -388,7 +388,7 @@ Public Class NmeaComm
                 Case "$GPGGA"
                     Me.ParseGPGGA(sentence)
                 Case "$GPGLL"
-                    Me.ParseGPRLL(sentence)
+                    Me.ParseGPGLL(sentence)
                 Case "$GPGSV"
                     Me.ParseGPGSV(sentence)
                 Case "$GPGSA"
@@ -615,7 +615,7 @@ Public Class NmeaComm
     ' transferred to an event. The parsing takes into account the geographic
     ' position latitude/longitude, reference: NAVSTAR GPS User Equipment
     ' Introduction public release version 3.0, September 1991, appendix A-25.
-    Private Function ParseGPRLL(ByVal sentence As String) As Boolean
+    Private Function ParseGPGLL(ByVal sentence As String) As Boolean
         ' Parse input
         Dim Words() As String = GetWords(sentence)
 
