@@ -242,10 +242,11 @@ Public Class Compass
         Dim lInRect As Rectangle
         Dim lMatrix As Drawing2D.Matrix
         Dim lLineMatrix As Drawing2D.Matrix
-        Dim izO As Integer
-        Dim laO As Integer
-        Dim ldO As Integer
-        Dim iiO As Integer
+        Dim lXNorthSouth As Integer
+        Dim lXEastWest As Integer
+        Dim lYNorthSouth As Integer
+        Dim lYEastWest As Integer
+        Dim lTickAngle As Integer
         Dim lfObj1 As Drawing2D.GraphicsPath
         Dim lrgrpCenter As PointF
         Dim lCenterRect As Rectangle
@@ -287,13 +288,13 @@ Public Class Compass
             lGraphics.FillPath(New SolidBrush(lInBackColor), lPath)
             'disegno le linee
             Using lLinePen As New Pen(lLinesColor)
-                For iiO = 0 To 350 Step 10
+                For lTickAngle = 0 To 350 Step 10
                     lLineMatrix = New Drawing2D.Matrix
-                    lLineMatrix.RotateAt(iiO, New PointF(lint_X, lint_Y))
+                    lLineMatrix.RotateAt(lTickAngle, New PointF(lint_X, lint_Y))
                     lGraphics.Transform = lLineMatrix
                     lLineMatrix.Dispose()
                     lGraphics.DrawLine(lLinePen, lint_X, 0, lint_X, lRadius + 8)
-                Next iiO
+                Next lTickAngle
             End Using
 
             lGraphics.ResetTransform()
@@ -302,21 +303,19 @@ Public Class Compass
             'Imposta la trasformazione corrente alla bussola
 
             'Scrittura delle quattro lettere
-            izO = Me.Width / 2 - 6 ' N
-            ldO = lRadius + 10     ' N
-            laO = Me.Width - lRadius - 25   ' E
-            iiO = (Me.Height / 2) - 8   ' E
+            lXNorthSouth = Me.Width / 2 - 6 ' N
+            lYNorthSouth = lRadius + 10     ' N
+            lXEastWest = Me.Width - lRadius - 25   ' E
+            lYEastWest = (Me.Height / 2) - 8   ' E
             ' The letters are drawn under the north rotation. Their positions are fixed pixel
             ' offsets from the edges and do not scale with NESWFont.
-            lGraphics.DrawString("N", lNESWFont, New SolidBrush(NESWColor), izO, ldO)
-            lGraphics.DrawString("E", lNESWFont, New SolidBrush(NESWColor), laO, iiO)
+            lGraphics.DrawString("N", lNESWFont, New SolidBrush(NESWColor), lXNorthSouth, lYNorthSouth)
+            lGraphics.DrawString("E", lNESWFont, New SolidBrush(NESWColor), lXEastWest, lYEastWest)
             ' S reuses N's x, and W reuses E's y.
-            izO = izO             ' S
-            ldO = Me.Height - lRadius - 25 ' S
-            laO = lRadius + 10                                    ' W
-            iiO = iiO                                             ' W
-            lGraphics.DrawString("S", lNESWFont, New SolidBrush(NESWColor), izO, ldO)
-            lGraphics.DrawString("W", lNESWFont, New SolidBrush(NESWColor), laO, iiO)
+            lYNorthSouth = Me.Height - lRadius - 25 ' S
+            lXEastWest = lRadius + 10                                    ' W
+            lGraphics.DrawString("S", lNESWFont, New SolidBrush(NESWColor), lXNorthSouth, lYNorthSouth)
+            lGraphics.DrawString("W", lNESWFont, New SolidBrush(NESWColor), lXEastWest, lYEastWest)
         Catch ex As Exception
         End Try
 
