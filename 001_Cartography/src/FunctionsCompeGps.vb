@@ -176,9 +176,7 @@ Public Module FunctionsCompeGps
                     ' The index comes from the untrimmed row. It still fits the trimmed row
                     ' because the row starts with P, so Trim removes nothing at the front.
                     pos = filerow.IndexOf("="c)
-                    Dim test As String = filerow.Trim.Substring(pos + 1)
-                    Dim w As String() = test.Split(",")
-                    words = w
+                    words = filerow.Trim.Substring(pos + 1).Split(",")
 
                     ' Each point line appends one element, and indexGrfPnt holds the index of the
                     ' last one.
@@ -596,7 +594,7 @@ Public Module FunctionsCompeGps
                     Dim zone As Integer = CompeProjectionNum - 123
                     CompeProjFalseEasting = zone * 1000000 + 500000
                     CompeProjFalseNorthing = 0
-                    CompeProjCenterLon = (zone - 1) * 6 + 3
+                    CompeProjCenterLon = (zone - 1) * cZoneDeg + cZoneDeg \ 2
                     CompeProjCenterLat = 0
                     CompeProjScaleX = 1
 

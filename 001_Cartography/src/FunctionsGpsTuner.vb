@@ -42,7 +42,7 @@ Public Module FunctionsGpsTuner
             Dim recNumber As Integer = -1
             ' Holds Int32.MaxValue until the Border line is seen, so every line after the header
             ' counts as a calibration point.
-            Dim recNumberStartCalibration As Integer = 2147483647
+            Dim recNumberStartCalibration As Integer = Integer.MaxValue
 
             Do While (srReader1.Peek() >= 0)
                 Dim line As String = srReader1.ReadLine

@@ -90,18 +90,18 @@ Public Module FunctionsMap
 
         SetDatumDefault = New XsdDatums.datumType
         With SetDatumDefault
-            .name = "World Geodetic 1984 (WGS84)"
-            .ellipsoid = "WGS84"
-            .rMajor = 6378137.0
-            .rMinor = 6356752.314245179
-            .invFlattening = 298.257223563
-            .flattening = 0.0033528106647474805
-            .eccentricity = 0.08181919084262149
-            .eccentricitySec = 0.08209443794969568
+            .name = App.cDatumStd
+            .ellipsoid = App.cDatumStdEllipsoid
+            .rMajor = App.cDatumStdRMajor
+            .rMinor = App.cDatumStdRMinor
+            .invFlattening = App.cDatumStdInvFlattening
+            .flattening = App.cDatumStdFlattening
+            .eccentricity = App.cDatumStdEccentricity
+            .eccentricitySec = App.cDatumStdEccentricitySec
             ' A zero centre offset means no shift relative to the WGS84 centre.
-            .centerX = 0.0
-            .centerY = 0.0
-            .centerZ = 0.0
+            .centerX = App.cDatumStdCenterX
+            .centerY = App.cDatumStdCenterY
+            .centerZ = App.cDatumStdCenterZ
         End With
 
     End Function

@@ -266,7 +266,7 @@ Public Module FunctionsVect
       datumType = GetDatum(App.gDatums, map.datum)
       'Inizializza la struttura di lettura dati
       fileInpStr = New FileStream(fileDcw, FileMode.Open, FileAccess.Read)
-      streamInp = New StreamReader(New StreamReader(CType(fileInpStr, Stream)).BaseStream, System.Text.Encoding.GetEncoding(28591))
+      streamInp = New StreamReader(New StreamReader(fileInpStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
       'Legge le informazioni sull'header
       lineStr = streamInp.ReadLine
       token = New Tokenizer(lineStr)
@@ -454,7 +454,7 @@ Public Module FunctionsVect
       End If
       'Inizializza la struttura di lettura dati
       fileInpStr = New FileStream(fileShp, FileMode.Open, FileAccess.Read)
-      streamInp = New StreamReader(New StreamReader(CType(fileInpStr, Stream)).BaseStream, System.Text.Encoding.GetEncoding(28591))
+      streamInp = New StreamReader(New StreamReader(fileInpStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
       'Legge le informazioni sull'header
       ReDim buff(99)
       streamInp.Read(buff, 0, 100)
@@ -706,7 +706,7 @@ Public Module FunctionsVect
       End If
       'Inizializza la struttura di lettura dati
       fileInpStr = New FileStream(fileShp, FileMode.Open, FileAccess.Read)
-      streamInp = New StreamReader(New StreamReader(CType(fileInpStr, Stream)).BaseStream, System.Text.Encoding.GetEncoding(28591))
+      streamInp = New StreamReader(New StreamReader(fileInpStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
       'Legge le informazioni sull'header
       ReDim buff(99)
       streamInp.Read(buff, 0, 100)
@@ -1217,7 +1217,7 @@ Public Module FunctionsVect
     Try
       'Inizializza la struttura di lettura dati
       fileInpStr = New FileStream(fileShp, FileMode.Open, FileAccess.Read)
-      streamInp = New StreamReader(New StreamReader(CType(fileInpStr, Stream)).BaseStream, System.Text.Encoding.GetEncoding(28591))
+      streamInp = New StreamReader(New StreamReader(fileInpStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
       'Legge le informazioni sull'header
       ReDim buff(99)
       ' Same header layout as in the import functions: big-endian at offsets 0 and 24,
@@ -1318,8 +1318,8 @@ Public Module FunctionsVect
         ' The base name from GetThemeFilename is shared by the .shp, the .shx and the dbf table,
         ' so the three pair up. FileMode.Create replaces an existing file with that name.
         fileOutpShxStr = New FileStream(dirShp + "\" + GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) + cExtShx, FileMode.Create, FileAccess.Write)
-        streamOutpShp = New StreamWriter(New StreamWriter(CType(fileOutpShpStr, Stream)).BaseStream, System.Text.Encoding.GetEncoding(28591))
-        streamOutpShx = New StreamWriter(New StreamWriter(CType(fileOutpShxStr, Stream)).BaseStream, System.Text.Encoding.GetEncoding(28591))
+        streamOutpShp = New StreamWriter(New StreamWriter(fileOutpShpStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
+        streamOutpShx = New StreamWriter(New StreamWriter(fileOutpShxStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
         'Crea la tabella dBase
         newCreateTableDbf = cCreateTableDbf.Replace("<table>", GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme))
         ' The table has an ID and a NAME column, with one row per record written below.
@@ -1431,8 +1431,8 @@ Public Module FunctionsVect
         'Apre lo stream in scrittura su file
         fileOutpShpStr = New FileStream(dirShp + "\" + GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) + cExtShp, FileMode.Create, FileAccess.Write)
         fileOutpShxStr = New FileStream(dirShp + "\" + GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) + cExtShx, FileMode.Create, FileAccess.Write)
-        streamOutpShp = New StreamWriter(New StreamWriter(CType(fileOutpShpStr, Stream)).BaseStream, System.Text.Encoding.GetEncoding(28591))
-        streamOutpShx = New StreamWriter(New StreamWriter(CType(fileOutpShxStr, Stream)).BaseStream, System.Text.Encoding.GetEncoding(28591))
+        streamOutpShp = New StreamWriter(New StreamWriter(fileOutpShpStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
+        streamOutpShx = New StreamWriter(New StreamWriter(fileOutpShxStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
         'Crea la tabella dBase
         newCreateTableDbf = cCreateTableDbf.Replace("<table>", GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme))
         comm = New Odbc.OdbcCommand(newCreateTableDbf, conn)
@@ -1545,8 +1545,8 @@ Public Module FunctionsVect
         'Apre lo stream in scrittura su file
         fileOutpShpStr = New FileStream(dirShp + "\" + GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) + cExtShp, FileMode.Create, FileAccess.Write)
         fileOutpShxStr = New FileStream(dirShp + "\" + GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) + cExtShx, FileMode.Create, FileAccess.Write)
-        streamOutpShp = New StreamWriter(New StreamWriter(CType(fileOutpShpStr, Stream)).BaseStream, System.Text.Encoding.GetEncoding(28591))
-        streamOutpShx = New StreamWriter(New StreamWriter(CType(fileOutpShxStr, Stream)).BaseStream, System.Text.Encoding.GetEncoding(28591))
+        streamOutpShp = New StreamWriter(New StreamWriter(fileOutpShpStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
+        streamOutpShx = New StreamWriter(New StreamWriter(fileOutpShxStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
         'Crea la tabella dBase
         newCreateTableDbf = cCreateTableDbf.Replace("<table>", GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme))
         comm = New Odbc.OdbcCommand(newCreateTableDbf, conn)
@@ -1688,8 +1688,8 @@ Public Module FunctionsVect
         'Apre lo stream in scrittura su file
         fileOutpShpStr = New FileStream(dirShp + "\" + GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) + cExtShp, FileMode.Create, FileAccess.Write)
         fileOutpShxStr = New FileStream(dirShp + "\" + GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) + cExtShx, FileMode.Create, FileAccess.Write)
-        streamOutpShp = New StreamWriter(New StreamWriter(CType(fileOutpShpStr, Stream)).BaseStream, System.Text.Encoding.GetEncoding(28591))
-        streamOutpShx = New StreamWriter(New StreamWriter(CType(fileOutpShxStr, Stream)).BaseStream, System.Text.Encoding.GetEncoding(28591))
+        streamOutpShp = New StreamWriter(New StreamWriter(fileOutpShpStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
+        streamOutpShx = New StreamWriter(New StreamWriter(fileOutpShxStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
         'Crea la tabella dBase
         newCreateTableDbf = cCreateTableDbf.Replace("<table>", GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme))
         comm = New Odbc.OdbcCommand(newCreateTableDbf, conn)

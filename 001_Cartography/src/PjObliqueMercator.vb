@@ -114,7 +114,6 @@ Module PjObliqueMercator
             Dim RotNorthing As Double = UeiBY * Math.Cos(AngleO) - VeeBY * Math.Sin(AngleO)
 
 
-            Dim AXIS3 As Double = GeoPoint.Height
 
 
             ' 2.78
@@ -122,7 +121,7 @@ Module PjObliqueMercator
 
             Dim Y As Double = RotNorthing + CDbl(Projection.falseNorthing)
 
-            Dim Z As Double = AXIS3
+            Dim Z As Double = GeoPoint.Height
 
             If Double.IsNaN(X) Or Double.IsNaN(Y) Or Double.IsNaN(Z) Then
                 Return Nothing

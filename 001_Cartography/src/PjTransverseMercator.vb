@@ -52,13 +52,12 @@ Public Module PjTransverseMercator
             YPrime = CDbl(Projection.scaleY) * (M - M0_ + nu * Math.Tan(GeoPoint.Latitude) * YPrime)
 
 
-            Dim AXIS3 As Double = GeoPoint.Height
             ' 2.78
             Dim X As Double = XPrime + CDbl(Projection.falseEasting)
 
             Dim Y As Double = YPrime + CDbl(Projection.falseNorthing)
 
-            Dim Z As Double = AXIS3
+            Dim Z As Double = GeoPoint.Height
             ' 2.8d
             If Double.IsNaN(X) Or Double.IsNaN(Y) Or Double.IsNaN(Z) Then
                 Return Nothing

@@ -119,10 +119,9 @@ Public Module PjCassiniSoldner
             ' A latitude beyond plus or minus pi/2 is rejected as Nothing and is not folded back.
             If Math.Abs(Lat) > (Math.PI / 2) Then Return Nothing
 
-            Dim X1 As Double = D
             Dim T1D3 As Double = T1 * (D ^ 3) / 3
             Dim T1SqD5_15 As Double = (1 + 3 * T1) * T1 * (D ^ 5) / 15
-            Lon = Functions.AdjustRad(centerLon + (X1 - T1D3 + T1SqD5_15) / Math.Cos(phi1), Math.PI)      ' using a French Gov document
+            Lon = Functions.AdjustRad(centerLon + (D - T1D3 + T1SqD5_15) / Math.Cos(phi1), Math.PI)      ' using a French Gov document
 
             ' The longitude is wrapped into plus or minus pi, as in the forward function.
             If Math.Abs(Lon) > Math.PI Then Return Nothing
