@@ -1017,7 +1017,6 @@ Public Module Functions
                             If s <= (CDbl(Map.size.width) * CDbl(Map.size.height) * 2 / 100) Then
                                 GoTo NextPoint
                             End If
-                            Map2 = New XsdMap.map
                             ' Each triangle is solved on a deep copy whose points are replaced by
                             ' just these three. The solve therefore never writes into Map's own
                             ' points or coefficients.
@@ -1313,7 +1312,7 @@ NextPoint:
     Public Function RgbToColor(ByVal rgbValues() As Byte) As System.Drawing.Color
 
         ' FromArgb with three components gives a fully opaque colour.
-        Return System.Drawing.Color.FromArgb(CInt(rgbValues(0)), CInt(rgbValues(1)), CInt(rgbValues(2)))
+        Return System.Drawing.Color.FromArgb(rgbValues(0), rgbValues(1), rgbValues(2))
 
     End Function
 

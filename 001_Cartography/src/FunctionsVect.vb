@@ -492,7 +492,7 @@ Public Module FunctionsVect
         ' corrupt length.
         CheckShpSize(CLng(cntCoord) * 2 - 4, fileInpStr.Length)
         Select Case shpType
-          Case 1, 11, 21
+          Case ShapeTypes.Point, ShapeTypes.PointZ, ShapeTypes.PointM
             'Point
             CheckShpSize(CLng(cntCoord - curPos) * 2 - 16, fileInpStr.Length)
             ' At least 16 bytes (X and Y) must follow the shape type. A Point has cntCoord 10;
@@ -528,7 +528,7 @@ Public Module FunctionsVect
             End If
           ' Only point records become toponyms. Multipoint, polyline and polygon records are read
           ' past so the stream stays aligned, but create nothing.
-          Case 8, 18, 28
+          Case ShapeTypes.MultiPoint, ShapeTypes.MultiPointZ, ShapeTypes.MultiPointM
             'MultiPoint (non trattato)
             'Legge i bounds
             ReDim buff(35)
@@ -549,7 +549,7 @@ Public Module FunctionsVect
               ReDim buff((cntCoord - curPos) * 2 - 1)
               streamInp.Read(buff, 0, (cntCoord - curPos) * 2)
             End If
-          Case 3, 13, 23
+          Case ShapeTypes.PolyLine, ShapeTypes.PolyLineZ, ShapeTypes.PolyLineM
             'Polyline
             'Legge i bounds
             ReDim buff(39)
@@ -587,7 +587,7 @@ Public Module FunctionsVect
               ReDim buff((cntCoord - curPos) * 2 - 1)
               streamInp.Read(buff, 0, (cntCoord - curPos) * 2)
             End If
-          Case 5, 15, 25
+          Case ShapeTypes.Polygon, ShapeTypes.PolygonZ, ShapeTypes.PolygonM
             'Polygon
             'Legge i bounds
             ReDim buff(39)
@@ -618,7 +618,7 @@ Public Module FunctionsVect
               ReDim buff((cntCoord - curPos) * 2 - 1)
               streamInp.Read(buff, 0, (cntCoord - curPos) * 2)
             End If
-          Case 31
+          Case ShapeTypes.MultiPatch
             'MultiPatch
             Throw New Exception(My.Resources.Messages.NotSuppShpType)
           ' Any other shape type aborts the whole load, including the null shape 0 that
@@ -757,8 +757,8 @@ Public Module FunctionsVect
         CheckShpSize(CLng(cntCoord) * 2 - 4, fileInpStr.Length)
         Select Case shpType
           ' A null shape has no content after its type and adds nothing.
-          Case 0
-          Case 1, 11, 21
+          Case ShapeTypes.NullShape
+          Case ShapeTypes.Point, ShapeTypes.PointZ, ShapeTypes.PointM
             'Point
             CheckShpSize(CLng(cntCoord - curPos) * 2 - 16, fileInpStr.Length)
             ReDim buff((cntCoord - curPos) * 2 - 1)
@@ -813,7 +813,7 @@ Public Module FunctionsVect
               If CDec(coordMetric.X) > theme.bounds.maxx Then theme.bounds.maxx = coordMetric.X
               If CDec(coordMetric.Y) > theme.bounds.maxy Then theme.bounds.maxy = coordMetric.Y
             End If
-          Case 8, 18, 28
+          Case ShapeTypes.MultiPoint, ShapeTypes.MultiPointZ, ShapeTypes.MultiPointM
             'MultiPoint
             'Legge i bounds
             ReDim buff(35)
@@ -911,7 +911,7 @@ Public Module FunctionsVect
               ReDim buff((cntCoord - curPos) * 2 - 1)
               streamInp.Read(buff, 0, (cntCoord - curPos) * 2)
             End If
-          Case 3, 13, 23
+          Case ShapeTypes.PolyLine, ShapeTypes.PolyLineZ, ShapeTypes.PolyLineM
             'Polyline
             'Legge i bounds
             ReDim buff(39)
@@ -1047,7 +1047,7 @@ Public Module FunctionsVect
               ReDim buff((cntCoord - curPos) * 2 - 1)
               streamInp.Read(buff, 0, (cntCoord - curPos) * 2)
             End If
-          Case 5, 15, 25
+          Case ShapeTypes.Polygon, ShapeTypes.PolygonZ, ShapeTypes.PolygonM
             'Polygon
             'Legge i bounds
             ReDim buff(39)
@@ -1180,7 +1180,7 @@ Public Module FunctionsVect
               streamInp.Read(buff, 0, (cntCoord - curPos) * 2)
             End If
           ' MultiPatch and unknown types abort the whole load. The theme is not added to the map.
-          Case 31
+          Case ShapeTypes.MultiPatch
             'MultiPatch
             Throw New Exception(My.Resources.Messages.NotSuppShpType)
           Case Else
@@ -1415,7 +1415,7 @@ Public Module FunctionsVect
           streamOutpShp.Write(buff)
           ' The 20 bytes hold the shape type at 0, X at 4 and Y at 12.
           ReDim buff(recLenPnt * 2 - 1)
-          buff = PutInteger(1, buff, 0, False)
+          buff = PutInteger(ShapeTypes.Point, buff, 0, False)
           buff = PutDouble(CType(newVect.themeCollection(indTheme).pointsCollection(iPnt).x, Double), buff, 4, False)
           buff = PutDouble(CType(newVect.themeCollection(indTheme).pointsCollection(iPnt).y, Double), buff, 12, False)
           streamOutpShp.Write(buff)
