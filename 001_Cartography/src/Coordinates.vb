@@ -212,9 +212,9 @@ Public Module Coordinates
             ' gives 1.000002, and 1" is about 4.848e-6 rad. The small-angle form below uses these
             ' radians directly as matrix terms.
             scalingE = (1.0# + FromDatum.scaling / 1000000.0#)
-            rotationX = FromDatum.rotationX * Math.PI / 180.0# / 3600.0#
-            rotationY = FromDatum.rotationY * Math.PI / 180.0# / 3600.0#
-            rotationZ = FromDatum.rotationZ * Math.PI / 180.0# / 3600.0#
+            rotationX = FromDatum.rotationX * Math.PI / 180.0# / App.cSecsXGr
+            rotationY = FromDatum.rotationY * Math.PI / 180.0# / App.cSecsXGr
+            rotationZ = FromDatum.rotationZ * Math.PI / 180.0# / App.cSecsXGr
 
             UXD1 = scalingE * (X + Z * rotationY - Y * rotationZ) + FromDatum.centerX
             UYD1 = scalingE * (Y + X * rotationZ - Z * rotationX) + FromDatum.centerY
@@ -225,9 +225,9 @@ Public Module Coordinates
             ' ToDatum's parameters are applied with reversed signs: scale 1 - s/1e6, opposite
             ' rotations, and the translation subtracted. So both datums must state their
             ' parameters relative to the same common frame.
-            rotationX = ToDatum.rotationX * Math.PI / 180.0# / 3600.0#
-            rotationY = ToDatum.rotationY * Math.PI / 180.0# / 3600.0#
-            rotationZ = ToDatum.rotationZ * Math.PI / 180.0# / 3600.0#
+            rotationX = ToDatum.rotationX * Math.PI / 180.0# / App.cSecsXGr
+            rotationY = ToDatum.rotationY * Math.PI / 180.0# / App.cSecsXGr
+            rotationZ = ToDatum.rotationZ * Math.PI / 180.0# / App.cSecsXGr
 
             UXD0 = scalingE * (UXD1 - UZD1 * rotationY + UYD1 * rotationZ) - ToDatum.centerX
             UYD0 = scalingE * (UYD1 - UXD1 * rotationZ + UZD1 * rotationX) - ToDatum.centerY

@@ -331,7 +331,7 @@ Public Module Functions
     End Function
 
     Public Function DmsToDeg(ByVal Degminsec As Coordinates.CoordDMS) As Double
-        Return (Math.Abs(Degminsec.Degree) + Degminsec.Minutes / 60 + Degminsec.Seconds / 3600) * _
+        Return (Math.Abs(Degminsec.Degree) + Degminsec.Minutes / 60 + Degminsec.Seconds / App.cSecsXGr) * _
             Degminsec.Sign
 
     End Function
