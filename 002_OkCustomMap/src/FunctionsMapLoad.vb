@@ -442,7 +442,7 @@ Module FunctionsMapLoad
             End If
             ' Standard output is read only after the exit-code check. The listing is shown on the
             ' first wizard page via gTmpInformation.
-            Dim mResultGdalInfo As String = mProcess.StandardOutput.ReadToEnd
+            Dim mListGeoInfo As String = mProcess.StandardOutput.ReadToEnd
 
 
             Cursor.Current = Cursors.Default
@@ -450,7 +450,7 @@ Module FunctionsMapLoad
             ' Page order matters: information, units, preset, datum, projection. Only the first
             ' page is shown with gTmpEnd False.
             Dim mFarr As Form() = New Form() {New frmShowInformation, New frmSelectUnits, New frmSelectProjectionPreset, New frmSelectDatum, New frmSelectProjection}
-            gTmpInformation = mResultGdalInfo
+            gTmpInformation = mListGeoInfo
             gTmpMetricUnit = "Meter"
             gTmpProjectionPredef = "Customized"
             gTmpDatum = CType(ObjectCopy(gStdDatum), XsdDatums.datumType)
@@ -1039,14 +1039,14 @@ Module FunctionsMapLoad
             gTmpProjection.name = mOziInfo.OziProjectionName
             gTmpProjection.falseEasting = mOziInfo.OziProjFalseEasting
             gTmpProjection.falseNorthing = mOziInfo.OziProjFalseNorthing
-            gTmpProjection.centerLon = CType(mOziInfo.OziProjCenterLon, Decimal)
-            gTmpProjection.centerLat = CType(mOziInfo.OziProjCenterLat, Decimal)
-            gTmpProjection.scaleX = CType(mOziInfo.OziProjScaleX, Decimal)
-            gTmpProjection.scaleY = CType(mOziInfo.OziProjScaleX, Decimal)
+            gTmpProjection.centerLon = mOziInfo.OziProjCenterLon
+            gTmpProjection.centerLat = mOziInfo.OziProjCenterLat
+            gTmpProjection.scaleX = mOziInfo.OziProjScaleX
+            gTmpProjection.scaleY = mOziInfo.OziProjScaleX
             gTmpProjection.centerLineAzimuth = 0
             gTmpProjection.centerLineBearing = 0
-            gTmpProjection.firstStdLat = CType(mOziInfo.OziProjFirstStdLat, Decimal)
-            gTmpProjection.secondStdLat = CType(mOziInfo.OziProjSecondStdLat, Decimal)
+            gTmpProjection.firstStdLat = mOziInfo.OziProjFirstStdLat
+            gTmpProjection.secondStdLat = mOziInfo.OziProjSecondStdLat
 
 
             mTmpMap.filename = mFileInfoImg.Name
@@ -1683,14 +1683,14 @@ Module FunctionsMapLoad
             gTmpProjection.name = mCompeInfo.CompeProjectionName
             gTmpProjection.falseEasting = mCompeInfo.CompeProjFalseEasting
             gTmpProjection.falseNorthing = mCompeInfo.CompeProjFalseNorthing
-            gTmpProjection.centerLon = CType(mCompeInfo.CompeProjCenterLon, Decimal)
-            gTmpProjection.centerLat = CType(mCompeInfo.CompeProjCenterLat, Decimal)
-            gTmpProjection.scaleX = CType(mCompeInfo.CompeProjScaleX, Decimal)
-            gTmpProjection.scaleY = CType(mCompeInfo.CompeProjScaleX, Decimal)
+            gTmpProjection.centerLon = mCompeInfo.CompeProjCenterLon
+            gTmpProjection.centerLat = mCompeInfo.CompeProjCenterLat
+            gTmpProjection.scaleX = mCompeInfo.CompeProjScaleX
+            gTmpProjection.scaleY = mCompeInfo.CompeProjScaleX
             gTmpProjection.centerLineAzimuth = 0
             gTmpProjection.centerLineBearing = 0
-            gTmpProjection.firstStdLat = CType(mCompeInfo.CompeProjFirstStdLat, Decimal)
-            gTmpProjection.secondStdLat = CType(mCompeInfo.CompeProjSecondStdLat, Decimal)
+            gTmpProjection.firstStdLat = mCompeInfo.CompeProjFirstStdLat
+            gTmpProjection.secondStdLat = mCompeInfo.CompeProjSecondStdLat
 
 
             mTmpMap.filename = mFileInfoImg.Name
@@ -1715,8 +1715,8 @@ Module FunctionsMapLoad
 
                 ' In lat/lon files coordX holds the longitude and coordY the latitude.
                 If mCompeInfo.CompeCoordinates = FunctionsCompeGps.CompeGpsMaps.CompeCoordinatesType.LatLon Then
-                    mMapGref.lon = CType(mCompeInfo.CompeGrefPntCollection(i).coordX, Decimal)
-                    mMapGref.lat = CType(mCompeInfo.CompeGrefPntCollection(i).coordY, Decimal)
+                    mMapGref.lon = mCompeInfo.CompeGrefPntCollection(i).coordX
+                    mMapGref.lat = mCompeInfo.CompeGrefPntCollection(i).coordY
                 Else
                     If mCompeInfo.CompeCoordinates = FunctionsCompeGps.CompeGpsMaps.CompeCoordinatesType.UTM Then
                         ' UTM points need a numeric zone; the first point without one aborts the
@@ -1832,15 +1832,15 @@ Module FunctionsMapLoad
                     ' An empty answer, which is what Cancel returns, ends the import.
                     mString = InputBox(mMapSelect, lCaption, "1")
                     If mString = "" Then Return Nothing
-                    Dim mIntChar As Integer = 0
+                    Dim mMapNumber As Integer = 0
                     ' Input that is not an integer, or is outside 1 to n_maps, simply asks again.
-                    If Not Integer.TryParse(mString, mIntChar) Then Continue Do
-                    If (CType(mString, Integer) < 1) Or (CType(mString, Integer) > mTrackMakerInfo.Header.n_maps) Then Continue Do
+                    If Not Integer.TryParse(mString, mMapNumber) Then Continue Do
+                    If (mMapNumber < 1) Or (mMapNumber > mTrackMakerInfo.Header.n_maps) Then Continue Do
                     ' no map selected
-                    If CType(mString, Integer) = 0 Then Return Nothing
+                    If mMapNumber = 0 Then Return Nothing
                     ' The user enters a 1-based number; mCount is the 0-based index into Images
                     ' and ImagesBytes.
-                    mCount = CType(mString, Integer) - 1
+                    mCount = mMapNumber - 1
                     Exit Do
                 Loop
             End If
@@ -1952,10 +1952,10 @@ Module FunctionsMapLoad
             gTmpProjection.centerLat = CType(mTrackMakerInfo.ProjectionCenterLat, Decimal)
             gTmpProjection.scaleX = CType(mTrackMakerInfo.Grids.scale1, Decimal)
             gTmpProjection.scaleY = CType(mTrackMakerInfo.Grids.scale1, Decimal)
-            gTmpProjection.centerLineAzimuth = CType(0, Decimal)
-            gTmpProjection.centerLineBearing = CType(0, Decimal)
-            gTmpProjection.firstStdLat = CType(0, Decimal)
-            gTmpProjection.secondStdLat = CType(0, Decimal)
+            gTmpProjection.centerLineAzimuth = 0
+            gTmpProjection.centerLineBearing = 0
+            gTmpProjection.firstStdLat = 0
+            gTmpProjection.secondStdLat = 0
 
 
             mTmpMap.filename = mFileInfo.Name
