@@ -376,7 +376,7 @@ Module FunctionsMapLoad
             ' The first listgeo run with -tfw writes a world file beside the GeoTIFF, which is
             ' then read back like any world file. The tool is expected in a folder next to the
             ' application's startup directory.
-            Dim mProgramName As String = System.Windows.Forms.Application.StartupPath & "\..\geotiff-bin-1.1.4\listgeo.exe",
+            Dim mProgramName As String = System.Windows.Forms.Application.StartupPath & App.cListGeoExe,
             mArguments As String = """" & lFilename & """ -tfw"
 
             Dim mProcess As System.Diagnostics.Process =
@@ -412,7 +412,7 @@ Module FunctionsMapLoad
                 Return Nothing
             End If
 
-            Dim mTempDir As String = System.Windows.Forms.Application.UserAppDataPath & "\temp\"
+            Dim mTempDir As String = System.Windows.Forms.Application.UserAppDataPath & App.cDirTemp
             Dim mDirInfo As New DirectoryInfo(mTempDir)
             If Not mDirInfo.Exists Then Directory.CreateDirectory(mTempDir)
             Dim mLogFile As String = App.FilenameNoExt(mFileInfo.Name) & App.cExtLog

@@ -65,9 +65,9 @@ Friend Class frmMdiHelpAbout
             ' This inner handler turns a failure to launch msinfo32 into a message, so that case
             ' does not end the application.
             Try
-                Dim oProcess As Process = Diagnostics.Process.Start("msinfo32.exe")
+                Diagnostics.Process.Start(App.cSystemInfoExe)
             Catch ex As Exception
-                System.Windows.Forms.MessageBox.Show(My.Resources.Messages.FileUnableToOpen.Replace("{0}", "msinfo32.exe"), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                System.Windows.Forms.MessageBox.Show(My.Resources.Messages.FileUnableToOpen.Replace("{0}", App.cSystemInfoExe), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         Catch ex As Exception
             Dim errMsg As New WinForm.ErrorMessage(ex)

@@ -23,7 +23,7 @@ Friend Class frmMdiHelpTips
         Try
             ' The tips file name carries the language code from the preferences, so each language
             ' needs its own file in the user's defs folder.
-            mTips = LoadTips(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & "\defs\Tips." & gPreferences.general.language & ".xml")
+            mTips = LoadTips(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & App.cDirDefs & App.cFileTips & "." & gPreferences.general.language & ".xml")
             chkTipsOnStartup.Checked = gPreferences.general.tipsOnStartup
             ' This needs mTips already loaded, because it reads the tip count.
             AbilitaPrevNext()

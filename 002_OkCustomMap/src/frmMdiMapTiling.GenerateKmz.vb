@@ -24,7 +24,7 @@ Partial Friend Class frmMdiMapTiling
 
             ' File doc.kml
 
-            Dim lTempFolder As String = Application.UserAppDataPath & "\temp\"
+            Dim lTempFolder As String = Application.UserAppDataPath & App.cDirTemp
             ' The whole temp folder is removed first, otherwise tiles left from an earlier run
             ' would be zipped into the new KMZ. If it cannot be deleted, generation stops.
             If Directory.Exists(lTempFolder) Then
@@ -38,7 +38,7 @@ Partial Friend Class frmMdiMapTiling
                 End Try
             End If
 
-            Dim lFolder As String = Application.UserAppDataPath & "\temp\files\"
+            Dim lFolder As String = Application.UserAppDataPath & App.cDirTempFiles
             Directory.CreateDirectory(lFolder)
 
             Dim lFileInfo As New FileInfo(SaveFileDialog1.FileName)
@@ -152,7 +152,7 @@ Partial Friend Class frmMdiMapTiling
                             lImageFilter = ImageFilter.Lanczos3
                     End Select
 
-                    Dim lTempFileJpg As String = Application.UserAppDataPath & "\temp\MapTilingTemp.jpg"
+                    Dim lTempFileJpg As String = Application.UserAppDataPath & App.cDirTemp & "MapTilingTemp.jpg"
                     Try
                         ' The crop is first written at full size and quality 100, so the chosen
                         ' resize filter and JPEG quality are applied only once, in the step below.
@@ -356,12 +356,12 @@ Partial Friend Class frmMdiMapTiling
             End Try
 
             ' Archivio zip
-            Dim startInfo As String = Application.StartupPath & "\..\7zip\7za.exe"
+            Dim lZipExe As String = Application.StartupPath & App.c7ZipExe
             ' The archive gets the files folder plus doc.kml from the temp folder. It is built as
             ' a .zip and then copied to the chosen name, since a KMZ is a zip archive.
             Dim arguments As String = "a -tzip """ & lTempFolder & "MapTilingKmlKmz.zip"" """ & lFolder.TrimEnd("\"c) & """ -i!""" & lTempFolder & "doc.kml"""
             Dim proc As System.Diagnostics.Process = New System.Diagnostics.Process()
-            proc.StartInfo.FileName = startInfo
+            proc.StartInfo.FileName = lZipExe
             proc.StartInfo.Arguments = arguments
             proc.StartInfo.UseShellExecute = False
             proc.StartInfo.RedirectStandardError = True

@@ -25,15 +25,15 @@ Partial Friend Class frmMdiMapTiling
             Call WinForm.Functions.VisualizzaForm(lFrmMdiSplash, Nothing, Nothing, False)
             Call ShowActivities(lFrmMdiSplash, My.Resources.Messages.Initializing)
             Call ShowActivities(lFrmMdiSplash, My.Resources.Messages.LoadingConversionUnits)
-            Cartography.App.gConversionUnits = App.LoadConversionUnits(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & "\defs\ConversionUnits.xml")
+            Cartography.App.gConversionUnits = App.LoadConversionUnits(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & App.cDirDefs & App.cFileConversionUnits)
             Call ShowActivities(lFrmMdiSplash, My.Resources.Messages.LoadingPresetsDatum)
-            Cartography.App.gProjectionPresets = App.LoadProjectionPresets(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & "\defs\ProjectionPresets.xml")
+            Cartography.App.gProjectionPresets = App.LoadProjectionPresets(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & App.cDirDefs & App.cFileProjectionPresets)
             Call ShowActivities(lFrmMdiSplash, My.Resources.Messages.LoadingDatum)
             ' Datums must be loaded before GetDatum is called below, which looks them up in
             ' gDatums by name.
-            Cartography.App.gDatums = App.LoadDatums(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & "\defs\Datums.xml")
+            Cartography.App.gDatums = App.LoadDatums(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & App.cDirDefs & App.cFileDatums)
             Call ShowActivities(lFrmMdiSplash, My.Resources.Messages.LoadingProjections)
-            Cartography.App.gProjections = App.LoadProjections(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & "\defs\Projections.xml")
+            Cartography.App.gProjections = App.LoadProjections(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & App.cDirDefs & App.cFileProjections)
 
             ' gPreferences is read here but not loaded in this method, so it must already be set
             ' before Load runs.
@@ -182,15 +182,15 @@ Partial Friend Class frmMdiMapTiling
             ' the next start reopens them.
             App.gPreferences.initDir.map = App.gInitDirMap
             App.gPreferences.initDir.iex = App.gInitDirIex
-            App.SavePreferences(App.gPreferences, My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & "\defs\Preferences.xml")
+            App.SavePreferences(App.gPreferences, My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & App.cDirDefs & App.cFilePreferences)
 
             SaveLayout("")
 
-            If System.IO.Directory.Exists(Application.UserAppDataPath + "\temp\") Then
+            If System.IO.Directory.Exists(Application.UserAppDataPath + App.cDirTemp) Then
                 Try
                     ' Deletion errors, such as a file still in use, are ignored so they do not
                     ' stop the program from closing.
-                    System.IO.Directory.Delete(Application.UserAppDataPath + "\temp\", True)
+                    System.IO.Directory.Delete(Application.UserAppDataPath + App.cDirTemp, True)
                 Catch ex As Exception
 
                 End Try

@@ -136,7 +136,7 @@ Friend Class frmMdiPreferences
             App.gPreferences.maps.altMapImageDir = txtAltMapImageDir.Text
             ' OK and Apply both write to the same per-user file, under "defs" in the user's
             ' application data folder.
-            App.SavePreferences(App.gPreferences, My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & "\defs\Preferences.xml")
+            App.SavePreferences(App.gPreferences, My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & App.cDirDefs & App.cFilePreferences)
         Catch ex As System.Exception
             Dim err As New WinForm.ErrorMessage(ex)
             App.FatalError(err)

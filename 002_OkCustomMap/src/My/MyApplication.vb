@@ -10,19 +10,19 @@ Namespace My
 
             ' A missing defs folder marks the first start with this user data folder, so defaults
             ' are copied and older preferences are looked for only then.
-            If Not Directory.Exists(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData + "\defs\") Then
+            If Not Directory.Exists(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData + App.cDirDefs) Then
                 CopyDirectory(My.Application.Info.DirectoryPath + "\..\data\", My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData, "Startup")
                 lLastVersion = GetLastPreferences()
             End If
-            gPreferences = LoadPreferences(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData + "\defs\Preferences.xml")
+            gPreferences = LoadPreferences(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData + App.cDirDefs + App.cFilePreferences)
             SetNewValuesPreferences(lLastVersion, lNewVersion)
             SetLanguage()
         End Sub
 
         Private Sub SetNewValuesPreferences(ByVal lLastVersion As String, ByVal lNewVersion As String)
 
-            gPreferences.initDir.map = gPreferences.initDir.map.Replace("$ApplicationData$", My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData)
-            gPreferences.initDir.iex = gPreferences.initDir.iex.Replace("$ApplicationData$", My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData)
+            gPreferences.initDir.map = gPreferences.initDir.map.Replace(App.cDirAppData, My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData)
+            gPreferences.initDir.iex = gPreferences.initDir.iex.Replace(App.cDirAppData, My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData)
 
             If lLastVersion <> "" Then
                 ' Paths into the old version folder move to the new one, e.g. ...\1.2.9\maps
@@ -79,7 +79,7 @@ Namespace My
             ' rewrite.
             If IsNothing(LastPreferecesDirInfo) Then Return Nothing
 
-            LastPreferecesFileName = DirSlash(LastPreferecesDirInfo.FullName) + "\defs\Preferences.xml"
+            LastPreferecesFileName = DirSlash(LastPreferecesDirInfo.FullName) + App.cDirDefs + App.cFilePreferences
 
             If Not File.Exists(LastPreferecesFileName) Then Return Nothing
 
@@ -91,7 +91,7 @@ Namespace My
             End Try
 
             ' This overwrites the default file copied just before, so the copy must run first.
-            CopyFile(LastPreferecesFileName, DirSlash(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData) + "\defs\Preferences.xml", True, "Startup")
+            CopyFile(LastPreferecesFileName, DirSlash(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData) + App.cDirDefs + App.cFilePreferences, True, "Startup")
 
             Return lLastMajor.ToString + "." + lLastMinor.ToString + "." + lLastBuild.ToString
 
