@@ -132,15 +132,15 @@ Partial Friend Class frmMdiMapTiling
     Private Function GetBelriFenVersion() As String
         Try
             Dim lVer As String = ""
-            Dim lNewVer As String = ""
+            Dim lPadXml As String = ""
             Try
                 Dim lHTTPGet As New HttpClient.HttpClient()
-                lNewVer = lHTTPGet.GetPageHtml("http://www.mapupdates.example/padcustom.xml")
+                lPadXml = lHTTPGet.GetPageHtml("http://www.mapupdates.example/padcustom.xml")
                 Dim lXml As New XmlDocument
                 ' Without a resolver, external DTDs and entities in the downloaded document are
                 ' not fetched.
                 lXml.XmlResolver = Nothing
-                lXml.LoadXml(lNewVer)
+                lXml.LoadXml(lPadXml)
                 ' InnerXml returns the raw element content, so surrounding whitespace would make
                 ' the comparison with ProductVersion fail.
                 lVer = lXml("XML_DIZ_INFO")("Program_Info")("Program_Version").InnerXml
@@ -204,8 +204,8 @@ Partial Friend Class frmMdiMapTiling
                 ' where Mono's message loop would not end the application: this instance ends here.
                 End
             Else
-                Dim lNewHelp As New frmMdiDonate
-                Call lNewHelp.ShowDialog()
+                Dim lFrmMdiDonate As New frmMdiDonate
+                Call lFrmMdiDonate.ShowDialog()
             End If
 
         Catch ex As Exception

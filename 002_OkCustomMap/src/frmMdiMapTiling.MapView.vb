@@ -254,10 +254,10 @@ Partial Class frmMdiMapTiling
         Try
             If mFileNameMap = "" Then
                 Dim Loc As Point = New Point(30, 30)
-                Dim huge As SizeF = gra.MeasureString(My.Resources.Messages.LoadAMap, mFontText)
+                Dim lTextSize As SizeF = gra.MeasureString(My.Resources.Messages.LoadAMap, mFontText)
                 ' The width is padded by 3 pixels so the background box fully covers the measured
                 ' text.
-                Dim lSize As Size = New Size(huge.Width + 3, huge.Height)
+                Dim lSize As Size = New Size(lTextSize.Width + 3, lTextSize.Height)
                 Dim r As Rectangle = New Rectangle(Loc.X, Loc.Y, lSize.Width, lSize.Height)
                 gra.FillRectangle(mBackTextBrush, r)
                 gra.DrawString(My.Resources.Messages.LoadAMap, mFontText, mForeTextBrush, Loc.X, Loc.Y)
@@ -269,8 +269,8 @@ Partial Class frmMdiMapTiling
             ' cMaxTiles.
             If CInt(lblTilesNumWidth.Text) * CInt(lblTilesNumHeight.Text) > cMaxTiles Then
                 Dim Loc As Point = New Point(30, 30)
-                Dim huge As SizeF = gra.MeasureString(My.Resources.Messages.TooManyTiles, mFontText)
-                Dim lSize As Size = New Size(huge.Width + 3, huge.Height)
+                Dim lTextSize As SizeF = gra.MeasureString(My.Resources.Messages.TooManyTiles, mFontText)
+                Dim lSize As Size = New Size(lTextSize.Width + 3, lTextSize.Height)
                 Dim r As Rectangle = New Rectangle(Loc.X, Loc.Y, lSize.Width, lSize.Height)
                 gra.FillRectangle(mBackTextBrush, r)
                 gra.DrawString(My.Resources.Messages.TooManyTiles, mFontText, mForeTextBrush, Loc.X, Loc.Y)

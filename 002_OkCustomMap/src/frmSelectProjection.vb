@@ -51,8 +51,8 @@ Friend Class frmSelectProjection
         Try
             ' The list is Sorted, so its indexes do not match projectionCollection; the projection
             ' is looked up by its displayed name.
-            Dim projID As Cartography.XsdProjections.projectionType = Cartography.Functions.GetProjection(Cartography.App.gProjections, cboProjection.Text)
-            lblCategory.Text = projID.category
+            Dim lProjection As Cartography.XsdProjections.projectionType = Cartography.Functions.GetProjection(Cartography.App.gProjections, cboProjection.Text)
+            lblCategory.Text = lProjection.category
         Catch ex As Exception
             Dim myErr As New WinForm.ErrorMessage(ex)
             FatalError(myErr)

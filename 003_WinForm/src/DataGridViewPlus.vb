@@ -884,9 +884,9 @@ Public Class DataGridViewPlus
 
             mCellButton.Text = oCell.FormattedValue.ToString
             mCellButton.Size = New Size(CInt(mColumnWidths(iCol)), mCellHeight)
-            Dim mBtnImage As New Bitmap(mCellButton.Width, mCellButton.Height)
-            mCellButton.DrawToBitmap(mBtnImage, New Rectangle(0, 0, mBtnImage.Width, mBtnImage.Height))
-            e.Graphics.DrawImage(mBtnImage, New Point(CInt(mColumnLefts(iCol)), iTopMargin))
+            Dim lBtnImage As New Bitmap(mCellButton.Width, mCellButton.Height)
+            mCellButton.DrawToBitmap(lBtnImage, New Rectangle(0, 0, lBtnImage.Width, lBtnImage.Height))
+            e.Graphics.DrawImage(lBtnImage, New Point(CInt(mColumnLefts(iCol)), iTopMargin))
 
           ElseIf mColumnTypes(iCol) Is GetType(DataGridViewCheckBoxColumn) Then
 
@@ -913,8 +913,8 @@ Public Class DataGridViewPlus
 
             Dim rect As New Rectangle(CInt(mColumnLefts(iCol)), iTopMargin, CInt(mColumnWidths(iCol)), mCellHeight)
             ' FormattedValue must be an Image here; it is centred in the cell.
-            Dim centerPos As Size = CType(oCell.FormattedValue, Image).Size
-            e.Graphics.DrawImage(CType(oCell.FormattedValue, Image), New Rectangle(CInt(mColumnLefts(iCol)) + CInt((rect.Width - centerPos.Width) / 2), iTopMargin + CInt((rect.Height - centerPos.Height) / 2), CType(oCell.FormattedValue, Image).Width, CType(oCell.FormattedValue, Image).Height))
+            Dim imageSize As Size = CType(oCell.FormattedValue, Image).Size
+            e.Graphics.DrawImage(CType(oCell.FormattedValue, Image), New Rectangle(CInt(mColumnLefts(iCol)) + CInt((rect.Width - imageSize.Width) / 2), iTopMargin + CInt((rect.Height - imageSize.Height) / 2), CType(oCell.FormattedValue, Image).Width, CType(oCell.FormattedValue, Image).Height))
 
           Else
             e.Graphics.DrawString(oCell.FormattedValue.ToString, oCell.InheritedStyle.Font, New SolidBrush(oCell.InheritedStyle.ForeColor), New RectangleF(CInt(mColumnLefts(iCol)), iTopMargin, CInt(mColumnWidths(iCol)), mCellHeight), mStrFormat)
@@ -1002,14 +1002,13 @@ Public Class DataGridViewPlus
 
     sw.Write(vbCrLf)
 
-    ' This local variable hides the field of the same name, so exporting does not disturb the
-    ' print paging position.
-    Dim mRowPos As Integer = 0
-    While mRowPos <= Me.Rows.Count - 1
-      Dim oRow As DataGridViewRow = Me.Rows(mRowPos)
+    ' A local row position, so exporting does not disturb the print paging position in mRowPos.
+    Dim lRowPos As Integer = 0
+    While lRowPos <= Me.Rows.Count - 1
+      Dim oRow As DataGridViewRow = Me.Rows(lRowPos)
 
       If oRow.IsNewRow OrElse (Not mAllRows AndAlso Not oRow.Selected) Then
-        mRowPos += 1
+        lRowPos += 1
         Continue While
       End If
 
@@ -1032,7 +1031,7 @@ Public Class DataGridViewPlus
 
       Next
       sw.Write(vbCrLf)
-      mRowPos += 1
+      lRowPos += 1
     End While
 
     ' Closing the writer also closes the file stream.
@@ -1087,11 +1086,11 @@ Public Class DataGridViewPlus
     sw.Write("      </tr>" & vbCrLf)
 
     'Scrittura delle righe
-    Dim mRowPos As Integer = 0
-    While mRowPos <= Me.Rows.Count - 1
-      Dim oRow As DataGridViewRow = Me.Rows(mRowPos)
+    Dim lRowPos As Integer = 0
+    While lRowPos <= Me.Rows.Count - 1
+      Dim oRow As DataGridViewRow = Me.Rows(lRowPos)
       If oRow.IsNewRow Or (Not mAllRows And Not oRow.Selected) Then
-        mRowPos += 1
+        lRowPos += 1
         Continue While
       End If
 
@@ -1124,7 +1123,7 @@ Public Class DataGridViewPlus
 
       sw.Write("      </tr>" & vbCrLf)
 
-      mRowPos += 1
+      lRowPos += 1
     End While
 
     sw.Write("    </table>" & vbCrLf)

@@ -28,10 +28,10 @@ Public Class MenuStripPlus
             ' Only ToolStripMenuItem has DropDownItems. Separators and other item types are
             ' checked but not descended into.
             If TypeOf item Is ToolStripMenuItem Then
-                Dim def As ToolStripMenuItem = CType(item, ToolStripMenuItem)
-                Dim defMenu As ToolStripItem = Me.GetToolStripItemByNameItem(def, name)
-                If Not defMenu Is Nothing Then
-                    Return defMenu
+                Dim subMenu As ToolStripMenuItem = CType(item, ToolStripMenuItem)
+                Dim found As ToolStripItem = Me.GetToolStripItemByNameItem(subMenu, name)
+                If Not found Is Nothing Then
+                    Return found
                 End If
             End If
         Next
@@ -48,10 +48,10 @@ Public Class MenuStripPlus
                 Return item
             End If
             If TypeOf item Is ToolStripMenuItem Then
-                Dim def As ToolStripMenuItem = CType(item, ToolStripMenuItem)
-                Dim defMenu As ToolStripItem = Me.GetToolStripItemByNameItem(def, itmName)
-                If Not defMenu Is Nothing Then
-                    Return defMenu
+                Dim subMenu As ToolStripMenuItem = CType(item, ToolStripMenuItem)
+                Dim found As ToolStripItem = Me.GetToolStripItemByNameItem(subMenu, itmName)
+                If Not found Is Nothing Then
+                    Return found
                 End If
             End If
         Next
@@ -77,10 +77,10 @@ Public Class MenuStripPlus
                 Return item
             End If
             If TypeOf item Is ToolStripMenuItem Then
-                Dim def As ToolStripMenuItem = CType(item, ToolStripMenuItem)
-                Dim defMenu As ToolStripItem = Me.GetToolStripItemByTextItem(def, text)
-                If Not defMenu Is Nothing Then
-                    Return defMenu
+                Dim subMenu As ToolStripMenuItem = CType(item, ToolStripMenuItem)
+                Dim found As ToolStripItem = Me.GetToolStripItemByTextItem(subMenu, text)
+                If Not found Is Nothing Then
+                    Return found
                 End If
             End If
         Next
@@ -97,10 +97,10 @@ Public Class MenuStripPlus
                 Return item
             End If
             If TypeOf item Is ToolStripMenuItem Then
-                Dim def As ToolStripMenuItem = CType(item, ToolStripMenuItem)
-                Dim defMenu As ToolStripItem = Me.GetToolStripItemByTextItem(def, text)
-                If Not defMenu Is Nothing Then
-                    Return defMenu
+                Dim subMenu As ToolStripMenuItem = CType(item, ToolStripMenuItem)
+                Dim found As ToolStripItem = Me.GetToolStripItemByTextItem(subMenu, text)
+                If Not found Is Nothing Then
+                    Return found
                 End If
             End If
         Next
@@ -135,11 +135,11 @@ Public Class MenuStripPlus
                 Return item
             End If
             If TypeOf item Is ToolStripMenuItem Then
-                Dim def As ToolStripMenuItem = CType(item, ToolStripMenuItem)
+                Dim subMenu As ToolStripMenuItem = CType(item, ToolStripMenuItem)
                 ' The current path becomes the prefix for the child's entries.
-                Dim defMenu As ToolStripItem = Me.GetToolStripItemByIndexItem(def, indexString, pathNavigate)
-                If Not defMenu Is Nothing Then
-                    Return defMenu
+                Dim found As ToolStripItem = Me.GetToolStripItemByIndexItem(subMenu, indexString, pathNavigate)
+                If Not found Is Nothing Then
+                    Return found
                 End If
             End If
         Next
@@ -162,10 +162,10 @@ Public Class MenuStripPlus
                 Return item
             End If
             If TypeOf item Is ToolStripMenuItem Then
-                Dim def As ToolStripMenuItem = CType(item, ToolStripMenuItem)
-                Dim defMenu As ToolStripItem = Me.GetToolStripItemByIndexItem(def, indexString, pathNavigate)
-                If Not defMenu Is Nothing Then
-                    Return defMenu
+                Dim subMenu As ToolStripMenuItem = CType(item, ToolStripMenuItem)
+                Dim found As ToolStripItem = Me.GetToolStripItemByIndexItem(subMenu, indexString, pathNavigate)
+                If Not found Is Nothing Then
+                    Return found
                 End If
             End If
         Next

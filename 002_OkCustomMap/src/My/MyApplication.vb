@@ -50,26 +50,26 @@ Namespace My
                     If lPosFolder < 0 Then Continue For
 
                     Dim lfolderName As String = Subdir.FullName.Substring(lPosFolder + 1)
-                    Dim smallFolders() As String = lfolderName.Split("."c)
+                    Dim lVersionParts() As String = lfolderName.Split("."c)
                     'Compruebo si es un buen folder
-                    If smallFolders.Length <> 3 Then Continue For
-                    If Not Integer.TryParse(smallFolders(0), 0) Then Continue For
-                    If Not Integer.TryParse(smallFolders(1), 0) Then Continue For
-                    If Not Integer.TryParse(smallFolders(2), 0) Then Continue For
+                    If lVersionParts.Length <> 3 Then Continue For
+                    If Not Integer.TryParse(lVersionParts(0), 0) Then Continue For
+                    If Not Integer.TryParse(lVersionParts(1), 0) Then Continue For
+                    If Not Integer.TryParse(lVersionParts(2), 0) Then Continue For
 
                     ' Parts compare as integers, so 1.2.10 ranks above 1.2.9; the highest major,
                     ' then minor, then build wins.
-                    If CInt(smallFolders(0)) > lLastMajor Then
-                        lLastMajor = CInt(smallFolders(0))
-                        lLastMinor = CInt(smallFolders(1))
-                        lLastBuild = CInt(smallFolders(2))
+                    If CInt(lVersionParts(0)) > lLastMajor Then
+                        lLastMajor = CInt(lVersionParts(0))
+                        lLastMinor = CInt(lVersionParts(1))
+                        lLastBuild = CInt(lVersionParts(2))
                         LastPreferecesDirInfo = Subdir
-                    ElseIf CInt(smallFolders(0)) = lLastMajor And CInt(smallFolders(1)) > lLastMinor Then
-                        lLastMinor = CInt(smallFolders(1))
-                        lLastBuild = CInt(smallFolders(2))
+                    ElseIf CInt(lVersionParts(0)) = lLastMajor And CInt(lVersionParts(1)) > lLastMinor Then
+                        lLastMinor = CInt(lVersionParts(1))
+                        lLastBuild = CInt(lVersionParts(2))
                         LastPreferecesDirInfo = Subdir
-                    ElseIf CInt(smallFolders(0)) = lLastMajor And CInt(smallFolders(1)) = lLastMinor And CInt(smallFolders(2)) > lLastBuild Then
-                        lLastBuild = CInt(smallFolders(2))
+                    ElseIf CInt(lVersionParts(0)) = lLastMajor And CInt(lVersionParts(1)) = lLastMinor And CInt(lVersionParts(2)) > lLastBuild Then
+                        lLastBuild = CInt(lVersionParts(2))
                         LastPreferecesDirInfo = Subdir
                     End If
                 End If
