@@ -134,12 +134,12 @@ Partial Friend Class frmMdiMapTiling
                     Dim lFileImgFile As String = lFilenameNoExtTile & App.cExtJpg
                     Dim lFilenameImg As String = lFolder & lFileImgFile
 
-                    Dim lImageFilter As FunctionsFreeimage.ImageFilter = Nothing
+                    Dim lImageFilter As FunctionsFreeimage.ImageFilter = ImageFilter.Box
 
-                    ' "Box" and any unlisted text both leave the filter as Nothing.
+                    ' "Box" and any unlisted text both leave the filter as Box.
                     Select Case cboResizeFilter.Text
                         Case "Box"
-                            lImageFilter = Nothing
+                            lImageFilter = ImageFilter.Box
                         Case "Bilinear"
                             lImageFilter = ImageFilter.Bilinear
                         Case "BSpline"

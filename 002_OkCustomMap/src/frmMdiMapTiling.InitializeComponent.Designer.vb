@@ -144,7 +144,7 @@ Partial Class frmMdiMapTiling
         Me.numKmlDrawOrder.Name = "numKmlDrawOrder"
         Me.HelpProvider1.SetShowHelp(Me.numKmlDrawOrder, CType(resources.GetObject("numKmlDrawOrder.ShowHelp"), Boolean))
         Me.ToolTip1.SetToolTip(Me.numKmlDrawOrder, resources.GetString("numKmlDrawOrder.ToolTip"))
-        Me.numKmlDrawOrder.Value = New Decimal(New Integer() {cStepMapMove, 0, 0, 0})
+        Me.numKmlDrawOrder.Value = New Decimal(New Integer() {50, 0, 0, 0})
         '
         'numKmlTransparency
         '

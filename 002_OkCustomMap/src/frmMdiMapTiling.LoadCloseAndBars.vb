@@ -349,9 +349,9 @@ Partial Friend Class frmMdiMapTiling
     Friend Sub StatusbarTabOpen(Optional ByVal progressive As Boolean = True)
         Try
             ' Acts only when fully collapsed at 20 px. A height strictly between 20 and
-            ' mStatusBarOpenedHeight is neither state, so neither this method nor
+            ' cStatusBarOpenedHeight is neither state, so neither this method nor
             ' StatusbarTabClose changes it.
-            If Me.pnlStatusbar.Height = 20 Then
+            If Me.pnlStatusbar.Height = cStatusBarClosedHeight Then
                 ' The flag is set while StatusbarTabClose removes tbpClose, so a tab event raised
                 ' by that removal does not reopen the bar.
                 If Not mStatubarTabRemoving Then
@@ -359,12 +359,12 @@ Partial Friend Class frmMdiMapTiling
                         ' The animation steps one pixel per 20 ms on the UI thread. For example,
                         ' if the opened height were 120, this would take 101 steps, about 2
                         ' seconds.
-                        For hei As Integer = Me.pnlStatusbar.Height To mStatusBarOpenedHeight
+                        For hei As Integer = Me.pnlStatusbar.Height To cStatusBarOpenedHeight
                             Me.pnlStatusbar.Height = hei
                             System.Threading.Thread.Sleep(20)
                         Next
                     Else
-                        Me.pnlStatusbar.Height = mStatusBarOpenedHeight
+                        Me.pnlStatusbar.Height = cStatusBarOpenedHeight
                     End If
                     ' The close tab exists only while the bar is open.
                     Me.tabStatusbar.TabPages.Add(tbpClose)
@@ -383,14 +383,14 @@ Partial Friend Class frmMdiMapTiling
         Try
             ' Acts only at exactly the opened height, for the same reason as the 20 px test in
             ' StatusbarTabOpen.
-            If Me.pnlStatusbar.Height = mStatusBarOpenedHeight Then
+            If Me.pnlStatusbar.Height = cStatusBarOpenedHeight Then
                 If progressive Then
-                    For hei As Integer = Me.pnlStatusbar.Height To 20 Step -1
+                    For hei As Integer = Me.pnlStatusbar.Height To cStatusBarClosedHeight Step -1
                         Me.pnlStatusbar.Height = hei
                         System.Threading.Thread.Sleep(20)
                     Next
                 Else
-                    Me.pnlStatusbar.Height = 20
+                    Me.pnlStatusbar.Height = cStatusBarClosedHeight
                 End If
                 mStatubarTabRemoving = True
                 Me.tabStatusbar.TabPages.Remove(tbpClose)
@@ -422,7 +422,7 @@ Partial Friend Class frmMdiMapTiling
             ' Formats 0 to 5 are handled. Any other value leaves the longitude and latitude
             ' tooltips unchanged.
             Select Case App.gPreferences.general.viewDegree
-                Case 0
+                Case gViewDegree.dec
                     If Me.stsLblLon.ToolTipText <> My.Resources.Messages.TooltipLonDEG Then
                         Me.stsLblLon.ToolTipText = My.Resources.Messages.TooltipLonDEG
                     End If
@@ -435,7 +435,7 @@ Partial Friend Class frmMdiMapTiling
                     If Me.stsLblCenterLat.ToolTipText <> My.Resources.Messages.TooltipCLatDEG Then
                         Me.stsLblCenterLat.ToolTipText = My.Resources.Messages.TooltipCLatDEG
                     End If
-                Case 1
+                Case gViewDegree.min
                     If Me.stsLblLon.ToolTipText <> My.Resources.Messages.TooltipLonDMM Then
                         Me.stsLblLon.ToolTipText = My.Resources.Messages.TooltipLonDMM
                     End If
@@ -448,7 +448,7 @@ Partial Friend Class frmMdiMapTiling
                     If Me.stsLblCenterLat.ToolTipText <> My.Resources.Messages.TooltipCLatDMM Then
                         Me.stsLblCenterLat.ToolTipText = My.Resources.Messages.TooltipCLatDMM
                     End If
-                Case 2
+                Case gViewDegree.sec
                     If Me.stsLblLon.ToolTipText <> My.Resources.Messages.TooltipLonDMS Then
                         Me.stsLblLon.ToolTipText = My.Resources.Messages.TooltipLonDMS
                     End If
@@ -461,7 +461,7 @@ Partial Friend Class frmMdiMapTiling
                     If Me.stsLblCenterLat.ToolTipText <> My.Resources.Messages.TooltipCLatDMS Then
                         Me.stsLblCenterLat.ToolTipText = My.Resources.Messages.TooltipCLatDMS
                     End If
-                Case 3
+                Case gViewDegree.rad
                     If Me.stsLblLon.ToolTipText <> My.Resources.Messages.TooltipLonRAD Then
                         Me.stsLblLon.ToolTipText = My.Resources.Messages.TooltipLonRAD
                     End If
@@ -474,7 +474,7 @@ Partial Friend Class frmMdiMapTiling
                     If Me.stsLblCenterLat.ToolTipText <> My.Resources.Messages.TooltipCLatRAD Then
                         Me.stsLblCenterLat.ToolTipText = My.Resources.Messages.TooltipCLatRAD
                     End If
-                Case 4
+                Case gViewDegree.utm
                     If Me.stsLblLon.ToolTipText <> My.Resources.Messages.TooltipUTMEasting Then
                         Me.stsLblLon.ToolTipText = My.Resources.Messages.TooltipUTMEasting
                     End If
@@ -487,7 +487,7 @@ Partial Friend Class frmMdiMapTiling
                     If Me.stsLblCenterLat.ToolTipText <> My.Resources.Messages.TooltipCUTMNorthing Then
                         Me.stsLblCenterLat.ToolTipText = My.Resources.Messages.TooltipCUTMNorthing
                     End If
-                Case 5
+                Case gViewDegree.mt
                     If Me.stsLblLon.ToolTipText <> My.Resources.Messages.TooltipAltEasting Then
                         Me.stsLblLon.ToolTipText = My.Resources.Messages.TooltipAltEasting
                     End If

@@ -237,8 +237,8 @@ Partial Class frmMdiMapTiling
         Try
             If mDrawActive Then
                 Dim i As Integer
-                For i = 1 To 100
-                    Thread.Sleep(100)
+                For i = 1 To cWaitDrawNum
+                    Thread.Sleep(cWaitDrawTime)
                     If Not mDrawActive Then Exit For
                 Next
             End If

@@ -82,11 +82,8 @@ Partial Friend Class frmMdiMapTiling
     Private Const cMaxTiles As Integer = 4096
     Private Const cMaxTilesGarmin As Integer = 100
     Private Const cMaxSizeGarmin As Integer = 1024
-    ''' <summary>
-    ''' Despite the m prefix these two are constants, not per-instance state like the fields below.
-    ''' </summary>
-    Private Const mStatusBarOpenedHeight As Integer = 46
-    Private Const mStatusBarClosedHeight As Integer = 20
+    Private Const cStatusBarOpenedHeight As Integer = 46
+    Private Const cStatusBarClosedHeight As Integer = 20
 
     ''' <summary>
     ''' Until code assigns them, the fields below hold their defaults: Nothing for objects, False
