@@ -33,7 +33,7 @@ Friend Class frmSelectProjectionParam
             ' TabSelected is reset to 0 on every coordinate control. ControlliOK later converts
             ' from whichever tab is selected, so this keeps conversion consistent with the degree
             ' values loaded below.
-            cooCenterLon.TabSelected = 0
+            cooCenterLon.TabSelected = Cartography.CoordinateLon.TabCoordinate.Deg
             ' The display precision comes from the user preferences and replaces the designer
             ' values.
             cooCenterLon.DecimalDeg = App.gPreferences.general.viewDecimalDeg
@@ -43,7 +43,7 @@ Friend Class frmSelectProjectionParam
             cooCenterLon.DecimalRad = App.gPreferences.general.viewDecimalRad
 
 
-            cooCenterLat.TabSelected = 0
+            cooCenterLat.TabSelected = Cartography.CoordinateLat.TabCoordinate.Deg
             cooCenterLat.DecimalDeg = App.gPreferences.general.viewDecimalDeg
             cooCenterLat.DecimalMin = App.gPreferences.general.viewDecimalMin
             cooCenterLat.DecimalSec = App.gPreferences.general.viewDecimalSec
@@ -51,7 +51,7 @@ Friend Class frmSelectProjectionParam
             cooCenterLat.DecimalRad = App.gPreferences.general.viewDecimalRad
 
 
-            cooCenterLineAzimuth.TabSelected = 0
+            cooCenterLineAzimuth.TabSelected = Cartography.CoordinateLat.TabCoordinate.Deg
             cooCenterLineAzimuth.DecimalDeg = App.gPreferences.general.viewDecimalDeg
             cooCenterLineAzimuth.DecimalMin = App.gPreferences.general.viewDecimalMin
             cooCenterLineAzimuth.DecimalSec = App.gPreferences.general.viewDecimalSec
@@ -59,7 +59,7 @@ Friend Class frmSelectProjectionParam
             cooCenterLineAzimuth.DecimalRad = App.gPreferences.general.viewDecimalRad
 
 
-            cooCenterLineBearing.TabSelected = 0
+            cooCenterLineBearing.TabSelected = Cartography.CoordinateLat.TabCoordinate.Deg
             cooCenterLineBearing.DecimalDeg = App.gPreferences.general.viewDecimalDeg
             cooCenterLineBearing.DecimalMin = App.gPreferences.general.viewDecimalMin
             cooCenterLineBearing.DecimalSec = App.gPreferences.general.viewDecimalSec
@@ -67,7 +67,7 @@ Friend Class frmSelectProjectionParam
             cooCenterLineBearing.DecimalRad = App.gPreferences.general.viewDecimalRad
 
 
-            cooFirstStdLat.TabSelected = 0
+            cooFirstStdLat.TabSelected = Cartography.CoordinateLat.TabCoordinate.Deg
             cooFirstStdLat.DecimalDeg = App.gPreferences.general.viewDecimalDeg
             cooFirstStdLat.DecimalMin = App.gPreferences.general.viewDecimalMin
             cooFirstStdLat.DecimalSec = App.gPreferences.general.viewDecimalSec
@@ -75,7 +75,7 @@ Friend Class frmSelectProjectionParam
             cooFirstStdLat.DecimalRad = App.gPreferences.general.viewDecimalRad
 
 
-            cooSecondStdLat.TabSelected = 0
+            cooSecondStdLat.TabSelected = Cartography.CoordinateLat.TabCoordinate.Deg
             cooSecondStdLat.DecimalDeg = App.gPreferences.general.viewDecimalDeg
             cooSecondStdLat.DecimalMin = App.gPreferences.general.viewDecimalMin
             cooSecondStdLat.DecimalSec = App.gPreferences.general.viewDecimalSec
@@ -96,20 +96,20 @@ Friend Class frmSelectProjectionParam
             ' Each assignment is paired with a PerformConversions call. A Deg property is followed
             ' by 0, and a Rad property is followed by 3.
             cooCenterLon.LongitudeDeg = App.gTmpProjection.centerLon
-            cooCenterLon.PerformConversions(0)
+            cooCenterLon.PerformConversions(Cartography.CoordinateLon.TabCoordinate.Deg)
             cooCenterLat.LatitudeDeg = App.gTmpProjection.centerLat
-            cooCenterLat.PerformConversions(0)
+            cooCenterLat.PerformConversions(Cartography.CoordinateLat.TabCoordinate.Deg)
 
             txtScaleX.Text = App.gTmpProjection.scaleX.ToString
             txtScaleY.Text = App.gTmpProjection.scaleY.ToString
             cooCenterLineAzimuth.LatitudeDeg = App.gTmpProjection.centerLineAzimuth
-            cooCenterLineAzimuth.PerformConversions(0)
+            cooCenterLineAzimuth.PerformConversions(Cartography.CoordinateLat.TabCoordinate.Deg)
             cooCenterLineBearing.LatitudeDeg = App.gTmpProjection.centerLineBearing
-            cooCenterLineBearing.PerformConversions(0)
+            cooCenterLineBearing.PerformConversions(Cartography.CoordinateLat.TabCoordinate.Deg)
             cooFirstStdLat.LatitudeDeg = App.gTmpProjection.firstStdLat
-            cooFirstStdLat.PerformConversions(0)
+            cooFirstStdLat.PerformConversions(Cartography.CoordinateLat.TabCoordinate.Deg)
             cooSecondStdLat.LatitudeDeg = App.gTmpProjection.secondStdLat
-            cooSecondStdLat.PerformConversions(0)
+            cooSecondStdLat.PerformConversions(Cartography.CoordinateLat.TabCoordinate.Deg)
 
             'Not all parameters must be shown for any projection
             '   So we will change the label names and set to hide not required parameters
@@ -181,11 +181,11 @@ Friend Class frmSelectProjectionParam
             ' is replaced rather than kept.
             If Not tmpProjection.centerLon Then
                 cooCenterLon.LongitudeRad = 0
-                cooCenterLon.PerformConversions(3)
+                cooCenterLon.PerformConversions(Cartography.CoordinateLon.TabCoordinate.Rad)
             End If
             If Not tmpProjection.centerLat Then
                 cooCenterLat.LatitudeRad = 0
-                cooCenterLat.PerformConversions(3)
+                cooCenterLat.PerformConversions(Cartography.CoordinateLat.TabCoordinate.Rad)
             End If
 
             ' Hidden scales default to 1, not 0. ControlliOK rejects any scale of 0 or less, so a
@@ -194,19 +194,19 @@ Friend Class frmSelectProjectionParam
             If Not tmpProjection.scaleY Then txtScaleY.Text = "1"
             If Not tmpProjection.centerLineAzimuth Then
                 cooCenterLineAzimuth.LatitudeRad = 0
-                cooCenterLineAzimuth.PerformConversions(3)
+                cooCenterLineAzimuth.PerformConversions(Cartography.CoordinateLat.TabCoordinate.Rad)
             End If
             If Not tmpProjection.centerLineBearing Then
                 cooCenterLineBearing.LatitudeRad = 0
-                cooCenterLineBearing.PerformConversions(3)
+                cooCenterLineBearing.PerformConversions(Cartography.CoordinateLat.TabCoordinate.Rad)
             End If
             If Not tmpProjection.firstStdLat Then
                 cooFirstStdLat.LatitudeRad = 0
-                cooFirstStdLat.PerformConversions(3)
+                cooFirstStdLat.PerformConversions(Cartography.CoordinateLat.TabCoordinate.Rad)
             End If
             If Not tmpProjection.secondStdLat Then
                 cooSecondStdLat.LatitudeRad = 0
-                cooSecondStdLat.PerformConversions(3)
+                cooSecondStdLat.PerformConversions(Cartography.CoordinateLat.TabCoordinate.Rad)
             End If
 
         Catch ex As Exception
@@ -344,11 +344,11 @@ Friend Class frmSelectProjectionParam
             ' real angle.
             If cooCenterLon.LongitudeRad = System.Double.MinValue Then
                 cooCenterLon.LongitudeRad = 0
-                cooCenterLon.PerformConversions(3)
+                cooCenterLon.PerformConversions(Cartography.CoordinateLon.TabCoordinate.Rad)
             End If
             If cooCenterLat.LatitudeRad = System.Double.MinValue Then
                 cooCenterLat.LatitudeRad = 0
-                cooCenterLat.PerformConversions(3)
+                cooCenterLat.PerformConversions(Cartography.CoordinateLat.TabCoordinate.Rad)
             End If
             If txtScaleX.Text = "" Then
                 txtScaleX.Text = "1"
@@ -358,19 +358,19 @@ Friend Class frmSelectProjectionParam
             End If
             If cooCenterLineAzimuth.LatitudeRad = System.Double.MinValue Then
                 cooCenterLineAzimuth.LatitudeRad = 0
-                cooCenterLineAzimuth.PerformConversions(3)
+                cooCenterLineAzimuth.PerformConversions(Cartography.CoordinateLat.TabCoordinate.Rad)
             End If
             If cooCenterLineBearing.LatitudeRad = System.Double.MinValue Then
                 cooCenterLineBearing.LatitudeRad = 0
-                cooCenterLineBearing.PerformConversions(3)
+                cooCenterLineBearing.PerformConversions(Cartography.CoordinateLat.TabCoordinate.Rad)
             End If
             If cooFirstStdLat.LatitudeRad = System.Double.MinValue Then
                 cooFirstStdLat.LatitudeRad = 0
-                cooFirstStdLat.PerformConversions(3)
+                cooFirstStdLat.PerformConversions(Cartography.CoordinateLat.TabCoordinate.Rad)
             End If
             If cooSecondStdLat.LatitudeRad = System.Double.MinValue Then
                 cooSecondStdLat.LatitudeRad = 0
-                cooSecondStdLat.PerformConversions(3)
+                cooSecondStdLat.PerformConversions(Cartography.CoordinateLat.TabCoordinate.Rad)
             End If
 
 
