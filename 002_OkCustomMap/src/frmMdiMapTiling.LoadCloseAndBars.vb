@@ -1,6 +1,5 @@
 Imports Cartography
 Imports Cartography.App
-Imports Cartography.Projection
 Imports sysio = System.IO
 Imports System.Xml
 Imports HttpClient

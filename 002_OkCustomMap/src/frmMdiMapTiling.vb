@@ -1,10 +1,6 @@
-Imports Cartography.Formats.Raster.Gdal
-Imports Cartography.Tile
 Imports System.ComponentModel
 Imports System.Windows.Forms
-Imports Cartography.Projections
 Imports Cartography
-Imports Cartography.Utility.ZipUtil
 Imports WinForm
 Imports System.Drawing
 Imports System.Drawing.Drawing2D

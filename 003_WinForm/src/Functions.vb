@@ -1494,13 +1494,13 @@ Public Module Functions
 
         Select Case m.Groups.Item(2).Value
 
-            Case "^" : out = CDbl(Math.Pow(value1, value2)) : Return AddSpaces(out.ToString)
+            Case "^" : out = Math.Pow(value1, value2) : Return AddSpaces(out.ToString)
 
-            Case "/" : out = CDbl(value1 / value2) : Return AddSpaces(out.ToString)
-            Case "*" : out = CDbl(value1 * value2) : Return AddSpaces(out.ToString)
+            Case "/" : out = value1 / value2 : Return AddSpaces(out.ToString)
+            Case "*" : out = value1 * value2 : Return AddSpaces(out.ToString)
 
-            Case "+" : out = CDbl(value1 + value2) : Return AddSpaces(out.ToString)
-            Case "-" : out = CDbl(value1 - value2) : Return AddSpaces(out.ToString)
+            Case "+" : out = value1 + value2 : Return AddSpaces(out.ToString)
+            Case "-" : out = value1 - value2 : Return AddSpaces(out.ToString)
 
             Case Else : Return Nothing
 

@@ -950,7 +950,7 @@ Public Class PictureBoxPlus
             ' 100 * 2000 / 200 - 400 = 600, which is within the limit 2000 - 800 = 1200.
             Dim lBufferedSize As Size = New Size(CInt(Me.ImageSize.Width * Me.mZoomFactor), CInt(Me.ImageSize.Height * Me.mZoomFactor))
 
-            ' Controlla che lSrcX non sia maggiore dell'immagine
+            ' Controlla che lLocation.X non sia maggiore dell'immagine
 
             If lLocation.X > (lBufferedSize.Width - Me.Width) Then
 
@@ -960,7 +960,7 @@ Public Class PictureBoxPlus
 
             End If
 
-            ' Controlla che lSrcX non sia minore dell'immagine
+            ' Controlla che lLocation.X non sia minore dell'immagine
 
             If lLocation.X < 0 Then
 
@@ -970,7 +970,7 @@ Public Class PictureBoxPlus
 
             End If
 
-            ' Controlla che lSrcY non sia maggiore dell'immagine
+            ' Controlla che lLocation.Y non sia maggiore dell'immagine
 
             If lLocation.Y > (lBufferedSize.Height - Me.Height) Then
 
@@ -980,7 +980,7 @@ Public Class PictureBoxPlus
 
             End If
 
-            ' Controlla che lSrcY non sia minore dell'immagine
+            ' Controlla che lLocation.Y non sia minore dell'immagine
 
             If lLocation.Y < 0 Then
 
