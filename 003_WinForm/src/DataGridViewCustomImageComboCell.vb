@@ -23,8 +23,10 @@ Public Class DataGridViewCustomImageComboCell
         MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, cellState, value, formattedValue, errorText, cellStyle, advancedBorderStyle, DataGridViewPaintParts.ContentBackground Or DataGridViewPaintParts.ContentForeground Or DataGridViewPaintParts.Background Or DataGridViewPaintParts.Focus Or DataGridViewPaintParts.Border Or DataGridViewPaintParts.SelectionBackground)
 
         'é‚£å€‹å€’ä¸‰è§’å½¢è¦åœ¨é€™ç•«ï¼Œä¸ç„¶æœƒè¢«è“‹æŽ‰
-        graphics.DrawImage(My.Resources.combo, New Point(cellBounds.X + cellBounds.Width - My.Resources.combo.Width - 3, cellBounds.Y + 2))
-        graphics.TranslateTransform(0 - My.Resources.combo.Width - 3, 0)
+        Using arrow As System.Drawing.Image = My.Resources.combo
+        graphics.DrawImage(arrow, New Point(cellBounds.X + cellBounds.Width - arrow.Width - 3, cellBounds.Y + 2))
+        graphics.TranslateTransform(0 - arrow.Width - 3, 0)
+        End Using
         MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, cellState, value, formattedValue, errorText, cellStyle, advancedBorderStyle, DataGridViewPaintParts.ErrorIcon)
         ' This resets to identity, dropping any transform present before Paint.
         graphics.ResetTransform()

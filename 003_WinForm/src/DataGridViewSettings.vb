@@ -114,6 +114,7 @@ Public Class DataGridViewSettings
         mBooleanResult = False
         mXmlSerializerVariable = New XmlSerializer(GetType(DataGridViewSettings))
         mFileInfo = New FileInfo(settingsFile)
+        Try
         If mFileInfo.Exists Then
             mFileStream = mFileInfo.OpenRead
             ' Deserialize returns a new instance, so the values are copied from it into this one.
@@ -126,9 +127,11 @@ Public Class DataGridViewSettings
             mBooleanResult = True
         End If
 
+        Finally
         If Not mFileStream Is Nothing Then
             mFileStream.Close()
         End If
+        End Try
 
         Return mBooleanResult
     End Function

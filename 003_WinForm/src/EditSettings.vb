@@ -121,6 +121,7 @@ Public Class EditSettings
         mBooleanResult = False
         mXmlSerializerVariable = New XmlSerializer(GetType(EditSettings))
         mFileInfo = New FileInfo(settingsFile)
+        Try
         If mFileInfo.Exists Then
             mFileStream = mFileInfo.OpenRead
             ' Deserialize returns a new instance, so the values are copied from it into this one.
@@ -137,9 +138,11 @@ Public Class EditSettings
             mBooleanResult = True
         End If
 
+        Finally
         If Not mFileStream Is Nothing Then
             mFileStream.Close()
         End If
+        End Try
 
         Return mBooleanResult
     End Function
