@@ -71,49 +71,42 @@ IWH,Map Image Width/Height,4000,3000
     ''' </summary>
     <Fact>
     Public Sub CompeGpsUtmProjectionPointsLieInTheirZone()
-        Dim path As String = IO.Path.GetTempFileName()
-        Try
-            File.WriteAllLines(path, {"CompeGPS MAP File", "<Header>", "Version=2", "Projection=0,UTM,32,N,", "Coordinates=2", "Datum=WGS 84", "</Header>",
-                                      "<Map>", "Bitmap=map.png", "BitmapWidth=400", "BitmapHeight=300", "</Map>",
-                                      "<Calibration>", "P0=0,0,,640000.5,5000000", "</Calibration>"})
-            Dim compe As New FunctionsCompeGps.CompeGpsMaps(path)
-            Dim wgs84 As XsdDatums.datumType = FunctionsMap.SetDatumDefault()
-            Dim proj As XsdMap.projType = NewProj(compe.CompeProjectionName, compe.CompeProjCenterLon, compe.CompeProjCenterLat, compe.CompeProjScaleX,
-                                                  compe.CompeProjFalseEasting, compe.CompeProjFalseNorthing)
-            Dim p As FunctionsCompeGps.CompeGpsMaps.CompeGrefPnt = compe.CompeGrefPntCollection(0)
+        Dim geo As GeoCoordRad = UnprojectCompeGpsPoint("Projection=0,UTM,32,N,", "P0=0,0,,640000.5,5000000")
 
-            Dim geo As GeoCoordRad = New CartMeters(p.coordX, p.coordY).ProjectionInverse(wgs84, proj)
-
-            ' The same point as the zone's own UTM conversion gives, about 10.78°E.
-            Dim utm As GeoCoordRad = New GeoCoordUTM(32, "N"c, 640000.5, 5000000).ToGeoCoordRad(wgs84)
-            Assert.Equal(Deg(utm.Longitude), Deg(geo.Longitude), 7)
-            Assert.Equal(Deg(utm.Latitude), Deg(geo.Latitude), 7)
-        Finally
-            File.Delete(path)
-        End Try
+        ' The same point as the zone's own UTM conversion gives, about 10.78°E.
+        Dim utm As GeoCoordRad = New GeoCoordUTM(32, "N"c, 640000.5, 5000000).ToGeoCoordRad(FunctionsMap.SetDatumDefault())
+        Assert.Equal(Deg(utm.Longitude), Deg(geo.Longitude), 7)
+        Assert.Equal(Deg(utm.Latitude), Deg(geo.Latitude), 7)
     End Sub
 
     ''' <summary>France Lambert 93 (projection 27): the false origin 700000 / 6600000 lies at 3°E 46°30'N.</summary>
     <Fact>
     Public Sub CompeGpsLambert93OriginLiesAt3East46Point5North()
+        Dim geo As GeoCoordRad = UnprojectCompeGpsPoint("Projection=27,Lambert 93,", "P0=0,0,,700000,6600000")
+
+        Assert.Equal(3.0, Deg(geo.Longitude), 7)
+        Assert.Equal(46.5, Deg(geo.Latitude), 7)
+    End Sub
+
+    ''' <summary>
+    ''' Writes a CompeGPS calibration with the given projection line and one point in the projection's metres (coordinates 2),
+    ''' reads it with CompeGpsMaps and unprojects the point on WGS84 with the file's parameters, as the map import does.
+    ''' </summary>
+    Private Function UnprojectCompeGpsPoint(projectionLine As String, pointLine As String) As GeoCoordRad
         Dim path As String = IO.Path.GetTempFileName()
         Try
-            File.WriteAllLines(path, {"CompeGPS MAP File", "<Header>", "Version=2", "Projection=27,Lambert 93,", "Coordinates=2", "Datum=WGS 84", "</Header>",
+            File.WriteAllLines(path, {"CompeGPS MAP File", "<Header>", "Version=2", projectionLine, "Coordinates=2", "Datum=WGS 84", "</Header>",
                                       "<Map>", "Bitmap=map.png", "BitmapWidth=400", "BitmapHeight=300", "</Map>",
-                                      "<Calibration>", "P0=0,0,,700000,6600000", "</Calibration>"})
+                                      "<Calibration>", pointLine, "</Calibration>"})
             Dim compe As New FunctionsCompeGps.CompeGpsMaps(path)
             Dim proj As XsdMap.projType = NewProj(compe.CompeProjectionName, compe.CompeProjCenterLon, compe.CompeProjCenterLat, compe.CompeProjScaleX,
                                                   compe.CompeProjFalseEasting, compe.CompeProjFalseNorthing, compe.CompeProjFirstStdLat, compe.CompeProjSecondStdLat)
             Dim p As FunctionsCompeGps.CompeGpsMaps.CompeGrefPnt = compe.CompeGrefPntCollection(0)
-
-            Dim geo As GeoCoordRad = New CartMeters(p.coordX, p.coordY).ProjectionInverse(FunctionsMap.SetDatumDefault(), proj)
-
-            Assert.Equal(3.0, Deg(geo.Longitude), 7)
-            Assert.Equal(46.5, Deg(geo.Latitude), 7)
+            Return New CartMeters(p.coordX, p.coordY).ProjectionInverse(FunctionsMap.SetDatumDefault(), proj)
         Finally
             File.Delete(path)
         End Try
-    End Sub
+    End Function
 
     Private Sub AssertLatLon(p As OziMaps.OziGrefPnt, x As Integer, y As Integer, lat As Double, lon As Double)
         Assert.Equal("L"c, p.latlonUtm)
