@@ -292,18 +292,19 @@ Public Class Coordinate
     End Property
 
     ''' <summary>
-    ''' The minutes carry no sign; the hemisphere is held only by the degree field's combo.
+    ''' The minutes carry the hemisphere's sign only when the degrees are 0, as in W 0° 30'.
     ''' </summary>
     Public Property LongitudeDMMMin() As Double
         Get
             If Me.DMMtxtLongitudeMin.Text = "" Then Return Double.MinValue
-            Return CDbl(Me.DMMtxtLongitudeMin.Text)
+            Return CDbl(Me.DMMtxtLongitudeMin.Text) * CInt(IIf(Me.LongitudeDMMDeg = 0 And Me.DMMcboLongitudeEW.Text = "W", -1, 1))
         End Get
         Set(ByVal value As Double)
             If value = Double.MinValue Then
                 Me.DMMtxtLongitudeMin.Text = ""
             Else
-                Me.DMMtxtLongitudeMin.Text = value.ToString()
+                If value < 0 Then Me.DMMcboLongitudeEW.Text = "W"
+                Me.DMMtxtLongitudeMin.Text = Math.Abs(value).ToString()
             End If
         End Set
     End Property
@@ -331,13 +332,14 @@ Public Class Coordinate
     Public Property LatitudeDMMMin() As Double
         Get
             If Me.DMMtxtLatitudeMin.Text = "" Then Return Double.MinValue
-            Return CDbl(Me.DMMtxtLatitudeMin.Text)
+            Return CDbl(Me.DMMtxtLatitudeMin.Text) * CInt(IIf(Me.LatitudeDMMDeg = 0 And Me.DMMcboLatitudeNS.Text = "S", -1, 1))
         End Get
         Set(ByVal value As Double)
             If value = Double.MinValue Then
                 Me.DMMtxtLatitudeMin.Text = ""
             Else
-                Me.DMMtxtLatitudeMin.Text = value.ToString()
+                If value < 0 Then Me.DMMcboLatitudeNS.Text = "S"
+                Me.DMMtxtLatitudeMin.Text = Math.Abs(value).ToString()
             End If
         End Set
     End Property
@@ -365,13 +367,14 @@ Public Class Coordinate
     Public Property LongitudeDMSMin() As Integer
         Get
             If Me.DMStxtLongitudeMin.Text = "" Then Return Integer.MinValue
-            Return CInt(Me.DMStxtLongitudeMin.Text)
+            Return CInt(Me.DMStxtLongitudeMin.Text) * CInt(IIf(Me.LongitudeDMSDeg = 0 And Me.DMScboLongitudeEW.Text = "W", -1, 1))
         End Get
         Set(ByVal value As Integer)
             If value = Integer.MinValue Then
                 Me.DMStxtLongitudeMin.Text = ""
             Else
-                Me.DMStxtLongitudeMin.Text = value.ToString()
+                If value < 0 Then Me.DMScboLongitudeEW.Text = "W"
+                Me.DMStxtLongitudeMin.Text = Math.Abs(value).ToString()
             End If
         End Set
     End Property
@@ -379,13 +382,14 @@ Public Class Coordinate
     Public Property LongitudeDMSSec() As Double
         Get
             If Me.DMStxtLongitudeSec.Text = "" Then Return Double.MinValue
-            Return CDbl(Me.DMStxtLongitudeSec.Text)
+            Return CDbl(Me.DMStxtLongitudeSec.Text) * CInt(IIf(Me.LongitudeDMSDeg = 0 And Me.LongitudeDMSMin = 0 And Me.DMScboLongitudeEW.Text = "W", -1, 1))
         End Get
         Set(ByVal value As Double)
             If value = Double.MinValue Then
                 Me.DMStxtLongitudeSec.Text = ""
             Else
-                Me.DMStxtLongitudeSec.Text = value.ToString()
+                If value < 0 Then Me.DMScboLongitudeEW.Text = "W"
+                Me.DMStxtLongitudeSec.Text = Math.Abs(value).ToString()
             End If
         End Set
     End Property
@@ -413,13 +417,14 @@ Public Class Coordinate
     Public Property LatitudeDMSMin() As Integer
         Get
             If Me.DMStxtLatitudeMin.Text = "" Then Return Integer.MinValue
-            Return CInt(Me.DMStxtLatitudeMin.Text)
+            Return CInt(Me.DMStxtLatitudeMin.Text) * CInt(IIf(Me.LatitudeDMSDeg = 0 And Me.DMScboLatitudeNS.Text = "S", -1, 1))
         End Get
         Set(ByVal value As Integer)
             If value = Integer.MinValue Then
                 Me.DMStxtLatitudeMin.Text = ""
             Else
-                Me.DMStxtLatitudeMin.Text = value.ToString()
+                If value < 0 Then Me.DMScboLatitudeNS.Text = "S"
+                Me.DMStxtLatitudeMin.Text = Math.Abs(value).ToString()
             End If
         End Set
     End Property
@@ -427,13 +432,14 @@ Public Class Coordinate
     Public Property LatitudeDMSSec() As Double
         Get
             If Me.DMStxtLatitudeSec.Text = "" Then Return Double.MinValue
-            Return CDbl(Me.DMStxtLatitudeSec.Text)
+            Return CDbl(Me.DMStxtLatitudeSec.Text) * CInt(IIf(Me.LatitudeDMSDeg = 0 And Me.LatitudeDMSMin = 0 And Me.DMScboLatitudeNS.Text = "S", -1, 1))
         End Get
         Set(ByVal value As Double)
             If value = Double.MinValue Then
                 Me.DMStxtLatitudeSec.Text = ""
             Else
-                Me.DMStxtLatitudeSec.Text = value.ToString()
+                If value < 0 Then Me.DMScboLatitudeNS.Text = "S"
+                Me.DMStxtLatitudeSec.Text = Math.Abs(value).ToString()
             End If
         End Set
     End Property

@@ -166,9 +166,8 @@ Public Class CoordinateLat
             If DMMtxtLatitudeDeg.Text = "" Then
                 Return Integer.MinValue
             Else
-                ' The sign rides on the degrees alone. A southern value under one degree, such as
-                ' S 0° 30', returns 0 here, and the hemisphere cannot be recovered from this
-                ' property.
+                ' The sign rides on the first field that is not zero. A southern value under one
+                ' degree, such as S 0° 30', returns 0 here and -30 from the minutes.
                 Return CInt(DMMtxtLatitudeDeg.Text) * CInt(IIf(DMMcboLatitudeNS.Text = "S", -1, 1))
             End If
         End Get
@@ -194,14 +193,15 @@ Public Class CoordinateLat
             Else
                 ' The minutes text carries no sign and is converted implicitly to Double, so it
                 ' has to be numeric.
-                Return DMMtxtLatitudeMin.Text
+                Return DMMtxtLatitudeMin.Text * CInt(IIf(LatitudeDMMDeg = 0 And DMMcboLatitudeNS.Text = "S", -1, 1))
             End If
         End Get
         Set(ByVal Value As Double)
             If Value = Double.MinValue Then
                 DMMtxtLatitudeMin.Text = ""
             Else
-                DMMtxtLatitudeMin.Text = Value.ToString
+                If Value < 0 Then DMMcboLatitudeNS.Text = "S"
+                DMMtxtLatitudeMin.Text = Math.Abs(Value).ToString
             End If
         End Set
     End Property
@@ -235,14 +235,15 @@ Public Class CoordinateLat
             If DMStxtLatitudeMin.Text = "" Then
                 Return Integer.MinValue
             Else
-                Return DMStxtLatitudeMin.Text
+                Return DMStxtLatitudeMin.Text * CInt(IIf(LatitudeDMSDeg = 0 And DMScboLatitudeNS.Text = "S", -1, 1))
             End If
         End Get
         Set(ByVal Value As Integer)
             If Value = Integer.MinValue Then
                 DMStxtLatitudeMin.Text = ""
             Else
-                DMStxtLatitudeMin.Text = Value.ToString
+                If Value < 0 Then DMScboLatitudeNS.Text = "S"
+                DMStxtLatitudeMin.Text = Math.Abs(Value).ToString
             End If
         End Set
     End Property
@@ -252,14 +253,15 @@ Public Class CoordinateLat
             If DMStxtLatitudeSec.Text = "" Then
                 Return Double.MinValue
             Else
-                Return DMStxtLatitudeSec.Text
+                Return DMStxtLatitudeSec.Text * CInt(IIf(LatitudeDMSDeg = 0 And LatitudeDMSMin = 0 And DMScboLatitudeNS.Text = "S", -1, 1))
             End If
         End Get
         Set(ByVal Value As Double)
             If Value = Double.MinValue Then
                 DMStxtLatitudeSec.Text = ""
             Else
-                DMStxtLatitudeSec.Text = Value.ToString
+                If Value < 0 Then DMScboLatitudeNS.Text = "S"
+                DMStxtLatitudeSec.Text = Math.Abs(Value).ToString
             End If
         End Set
     End Property

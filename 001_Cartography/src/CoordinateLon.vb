@@ -154,8 +154,7 @@ Public Class CoordinateLon
     End Property
 
     ''' <summary>
-    ''' The W sign is applied to degrees only. Minutes and seconds are returned unsigned, so a
-    ''' degree value of 0 returns 0 whichever hemisphere is selected.
+    ''' The W sign is applied to the first field that is not zero, so W 0° 30' reads as 0 and -30.
     ''' </summary>
     Public Property LongitudeDMMDeg() As Integer
         Get
@@ -183,21 +182,22 @@ Public Class CoordinateLon
     End Property
 
     ''' <summary>
-    ''' Unsigned. The hemisphere is read through LongitudeDMMDeg.
+    ''' Signed only when the degrees are 0; otherwise the hemisphere is read through LongitudeDMMDeg.
     ''' </summary>
     Public Property LongitudeDMMMin() As Double
         Get
             If DMMtxtLongitudeMin.Text = "" Then
                 Return Double.MinValue
             Else
-                Return CDbl(DMMtxtLongitudeMin.Text)
+                Return CDbl(DMMtxtLongitudeMin.Text) * CInt(IIf(LongitudeDMMDeg = 0 And DMMcboLongitudeEW.Text = "W", -1, 1))
             End If
         End Get
         Set(ByVal value As Double)
             If value = Double.MinValue Then
                 DMMtxtLongitudeMin.Text = ""
             Else
-                DMMtxtLongitudeMin.Text = value.ToString
+                If value < 0 Then DMMcboLongitudeEW.Text = "W"
+                DMMtxtLongitudeMin.Text = Math.Abs(value).ToString
             End If
         End Set
     End Property
@@ -230,14 +230,15 @@ Public Class CoordinateLon
             If DMStxtLongitudeMin.Text = "" Then
                 Return Integer.MinValue
             Else
-                Return CInt(DMStxtLongitudeMin.Text)
+                Return CInt(DMStxtLongitudeMin.Text) * CInt(IIf(LongitudeDMSDeg = 0 And DMScboLongitudeEW.Text = "W", -1, 1))
             End If
         End Get
         Set(ByVal value As Integer)
             If value = Integer.MinValue Then
                 DMStxtLongitudeMin.Text = ""
             Else
-                DMStxtLongitudeMin.Text = value.ToString
+                If value < 0 Then DMScboLongitudeEW.Text = "W"
+                DMStxtLongitudeMin.Text = Math.Abs(value).ToString
             End If
         End Set
     End Property
@@ -247,14 +248,15 @@ Public Class CoordinateLon
             If DMStxtLongitudeSec.Text = "" Then
                 Return Double.MinValue
             Else
-                Return CDbl(DMStxtLongitudeSec.Text)
+                Return CDbl(DMStxtLongitudeSec.Text) * CInt(IIf(LongitudeDMSDeg = 0 And LongitudeDMSMin = 0 And DMScboLongitudeEW.Text = "W", -1, 1))
             End If
         End Get
         Set(ByVal value As Double)
             If value = Double.MinValue Then
                 DMStxtLongitudeSec.Text = ""
             Else
-                DMStxtLongitudeSec.Text = value.ToString
+                If value < 0 Then DMScboLongitudeEW.Text = "W"
+                DMStxtLongitudeSec.Text = Math.Abs(value).ToString
             End If
         End Set
     End Property

@@ -1262,6 +1262,7 @@ Public Module FunctionsVect
     Dim datumMap As XsdDatums.datumType
     Dim newVect As New XsdMap.vectType
     Dim indTheme As Integer
+    Dim themeFile As String
     Dim iPnt As Integer
     Dim nPnt As Integer
     Dim buff() As Char
@@ -1311,17 +1312,21 @@ Public Module FunctionsVect
     conn.Open()
     'Scrive il contenuto per ogni layer
     For indTheme = 0 To newVect.themeCollection.Count - 1
+      ' A shapefile holds one shape type, so a theme with more than one kind writes each kind
+      ' to its own .shp, .shx and table, named with the kind after the theme's name.
+      Dim kindsTheme As Integer = {newVect.themeCollection(indTheme).pointsCollection.Count, newVect.themeCollection(indTheme).multiPointsCollection.Count, newVect.themeCollection(indTheme).polyLinesCollection.Count, newVect.themeCollection(indTheme).polygonsCollection.Count}.Count(Function(n) n > 0)
       'Scrive eventuali punti
       If newVect.themeCollection(indTheme).pointsCollection.Count > 0 Then
+        themeFile = GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) & If(kindsTheme > 1, "_point", "")
         'Apre lo stream in scrittura su file
-        fileOutpShpStr = New FileStream(dirShp + "\" + GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) + cExtShp, FileMode.Create, FileAccess.Write)
+        fileOutpShpStr = New FileStream(dirShp + "\" + themeFile + cExtShp, FileMode.Create, FileAccess.Write)
         ' The base name from GetThemeFilename is shared by the .shp, the .shx and the dbf table,
         ' so the three pair up. FileMode.Create replaces an existing file with that name.
-        fileOutpShxStr = New FileStream(dirShp + "\" + GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) + cExtShx, FileMode.Create, FileAccess.Write)
+        fileOutpShxStr = New FileStream(dirShp + "\" + themeFile + cExtShx, FileMode.Create, FileAccess.Write)
         streamOutpShp = New StreamWriter(New StreamWriter(fileOutpShpStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
         streamOutpShx = New StreamWriter(New StreamWriter(fileOutpShxStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
         'Crea la tabella dBase
-        newCreateTableDbf = cCreateTableDbf.Replace("<table>", GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme))
+        newCreateTableDbf = cCreateTableDbf.Replace("<table>", themeFile)
         ' The table has an ID and a NAME column, with one row per record written below.
         comm = New Odbc.OdbcCommand(newCreateTableDbf, conn)
         comm.ExecuteNonQuery()
@@ -1385,7 +1390,7 @@ Public Module FunctionsVect
           'Scrive l'i-esimo record nella tabella dbf
           newInsertTableDbf = cInsertTableDbf
           ' The table name must match the one used in the create statement above.
-          newInsertTableDbf = newInsertTableDbf.Replace("<table>", GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme))
+          newInsertTableDbf = newInsertTableDbf.Replace("<table>", themeFile)
           ' The dbf ID is the 1-based record number, the same value written into the shp record
           ' header. Rows and shapes therefore correspond by ID and by order.
           newInsertTableDbf = newInsertTableDbf.Replace("<id>", CType(iPnt + 1, String).Trim)
@@ -1428,13 +1433,14 @@ Public Module FunctionsVect
       End If
       'Scrive eventuali multipunti
       If newVect.themeCollection(indTheme).multiPointsCollection.Count > 0 Then
+        themeFile = GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) & If(kindsTheme > 1, "_multipoint", "")
         'Apre lo stream in scrittura su file
-        fileOutpShpStr = New FileStream(dirShp + "\" + GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) + cExtShp, FileMode.Create, FileAccess.Write)
-        fileOutpShxStr = New FileStream(dirShp + "\" + GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) + cExtShx, FileMode.Create, FileAccess.Write)
+        fileOutpShpStr = New FileStream(dirShp + "\" + themeFile + cExtShp, FileMode.Create, FileAccess.Write)
+        fileOutpShxStr = New FileStream(dirShp + "\" + themeFile + cExtShx, FileMode.Create, FileAccess.Write)
         streamOutpShp = New StreamWriter(New StreamWriter(fileOutpShpStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
         streamOutpShx = New StreamWriter(New StreamWriter(fileOutpShxStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
         'Crea la tabella dBase
-        newCreateTableDbf = cCreateTableDbf.Replace("<table>", GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme))
+        newCreateTableDbf = cCreateTableDbf.Replace("<table>", themeFile)
         comm = New Odbc.OdbcCommand(newCreateTableDbf, conn)
         comm.ExecuteNonQuery()
         comm.Dispose()
@@ -1496,7 +1502,7 @@ Public Module FunctionsVect
         For iMpnt = 0 To newVect.themeCollection(indTheme).multiPointsCollection.Count - 1
           'Scrive l'i-esimo record nella tabella dbf
           newInsertTableDbf = cInsertTableDbf
-          newInsertTableDbf = newInsertTableDbf.Replace("<table>", GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme))
+          newInsertTableDbf = newInsertTableDbf.Replace("<table>", themeFile)
           newInsertTableDbf = newInsertTableDbf.Replace("<id>", CType(iMpnt + 1, String).Trim)
           If Not IsNothing(newVect.themeCollection(indTheme).multiPointsCollection(iMpnt).label) AndAlso newVect.themeCollection(indTheme).multiPointsCollection(iMpnt).label <> "" Then
             newInsertTableDbf = newInsertTableDbf.Replace("<name>", CType(IIf(newVect.themeCollection(indTheme).multiPointsCollection(iMpnt).label <> "", newVect.themeCollection(indTheme).multiPointsCollection(iMpnt).label.Replace("'", "''"), "null"), String))
@@ -1542,13 +1548,14 @@ Public Module FunctionsVect
       End If
       'Scrive eventuali linee
       If newVect.themeCollection(indTheme).polyLinesCollection.Count > 0 Then
+        themeFile = GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) & If(kindsTheme > 1, "_polyline", "")
         'Apre lo stream in scrittura su file
-        fileOutpShpStr = New FileStream(dirShp + "\" + GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) + cExtShp, FileMode.Create, FileAccess.Write)
-        fileOutpShxStr = New FileStream(dirShp + "\" + GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) + cExtShx, FileMode.Create, FileAccess.Write)
+        fileOutpShpStr = New FileStream(dirShp + "\" + themeFile + cExtShp, FileMode.Create, FileAccess.Write)
+        fileOutpShxStr = New FileStream(dirShp + "\" + themeFile + cExtShx, FileMode.Create, FileAccess.Write)
         streamOutpShp = New StreamWriter(New StreamWriter(fileOutpShpStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
         streamOutpShx = New StreamWriter(New StreamWriter(fileOutpShxStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
         'Crea la tabella dBase
-        newCreateTableDbf = cCreateTableDbf.Replace("<table>", GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme))
+        newCreateTableDbf = cCreateTableDbf.Replace("<table>", themeFile)
         comm = New Odbc.OdbcCommand(newCreateTableDbf, conn)
         comm.ExecuteNonQuery()
         comm.Dispose()
@@ -1616,7 +1623,7 @@ Public Module FunctionsVect
         For iPol = 0 To newVect.themeCollection(indTheme).polyLinesCollection.Count - 1
           'Scrive l'i-esimo record nella tabella dbf
           newInsertTableDbf = cInsertTableDbf
-          newInsertTableDbf = newInsertTableDbf.Replace("<table>", GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme))
+          newInsertTableDbf = newInsertTableDbf.Replace("<table>", themeFile)
           newInsertTableDbf = newInsertTableDbf.Replace("<id>", CType(iPol + 1, String).Trim)
           If Not IsNothing(newVect.themeCollection(indTheme).polyLinesCollection(iPol).label) AndAlso newVect.themeCollection(indTheme).polyLinesCollection(iPol).label <> "" Then
             newInsertTableDbf = newInsertTableDbf.Replace("<name>", CType(IIf(newVect.themeCollection(indTheme).polyLinesCollection(iPol).label <> "", newVect.themeCollection(indTheme).polyLinesCollection(iPol).label.Replace("'", "''"), "null"), String))
@@ -1685,13 +1692,14 @@ Public Module FunctionsVect
       End If
       'Scrive eventuali poligoni
       If newVect.themeCollection(indTheme).polygonsCollection.Count > 0 Then
+        themeFile = GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) & If(kindsTheme > 1, "_polygon", "")
         'Apre lo stream in scrittura su file
-        fileOutpShpStr = New FileStream(dirShp + "\" + GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) + cExtShp, FileMode.Create, FileAccess.Write)
-        fileOutpShxStr = New FileStream(dirShp + "\" + GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme) + cExtShx, FileMode.Create, FileAccess.Write)
+        fileOutpShpStr = New FileStream(dirShp + "\" + themeFile + cExtShp, FileMode.Create, FileAccess.Write)
+        fileOutpShxStr = New FileStream(dirShp + "\" + themeFile + cExtShx, FileMode.Create, FileAccess.Write)
         streamOutpShp = New StreamWriter(New StreamWriter(fileOutpShpStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
         streamOutpShx = New StreamWriter(New StreamWriter(fileOutpShxStr).BaseStream, System.Text.Encoding.GetEncoding(28591))
         'Crea la tabella dBase
-        newCreateTableDbf = cCreateTableDbf.Replace("<table>", GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme))
+        newCreateTableDbf = cCreateTableDbf.Replace("<table>", themeFile)
         comm = New Odbc.OdbcCommand(newCreateTableDbf, conn)
         comm.ExecuteNonQuery()
         comm.Dispose()
@@ -1758,7 +1766,7 @@ Public Module FunctionsVect
         For iPolg = 0 To newVect.themeCollection(indTheme).polygonsCollection.Count - 1
           'Scrive l'i-esimo record nella tabella dbf
           newInsertTableDbf = cInsertTableDbf
-          newInsertTableDbf = newInsertTableDbf.Replace("<table>", GetThemeFilename(newVect.themeCollection(indTheme).desc, indTheme))
+          newInsertTableDbf = newInsertTableDbf.Replace("<table>", themeFile)
           newInsertTableDbf = newInsertTableDbf.Replace("<id>", CType(iPolg + 1, String).Trim)
           If Not IsNothing(newVect.themeCollection(indTheme).polygonsCollection(iPolg).label) AndAlso newVect.themeCollection(indTheme).polygonsCollection(iPolg).label <> "" Then
             newInsertTableDbf = newInsertTableDbf.Replace("<name>", CType(IIf(newVect.themeCollection(indTheme).polygonsCollection(iPolg).label <> "", newVect.themeCollection(indTheme).polygonsCollection(iPolg).label.Replace("'", "''"), "null"), String))

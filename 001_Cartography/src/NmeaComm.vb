@@ -242,8 +242,9 @@ Public Class NmeaComm
         ' The state is set here on the worker thread, so Active still reports NoActive until the
         ' worker has started.
         Me.mActive = CType(e.Argument, ActiveType)
-        ' Loops until cancellation is requested.
-        Do While Not (Me.mBackgroundWorker1.CancellationPending)
+        ' Loops until cancellation is requested of this worker, the sender, which is no longer
+        ' mBackgroundWorker1 once a new reception has been started.
+        Do While Not (CType(sender, System.ComponentModel.BackgroundWorker).CancellationPending)
 
             Select Case Me.mActive
 
@@ -436,7 +437,8 @@ Public Class NmeaComm
 
         ' Even the NMEA sentence GPRMC is specified for a NMEA 1983 receiver,
         ' some receivers (e.g. Rockwell, Motorola, Garmin) send "N", "A", "D"
-        If Words(12) <> "" Then
+        ' The mode field came with NMEA 2.3; older receivers send twelve fields without it.
+        If Words.Length > 12 AndAlso Words(12) <> "" Then
             Select Case Words(12)
                 Case "A"
                     RaiseEvent AutonomousPositioningSystemMode()
@@ -454,10 +456,10 @@ Public Class NmeaComm
             iMinute = CType(Words(1).Substring(2, 2), Integer)
             iSecond = CType(Words(1).Substring(4, 2), Integer)
 
-            ' Milliseconds are the digits after "hhmmss.", so at least one digit is needed. For
-            ' example, "123519.250" gives 12:35:19.250.
+            ' Milliseconds are the fraction after "hhmmss.", so at least one digit is needed. For
+            ' example, "123519.250" and "123519.25" both give 12:35:19.250.
             If Words(1).Length > 7 Then
-                iMillisecond = CType(Words(1).Substring(7), Integer)
+                iMillisecond = CType(Words(1).Substring(7).PadRight(3, "0"c).Substring(0, 3), Integer)
             End If
 
             ' Only the time of day comes from the sentence. Year, month and day are taken from the
@@ -565,7 +567,7 @@ Public Class NmeaComm
             iSecond = CType(Words(1).Substring(4, 2), Integer)
 
             If Words(1).Length > 7 Then
-                iMillisecond = CType(Words(1).Substring(7), Integer)
+                iMillisecond = CType(Words(1).Substring(7).PadRight(3, "0"c).Substring(0, 3), Integer)
             End If
 
             Dim dateTimeNow As DateTime = Date.Now
@@ -643,7 +645,7 @@ Public Class NmeaComm
             iSecond = CType(Words(5).Substring(4, 2), Integer)
 
             If Words(5).Length > 7 Then
-                iMillisecond = CType(Words(5).Substring(7), Integer)
+                iMillisecond = CType(Words(5).Substring(7).PadRight(3, "0"c).Substring(0, 3), Integer)
             End If
 
             Dim dateTimeNow As DateTime = Date.Now

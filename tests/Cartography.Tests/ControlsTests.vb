@@ -102,6 +102,14 @@ Public Class ControlsTests
         Assert.Equal(-151, lon.LongitudeDMMDeg)
         Assert.Equal(12.918, lon.LongitudeDMMMin)
         Assert.Equal(Rad(-151.2153), lon.LongitudeRad, 12)
+
+        ' Less than a degree west, the degrees are 0 and the minutes carry the sign.
+        lon.TabSelected = CoordinateLon.TabCoordinate.Deg
+        lon.LongitudeDeg = -0.5
+        lon.TabSelected = CoordinateLon.TabCoordinate.DMM
+        Application.DoEvents()
+        Assert.Equal({0, -30.0}, {lon.LongitudeDMMDeg, lon.LongitudeDMMMin})
+
     End Sub
 
     <Fact>

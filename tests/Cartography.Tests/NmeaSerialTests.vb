@@ -37,6 +37,7 @@ Public Class NmeaSerialTests
     Private mAltitude As Double
     Private mSatellites As Integer
     Private mFailure As Exception
+    Private ReadOnly mTimes As New List(Of TimeSpan)
 
     Private Sub OnPosition(latitude As Double, longitude As Double) Handles mNmea.PositionReceived
         SyncLock mPositions
@@ -54,6 +55,12 @@ Public Class NmeaSerialTests
 
     Private Sub OnFailed(ex As Exception) Handles mNmea.NmeaCommFailed
         mFailure = ex
+    End Sub
+
+    Private Sub OnDateTime(time As DateTime) Handles mNmea.DateTimeChanged
+        SyncLock mTimes
+            mTimes.Add(time.TimeOfDay)
+        End SyncLock
     End Sub
 
     Private Shared Function Sentence(body As String) As String
@@ -82,7 +89,9 @@ Public Class NmeaSerialTests
                 Sentence("GPGGA,101530.000,4504.2180,N,00741.2140,E,1,03,1.2,239.5,M,48.1,M,,") &
                 Sentence("GPGSV,1,1,03,05,40,083,46,12,71,210,42,25,18,315,38") &
                 Sentence("GPRMC,101530.000,A,4504.2180,N,00741.2140,E,0.0,0.0,010125,,,A").Replace("4504", "0004") &
-                Sentence("GPRMC,101531.000,A,4504.2180,N,00741.2140,E,10.0,45.0,010125,,,A"))
+                Sentence("GPRMC,101531.000,A,4504.2180,N,00741.2140,E,10.0,45.0,010125,,,A") &
+                Sentence("GPGGA,101532.25,4504.2180,N,00741.2140,E,1,03,1.2,239.5,M,48.1,M,,") &
+                Sentence("GPRMC,101533.5,A,4504.2180,N,00741.2140,E,10.0,45.0,010125,,"))
             Dim until As Date = Date.Now.AddSeconds(5)
             Do While mPositions.Count < 2 AndAlso Date.Now < until
                 write(master, data, New IntPtr(data.Length))
@@ -103,6 +112,13 @@ Public Class NmeaSerialTests
             Next
             Assert.Equal(239.5, mAltitude)
             Assert.Equal(3, mSatellites)
+            ' The fraction of a second is read as a fraction, from a GGA and from an RMC in its
+            ' older form without the mode field.
+            SyncLock mTimes
+                Assert.Contains(New TimeSpan(0, 10, 15, 32, 250), mTimes)
+                Assert.Contains(New TimeSpan(0, 10, 15, 33, 500), mTimes)
+            End SyncLock
+
         Finally
             close(master)
         End Try

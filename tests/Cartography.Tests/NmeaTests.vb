@@ -49,6 +49,24 @@ Public Class NmeaTests
             Dim body As String = sentence.Substring(1, sentence.IndexOf("*"c) - 1)
             Dim sum As Integer = body.Aggregate(0, Function(acc, c) acc Xor AscW(c))
             Assert.Equal(sum.ToString("X2"), sentence.Substring(sentence.IndexOf("*"c) + 1))
+
+            ' Started again while the stopped worker still sleeps, that worker ends: in one second
+            ' only the new one raises positions, at 0 and 0.6 s.
+            mNmea.StartReceiveSimulation(New GeoCoordRad(Rad(7.6869), Rad(45.0703)), 45, 3600, FunctionsMap.SetDatumDefault(), 600)
+            Threading.Thread.Sleep(900)
+            mNmea.StopReceive()
+            Dim restart As Integer
+            SyncLock mPositions
+                restart = mPositions.Count
+            End SyncLock
+            mNmea.StartReceiveSimulation(New GeoCoordRad(Rad(7.6869), Rad(45.0703)), 45, 3600, FunctionsMap.SetDatumDefault(), 600)
+            Threading.Thread.Sleep(1000)
+            mNmea.StopReceive()
+            Threading.Thread.Sleep(700)
+            SyncLock mPositions
+                Assert.InRange(mPositions.Count - restart, 1, 2)
+            End SyncLock
+
         Finally
             File.Delete(log)
         End Try

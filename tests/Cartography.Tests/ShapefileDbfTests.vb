@@ -122,6 +122,11 @@ Public Class ShapefileDbfTests
         For Each lon As Double In {9.0, 10.0}
             AddVertices(t.polygonsCollection.Add().partsCollection.Add().pointsCollection, lon, 45.0, lon, 46.0, lon + 0.5, 46.0, lon, 45.0)
         Next
+        t = map.vect.themeCollection.Add()
+        t.desc = "mixed"
+        Dim pointUtm As CartMeters = New GeoCoordRad(Rad(9.0), Rad(45.0)).ProjectionForward(mWgs84, mUtm32)
+        t.pointsCollection.Add(New XsdMap.pointType With {.x = CDec(pointUtm.X), .y = CDec(pointUtm.Y)})
+        AddVertices(t.polyLinesCollection.Add().partsCollection.Add().pointsCollection, 9.0, 46.0, 9.5, 46.0)
         FunctionsVect.SetVectBounds(map)
 
         FunctionsVect.SaveMapToShp(map, LatLon(), mDir)
@@ -132,6 +137,9 @@ Public Class ShapefileDbfTests
         Assert.Equal({"MultiPoint 2/0", "MultiPoint 3/0"}, ShpDump("mpts"))
         Assert.Equal({"Arc 5/2", "Arc 2/1"}, ShpDump("lines"))
         Assert.Equal({"Polygon 4/1", "Polygon 4/1"}, ShpDump("areas"))
+        ' A theme with points and lines writes each kind to its own files.
+        Assert.Equal({"Point 1/0"}, ShpDump("mixed_point"))
+        Assert.Equal({"Arc 2/1"}, ShpDump("mixed_polyline"))
     End Sub
 
     <Fact>
