@@ -428,8 +428,11 @@ Module FunctionsMapLoad
             mProcess.StartInfo.RedirectStandardOutput = True
             mProcess.StartInfo.CreateNoWindow = True
 
-            ' The second run, without -tfw, prints the GeoTIFF listing on standard output.
+            ' The second run, without -tfw, prints the GeoTIFF listing on standard output. It is
+            ' read while standard error is read, so a long listing cannot fill its pipe and block
+            ' the child.
             mProcess.Start()
+            Dim mListGeoOutput As System.Threading.Tasks.Task(Of String) = mProcess.StandardOutput.ReadToEndAsync
             mResultListGeo = mProcess.StandardError.ReadToEnd
             Do While Not mProcess.HasExited
                 System.Threading.Thread.Sleep(100)
@@ -440,9 +443,8 @@ Module FunctionsMapLoad
                     MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return Nothing
             End If
-            ' Standard output is read only after the exit-code check. The listing is shown on the
-            ' first wizard page via gTmpInformation.
-            Dim mListGeoInfo As String = mProcess.StandardOutput.ReadToEnd
+            ' The listing is shown on the first wizard page via gTmpInformation.
+            Dim mListGeoInfo As String = mListGeoOutput.Result
 
 
             Cursor.Current = Cursors.Default
@@ -501,8 +503,8 @@ Module FunctionsMapLoad
 
 
             mTmpMap = New XsdMap.map
-            ' The stored file name is rebuilt from the world-file base name plus cExtTif.
-            mTmpMap.filename = App.FilenameNoExt(mFileInfoTmp.Name) & App.cExtTif
+            ' The stored file name is the GeoTIFF's own, extension included.
+            mTmpMap.filename = mFileInfo.Name
 
             Dim mImgFreeimage As ImgFreeimage
             Dim mImgSize As Drawing.Size
