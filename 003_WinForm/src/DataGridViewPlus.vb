@@ -545,9 +545,9 @@ Public Class DataGridViewPlus
   End Sub
 
   Protected Overrides Sub OnCellFormatting(ByVal e As DataGridViewCellFormattingEventArgs)
-    ' The BindingContext count check skips formatting while the bound list is empty. The index
-    ' checks skip header cells.
-    If Me.BindingContext(Me.DataSource, Me.DataMember).Count > 0 And (e.RowIndex >= 0 And e.ColumnIndex >= 0) And e.RowIndex <= Me.Rows.Count - 1 And e.ColumnIndex <= Me.Columns.Count - 1 Then
+    ' The BindingContext count check skips formatting while the bound list is empty; an unbound
+    ' grid has no list to ask. The index checks skip header cells.
+    If (IsNothing(Me.DataSource) OrElse Me.BindingContext(Me.DataSource, Me.DataMember).Count > 0) And (e.RowIndex >= 0 And e.ColumnIndex >= 0) And e.RowIndex <= Me.Rows.Count - 1 And e.ColumnIndex <= Me.Columns.Count - 1 Then
       If mColumnReadOnlyColored Then
         If Me.ReadOnly Or Me.Rows(e.RowIndex).ReadOnly Or Me.Rows(e.RowIndex).Cells(e.ColumnIndex).ReadOnly Then
           ' The colour is stored in the cell's own Style, so it stays after formatting and is read
@@ -644,6 +644,8 @@ Public Class DataGridViewPlus
       ' "A, B desc, C" becomes "D, A, B desc".
       Columns(e.ColumnIndex).HeaderCell.SortGlyphDirection = SortOrder.Ascending
       newSort = Columns(e.ColumnIndex).DataPropertyName
+      ' The clicked column leaves its place among the earlier keys, so it is not sorted on twice.
+      fields = Array.FindAll(fields, Function(f) f.Trim.Split(" ")(0) <> Columns(e.ColumnIndex).DataPropertyName)
       ' With mSortMaxFields = 1 the upper bound is negative, so only the clicked column is kept.
       For i As Integer = 0 To Math.Min(fields.Length - 1, mSortMaxFields - 2)
         newSort &= ", " & fields(i).Trim
@@ -758,7 +760,7 @@ Public Class DataGridViewPlus
     Next
 
     If mAllRows Then
-      If Me.Rows(Me.Rows.Count - 1).IsNewRow Then
+      If Me.Rows.Count > 0 AndAlso Me.Rows(Me.Rows.Count - 1).IsNewRow Then
         mRowsTot = Me.Rows.Count() - 2
       Else
         mRowsTot = Me.Rows.Count() - 1
@@ -1022,11 +1024,12 @@ Public Class DataGridViewPlus
           Continue For
         End If
 
-        ' Null and DBNull both become an empty quoted field.
+        ' Null and DBNull both become an empty quoted field. A quote in the text is doubled, so
+        ' the field stays one field.
         If IsNothing(oCell.Value) OrElse IsDBNull(oCell.Value) Then
           sw.Write("""""" & ";")
         Else
-          sw.Write("""" & oCell.FormattedValue.ToString & """" & ";")
+          sw.Write("""" & oCell.FormattedValue.ToString.Replace("""", """""") & """" & ";")
         End If
 
       Next

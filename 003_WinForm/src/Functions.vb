@@ -175,12 +175,17 @@ Public Module Functions
         ' exception.
         Dim numArg As String = "((?:\-?\d+\" & separatoreDecimale & "\d+)|(?:\-?\d+))"
         Dim signedArg As String = "([-+]?\d+" & separatoreDecimale & "?\d*)"
+        ' In a min or max list a number with a decimal part may not be chained to more digits by
+        ' the separator on either side, so with "," as separator min(1,2,3) has three whole
+        ' arguments, while min( 0,5 , 3 ) keeps 0,5.
+        Dim numArgN As String = "((?:(?<!\d\" & separatoreDecimale & ")\-?\d+\" & separatoreDecimale & "\d+(?!\" & separatoreDecimale & "\d))|(?:\-?\d+))"
 
         Dim strArgS As String = spaces & strArg & spaces
         Dim boolArgS As String = spaces & boolArg & spaces
         Dim intArgS As String = spaces & intArg & spaces
         Dim numArgS As String = spaces & numArg & spaces
         Dim signedArgS As String = spaces & signedArg & spaces
+        Dim numArgNS As String = spaces & numArgN & spaces
 
         Dim constants As Regex = _
             New Regex(qualifIn & _
@@ -256,9 +261,9 @@ Public Module Functions
                       wordStart & _
                       "(min|max)" & _
                       openPar & _
-                      numArgS & _
+                      numArgNS & _
                       "(?:," & _
-                      numArgS & _
+                      numArgNS & _
                       ")+" & _
                       closePar, RegexOptions.IgnoreCase)
 

@@ -109,6 +109,19 @@ Public Class WinFormControlsTests
             grid.MoveTo(200, 50)
             Assert.Equal("", tip.GetToolTip(grid))
         End Using
+
+        ' A grid without a data source, its rows added directly, colours its read-only cells too.
+        Dim unbound As New DataGridViewPlus
+        unbound.Columns.Add("Name", "Name")
+        unbound.Rows.Add("Anna")
+        unbound.Columns(0).ReadOnly = True
+        Using f As New Form
+            f.Controls.Add(unbound)
+            f.Show()
+            unbound.Refresh()
+            Application.DoEvents()
+            Assert.Equal(Color.LightGray, unbound(0, 0).Style.BackColor)
+        End Using
     End Sub
 
     <Fact>
@@ -184,6 +197,10 @@ Public Class WinFormControlsTests
             Assert.Equal("City, Name desc", source.Sort)
             Assert.Equal("Bruno", grid(0, 0).Value)
             Assert.Equal(SortOrder.Ascending, grid.Columns(1).HeaderCell.SortGlyphDirection)
+            ' A later key that is clicked moves to the front and is not kept a second time.
+            grid.SortMaxFields = 3
+            grid.ClickCell(0, -1, 5, 5)
+            Assert.Equal("Name, City", source.Sort)
         End Using
     End Sub
 
@@ -219,7 +236,9 @@ Public Class WinFormControlsTests
     <Fact>
     Public Sub Grid_exports_csv_and_html_through_the_options_dialog()
         Dim grid As New DataGridViewPlus
-        Using f As Form = ShowGrid(grid)
+        Dim table As DataTable = MakeTable()
+        table.Rows(2)("Name") = "Carla ""C"""
+        Using f As Form = ShowGrid(grid, New BindingSource(table, ""))
             grid.Columns("City").ReadOnly = True
             grid.Refresh()
             Dim csv As String = Path.Combine(Path.GetTempPath(), "winform_export_" & Guid.NewGuid.ToString("N") & ".csv")
@@ -229,7 +248,7 @@ Public Class WinFormControlsTests
                                                                          WhenShown(Function(d) d.Text = "People", Sub(d) SaveAs(d, csv))
                                                                      End Sub)
             Assert.Equal(csv, grid.Export())
-            Assert.Equal({"""People""", """Name"";""City"";", """Anna"";""Roma"";", """Bruno"";""Milano"";", """Carla"";""Roma"";"}, File.ReadAllLines(csv))
+            Assert.Equal({"""People""", """Name"";""City"";", """Anna"";""Roma"";", """Bruno"";""Milano"";", """Carla """"C"""""";""Roma"";"}, File.ReadAllLines(csv))
 
             Dim html As String = Path.ChangeExtension(csv, ".html")
             WhenShown(Function(x) TypeOf x Is frmGridExportOptions, Sub(x)
@@ -297,6 +316,22 @@ Public Class WinFormControlsTests
             Assert.Contains("Bruno", text)
             Assert.Contains("Milano", text)
         End Using
+
+        ' A grid without rows, that adds none, still previews its header page.
+        Dim empty As DataTable = MakeTable()
+        empty.Rows.Clear()
+        Dim emptyGrid As New DataGridViewPlus With {.AllowUserToAddRows = False}
+        Using f As Form = ShowGrid(emptyGrid, New BindingSource(empty, ""))
+            Dim emptyPages As Integer = 0
+            WhenShown(Function(x) TypeOf x Is frmGridPrintOptions, Sub(x)
+                                                                        AddHandler CType(x, frmGridPrintOptions).PrintDoc.PrintPage, Sub(s, e) emptyPages += 1
+                                                                        Find(Of Button)(x, "btnOk").PerformClick()
+                                                                        WhenShown(Function(d) TypeOf d Is PrintPreviewDialog, Sub(d) d.Close())
+                                                                    End Sub)
+            Assert.False(emptyGrid.Print())
+            Assert.True(emptyPages >= 1)
+        End Using
+
     End Sub
 
     <Fact>
@@ -533,6 +568,8 @@ Public Class WinFormControlsTests
         Assert.Equal("29", Functions.Evaluate("daysinmonth(2024, 2)"))
         Assert.Equal("'bc'", Functions.Evaluate("substring('abcdef', 1, 2)"))
         Assert.Equal("-3", Functions.Evaluate("1-2^2"))
+        Assert.Equal("1", Functions.Evaluate("min(1,2,3)"))
+
         Assert.Equal("""bc""", Functions.Evaluate("substring(""abcdef"", 1, 2)", qualificatore:=""""))
         ' A name it does not know is an invalid expression.
         Assert.Equal("Espressione non valida.", Assert.ThrowsAny(Of Exception)(Function() Functions.Evaluate("foo(3)")).Message)
