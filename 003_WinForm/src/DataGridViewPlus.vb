@@ -986,7 +986,7 @@ Public Class DataGridViewPlus
     Dim sw As New StreamWriter(myStream, System.Text.Encoding.Default)
 
     'Scrittura del nome della grid
-    sw.Write("""" & mGridTitle & """" & vbCrLf)
+    sw.Write("""" & mGridTitle.Replace("""", """""") & """" & vbCrLf)
 
     'Scrittura delle colonne
     For Each oColumn As DataGridViewColumn In Me.Columns
@@ -999,7 +999,7 @@ Public Class DataGridViewPlus
       End If
 
       ' Every field is quoted and followed by ";", so each line ends with a trailing separator.
-      sw.Write("""" & oColumn.HeaderText & """" & ";")
+      sw.Write("""" & oColumn.HeaderText.Replace("""", """""") & """" & ";")
     Next
 
     sw.Write(vbCrLf)

@@ -244,11 +244,12 @@ Public Class WinFormControlsTests
             Dim csv As String = Path.Combine(Path.GetTempPath(), "winform_export_" & Guid.NewGuid.ToString("N") & ".csv")
             WhenShown(Function(x) TypeOf x Is frmGridExportOptions, Sub(x)
                                                                          Find(Of CheckedListBox)(x, "lstFields").SetItemChecked(2, False)
+                                                                         Find(Of TextBox)(x, "txtTitle").Text = "People ""A-Z"""
                                                                          Find(Of Button)(x, "btnOk").PerformClick()
                                                                          WhenShown(Function(d) d.Text = "People", Sub(d) SaveAs(d, csv))
                                                                      End Sub)
             Assert.Equal(csv, grid.Export())
-            Assert.Equal({"""People""", """Name"";""City"";", """Anna"";""Roma"";", """Bruno"";""Milano"";", """Carla """"C"""""";""Roma"";"}, File.ReadAllLines(csv))
+            Assert.Equal({"""People """"A-Z""""""", """Name"";""City"";", """Anna"";""Roma"";", """Bruno"";""Milano"";", """Carla """"C"""""";""Roma"";"}, File.ReadAllLines(csv))
 
             Dim html As String = Path.ChangeExtension(csv, ".html")
             WhenShown(Function(x) TypeOf x Is frmGridExportOptions, Sub(x)
